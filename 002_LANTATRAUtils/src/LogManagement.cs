@@ -11,7 +11,7 @@ namespace LANTATRA.Utils
     public static class LogManagement
     {
          //Log to file /system console and Event Log:
-        public static void AddToLog(string strMessage, Boolean addLineAfter,  string logType)
+        public static void AddToLog(string strMessage, Boolean addLineAfter = false,  string logType = "")
         {
             // An empty log path turns file logging off; the console still gets the message unless
             // logType is "FILEONLY".

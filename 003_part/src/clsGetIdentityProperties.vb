@@ -48,7 +48,7 @@ Public Class clsGetIdentityProperties
             Return MyResult
         End If
         'Check if the Service Password is Correct:
-        If ServicePassword.Trim.ToUpper <> MyWebService.MegaASServicePassword.ToUpper Then
+        If ServicePassword.Trim.ToUpper <> MyWebService.SyvaVexServicePassword.ToUpper Then
             rc = 99
             ErrMsg = "Wrong Service Password for Check Identity Exists Service"
             MyResult = "RC=" & rc & "&ERROR=" & ErrMsg

@@ -43,7 +43,7 @@ Public Class clsGetSDResponse
             Return "RC=" & rc & "&ERROR=" & ErrMsg
         End If
         'Check if the Service Password is Correct:
-        If ServicePassword.Trim.ToUpper <> MyWebService.MegaASServicePassword.ToUpper Then
+        If ServicePassword.Trim.ToUpper <> MyWebService.SyvaVexServicePassword.ToUpper Then
             rc = 99
             ErrMsg = "Wrong Service Psssword for Send OTP Service"
             Return "RC=" & rc & "&ERROR=" & ErrMsg

@@ -116,6 +116,7 @@ Public Class clsUsersAccountsManager
                         End If
                         Return False
                     Else
+                        MyUserClass.UpdateUserDeployedFields(myAcnt.LoginName, TestToken, "Default", myAcnt.IsEncrypted, myAcnt.EncryptPW, myAcnt.VerificationText, lclWebService)
                         mylogevent.EventDescription = "Successfuly sent CAT URL to Email: " & myAcnt.Email
                         If Not mylogevent.AddEvent(lclWebService) Then
                             m_ErrorMsg = mylogevent.ErrorMessage

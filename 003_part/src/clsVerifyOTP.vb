@@ -34,14 +34,15 @@ Public Class clsVerifyOTP
 
         Dim my_Globals As New CATUtilities.clsGlobals
         Dim my_WebServices As New CATUtilities.clsWebService("")
-        ' This stays the default password unless fixed-password mode replaces it.
-        Dim mypassword As String = my_WebServices.DefaultPW
+        Dim mypassword As String
         Dim retval As String
 
         If Not my_WebServices.LoadValues() Then
             retval = "RC=99&ERROR=Could not open API Service Settings. Reason: " & my_WebServices.ErrorMsg
             Return retval
         End If
+        ' This stays the default password unless fixed-password mode replaces it.
+        mypassword = my_WebServices.DefaultPW
 
         Dim rc As Integer
 
@@ -59,7 +60,7 @@ Public Class clsVerifyOTP
         End If
 
         ' Case-insensitive comparison. Only the incoming value is trimmed.
-        If ServicePassword.Trim.ToUpper <> my_WebServices.MegaASServicePassword.ToUpper Then
+        If ServicePassword.Trim.ToUpper <> my_WebServices.SyvaVexServicePassword.ToUpper Then
             rc = 99
             retval = "RC=" & rc & "&" & "ERROR=Wrong Service Password for Verify OTP Service"
             Return retval

@@ -112,7 +112,7 @@ Friend Class clsCATKey
         atCharValue = 0
         i = 1
         Do Until i > 3
-            atCharValue = InStr(atCharValue + 1, my_Key, "-")
+            atCharValue = InStr(CInt(atCharValue + 1), my_Key, "-")
             If atCharValue = 0 Then
                 my_Error = "Key is not valid"
                 Return False
@@ -217,7 +217,7 @@ Friend Class clsCATKey
 End Class
 
 Class CryptoClass
-    Private currPW As String = "YOI2USX7WTKZP8M6Q1AC483UJGAPZ1KCTRHLS5F2DLTWRM01CK3OP8GQA57V6FDJ82REOYKXSP5QWHIT8YA0347OJ26KNZSVQFGR"
+    Private currPW As String = "<DEFAULT_PASSWORD>"
     Private m_ErrorMsg As String = ""
 
     ReadOnly Property ErrorMsg() As String

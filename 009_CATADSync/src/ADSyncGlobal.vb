@@ -1,0 +1,97 @@
+Imports System.IO
+
+''' <summary>
+''' The service's shared state: the registry settings, the OTP engine's validator and admin session, and the
+''' sync log that the monitor opens at ADLogPath.
+''' </summary>
+Friend Module ADSyncGlobal
+
+    Public MySettings As New cAppRegistry
+    Public SCV As CATSERVERDLL2Lib.Validator
+    Public globaladms As CATSERVERDLL2Lib.AdminSession
+    Private Utils As New CATUtilities.clsGlobals
+    Private LogLock As New Object
+
+    ''' <summary>
+    ''' Opens the admin session that CreateUser takes, with the console's administrator ID and password saved
+    ''' under AD123 and AD456 (ADID, ADpw).
+    ''' </summary>
+    Public Function StartAdminSession() As Boolean
+        Try
+            Return SCV.OpenAdminSession(MySettings.ADID, MySettings.ADpw, "", globaladms) = 0
+        Catch ex As Exception
+            AddToLog("Admin Session error: " & ex.Message, False)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Appends a line to the log file at ADLogPath when ADCreatLog is set. A line flagged as extended is
+    ''' written only when ADExtendedLog is set too.
+    ''' </summary>
+    Public Sub AddToLog(ByVal msg As String, Optional ByVal ExtendedOnly As Boolean = False)
+        If MySettings Is Nothing Then Exit Sub
+        If Not MySettings.ADCreatLog Or MySettings.ADLogPath.Length = 0 Then Exit Sub
+        If ExtendedOnly And Not MySettings.ADExtendedLog Then Exit Sub
+        Try
+            SyncLock LogLock
+                File.AppendAllText(MySettings.ADLogPath, Now & " " & msg & vbCrLf)
+            End SyncLock
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    'Update 06-04-2006
+    Public Function fixMobileNumber(ByVal strMobile As String) As String
+
+        If strMobile.Length = 0 Then
+            Return ""
+        End If
+
+        Dim intPos As Integer
+
+        strMobile = strMobile.Trim
+        strMobile = strMobile.Replace(" ", "")
+
+        If InStr(strMobile, "+") > 0 Then
+            intPos = InStr(strMobile, "-")
+
+            'remove "0" after"-" 
+            If intPos > 0 Then
+                If Mid(strMobile, intPos + 1, 1) = "0" Then
+                    strMobile = Mid(strMobile, 1, intPos) & Mid(strMobile, intPos + 2)
+
+                End If
+            End If
+
+
+            strMobile = strMobile.Replace("+", "")
+        End If
+        strMobile = strMobile.Replace("-", "")
+
+        Return strMobile
+
+    End Function
+
+    ''' <summary>
+    ''' A directory time as the code reads it: Mono's System.DirectoryServices gives AD's generalized time as its
+    ''' text (20250301090000.0Z), where ADSI gives a Date (UTC). Both give that Date.
+    ''' </summary>
+    Public Function ADTime(ByVal value As Object) As Object
+        If TypeOf value Is String Then Return Date.ParseExact(Left(value, 14), "yyyyMMddHHmmss", Globalization.CultureInfo.InvariantCulture)
+        Return value
+    End Function
+
+    Public Function GetErrorString(ByVal rc As Integer) As String
+        Return Utils.GetErrorString(rc)
+    End Function
+
+    Public Function CreateRandomString(ByVal length As Integer) As String
+        Return Utils.CreateRandomString(length)
+    End Function
+
+    Public Function ConvBit(ByVal value As Boolean) As String
+        Return Utils.ConvBit(value)
+    End Function
+
+End Module

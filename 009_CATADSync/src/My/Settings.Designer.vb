@@ -1,0 +1,24 @@
+Option Strict On
+Option Explicit On
+
+
+Namespace My
+
+    ''' <summary>
+    ''' The service's own application settings. It keeps none: every setting is read from the registry by
+    ''' cAppRegistry (ADSyncGlobal.MySettings).
+    ''' </summary>
+    <Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(), _
+     Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
+    Partial Friend NotInheritable Class MySettings
+        Inherits Global.System.Configuration.ApplicationSettingsBase
+
+        Private Shared defaultInstance As MySettings = CType(Global.System.Configuration.ApplicationSettingsBase.Synchronized(New MySettings), MySettings)
+
+        Public Shared ReadOnly Property [Default]() As MySettings
+            Get
+                Return defaultInstance
+            End Get
+        End Property
+    End Class
+End Namespace

@@ -325,7 +325,9 @@ namespace CATSERVERDLL2Lib
                 if (otp != CurrentOTP(row, s)) return CountFailure(cn, row, s, 3);
                 if (!row.LastSMSSentDate.HasValue || row.LastSMSSentDate.Value.AddMinutes(s.SentOTPValidTime) < Clock()) return 16;
                 if (row.UsedRandom != null && row.UsedRandom == row.Random) return 4;
-                if (markUsed) Exec(cn, null, "UPDATE Users SET UsedRandom = ? WHERE UserID = ?", row.Random ?? "", row.UserID);
+                // The mark is set only if no other logon set it meanwhile.
+                if (markUsed && Exec(cn, null, "UPDATE Users SET UsedRandom = ? WHERE UserID = ? AND (UsedRandom IS NULL OR UsedRandom <> ?)",
+                                     row.Random ?? "", row.UserID, row.Random ?? "") == 0) return 4;
                 return 0;
             }
             long now = OTPGenerator.MinuteCounter(Clock());
@@ -334,7 +336,8 @@ namespace CATSERVERDLL2Lib
             {
                 if (OTPGenerator.Compute(row.SecretData, step, s.OTPLength, s.OTPType) != otp) continue;
                 if (step <= row.LastOTPStep) { used = true; continue; }
-                if (markUsed) Exec(cn, null, "UPDATE Users SET LastOTPStep = ? WHERE UserID = ?", step, row.UserID);
+                if (markUsed && Exec(cn, null, "UPDATE Users SET LastOTPStep = ? WHERE UserID = ? AND LastOTPStep < ?", step, row.UserID, step) == 0)
+                    return 4;
                 return 0;
             }
             if (used) return 4;

@@ -3,7 +3,7 @@ Imports CATServerMS.ADIntegration
 Imports CATServerMS.clsLogManager
 Imports System.threading
 
-Imports System.ComponentModel.ISynchronizeInvoke
+Imports System.ComponentModel
 
 ''' <summary>
 ''' Tree node that keeps a directory object's path, kind, parent node and user count, and shows an

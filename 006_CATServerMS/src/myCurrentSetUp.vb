@@ -154,7 +154,7 @@ Public Class myCurrentSetUp
             DbReader.Close()
 
             '4 Number of Events Today
-            DbComm.CommandText = "select count(1) as Events from EventLog where Day(Date) = " & Day(Now) & " and month(Date) = " & Month(Now) & " and year(Date)= " & Year(Now)
+            DbComm.CommandText = "select count(1) as Events from EventLog where Day(Date) = " & DateAndTime.Day(Now) & " and month(Date) = " & Month(Now) & " and year(Date)= " & Year(Now)
             DbReader = DbComm.ExecuteReader
             While DbReader.Read
                 NumOfEventsToday_Txt.Text = DbReader.GetValue(0).ToString
@@ -162,7 +162,7 @@ Public Class myCurrentSetUp
             DbReader.Close()
 
             '5 Number of Logons Today
-            DbComm.CommandText = "select count(1) as Logons from Logons where Day(Date) = " & Day(Now) & " and month(Date) = " & Month(Now) & " and year(Date)= " & Year(Now)
+            DbComm.CommandText = "select count(1) as Logons from Logons where Day(Date) = " & DateAndTime.Day(Now) & " and month(Date) = " & Month(Now) & " and year(Date)= " & Year(Now)
             DbReader = DbComm.ExecuteReader
             While DbReader.Read
                 NumOfLogonsToday_Txt.Text = DbReader.GetValue(0).ToString

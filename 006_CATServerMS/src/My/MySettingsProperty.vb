@@ -1,0 +1,18 @@
+Namespace My
+
+    ''' <summary>
+    ''' My.Settings: the application settings of MySettings.Designer.vb.
+    ''' </summary>
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(), _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()> _
+    Friend Module MySettingsProperty
+
+        <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")> _
+        Friend ReadOnly Property Settings() As Global.CATServerMS.My.MySettings
+            Get
+                Return Global.CATServerMS.My.MySettings.Default
+            End Get
+        End Property
+    End Module
+End Namespace

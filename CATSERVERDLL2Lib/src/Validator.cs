@@ -36,7 +36,8 @@ namespace CATSERVERDLL2Lib
         }
 
         /// <summary>
-        /// Makes an empty database ready: the root administrator (login "root", password rootPassword) and the Server row.
+        /// Makes an empty database ready: the root administrator (login "root", password rootPassword) and the Server row,
+        /// whichever of the two is missing.
         /// </summary>
         public int Initialize(string rootPassword)
         {
@@ -56,7 +57,9 @@ namespace CATSERVERDLL2Lib
                                  RootLoginName, "Root Administrator", OTPGenerator.HashPassword(rootPassword ?? ""), random,
                                  OTPGenerator.SecretDataFromRandom(random), now, now.AddYears(1), RootLoginName, "System administrator");
                         }
-                        Exec(cn, tr, "INSERT INTO Server (InitDate, RootLoginName) VALUES (?, ?)", Clock(), RootLoginName);
+                        using (var cmd = new OdbcCommand("SELECT COUNT(*) FROM Server", cn, tr))
+                            if (Convert.ToInt32(cmd.ExecuteScalar()) == 0)
+                                Exec(cn, tr, "INSERT INTO Server (InitDate, RootLoginName) VALUES (?, ?)", Clock(), RootLoginName);
                         tr.Commit();
                     }
                     return 0;
@@ -235,10 +238,12 @@ namespace CATSERVERDLL2Lib
             return cn;
         }
 
+        /// <summary>Initialized: the Server row and the root administrator are there (a reset that empties Users undoes it).</summary>
         private static bool IsInitialized(OdbcConnection cn)
         {
             using (var cmd = new OdbcCommand("SELECT COUNT(*) FROM Server", cn))
-                return Convert.ToInt32(cmd.ExecuteScalar()) > 0;
+                if (Convert.ToInt32(cmd.ExecuteScalar()) == 0) return false;
+            return FindUserID(cn, null, RootLoginName) != 0;
         }
 
         private static int FindUserID(OdbcConnection cn, OdbcTransaction tr, string loginName)

@@ -237,23 +237,30 @@ namespace CATSERVERDLL2Lib.Tests
             Assert.Equal(7, v.Initialize("another"));
             Assert.Equal(0, v.CheckPartialLogon("root", EngineDb.RootPassword, "CAT MS", "Local Host"));
 
-            // A database without the Server row is not initialized, and no admin session opens on it.
-            var fresh = new Validator { DSN = "CATDB;Database=" + EngineDb.Database + "_empty" };
+            // After the console's Reset Installation (Users emptied, the Server row left) the database is not initialized,
+            // no admin session opens on it, and Initialize makes the root administrator again.
+            string other = EngineDb.Database + "_reset";
+            var reset = new Validator { DSN = "CATDB;Database=" + other };
             using (var cn = new OdbcConnection("DSN=CATDB"))
             {
                 cn.Open();
-                EngineDb.Run(cn, "DROP DATABASE IF EXISTS " + EngineDb.Database + "_empty");
-                EngineDb.Run(cn, "CREATE DATABASE " + EngineDb.Database + "_empty");
-                EngineDb.Run(cn, "CREATE TABLE " + EngineDb.Database + "_empty.Server LIKE " + EngineDb.Database + ".Server");
+                EngineDb.Run(cn, "DROP DATABASE IF EXISTS " + other);
+                EngineDb.Run(cn, "CREATE DATABASE " + other);
+                EngineDb.Run(cn, "CREATE TABLE " + other + ".Server LIKE " + EngineDb.Database + ".Server");
+                EngineDb.Run(cn, "CREATE TABLE " + other + ".Users LIKE " + EngineDb.Database + ".Users");
+                EngineDb.Run(cn, "INSERT INTO " + other + ".Server (RootLoginName) VALUES ('root')");
                 try
                 {
-                    Assert.Equal(0, fresh.Initialized);
+                    Assert.Equal(0, reset.Initialized);
                     AdminSession s;
-                    Assert.Equal(12, fresh.OpenAdminSession("root", "", "", out s));
+                    Assert.Equal(12, reset.OpenAdminSession("root", "", "", out s));
+                    Assert.Equal(0, reset.Initialize(""));
+                    Assert.Equal(1, reset.Initialized);
+                    Assert.Equal(0, reset.CheckPartialLogon("root", "", "CAT MS", "Local Host"));
                 }
                 finally
                 {
-                    EngineDb.Run(cn, "DROP DATABASE IF EXISTS " + EngineDb.Database + "_empty");
+                    EngineDb.Run(cn, "DROP DATABASE IF EXISTS " + other);
                 }
             }
         }

@@ -14,11 +14,13 @@ Friend Module ADSyncGlobal
 
     ''' <summary>
     ''' Opens the admin session that CreateUser takes, with the console's administrator ID and password saved
-    ''' under AD123 and AD456 (ADID, ADpw).
+    ''' under AD123 and AD456 (ADID, ADpw) and the administrator's current OTP, as the web service opens its own.
     ''' </summary>
     Public Function StartAdminSession() As Boolean
         Try
-            Return SCV.OpenAdminSession(MySettings.ADID, MySettings.ADpw, "", globaladms) = 0
+            Dim adm As Object = Nothing
+            If SCV.GetUser(MySettings.ADID, adm) <> 0 Then Return False
+            Return SCV.OpenAdminSession(MySettings.ADID, MySettings.ADpw, adm.OTP, globaladms) = 0
         Catch ex As Exception
             AddToLog("Admin Session error: " & ex.Message, False)
             Return False

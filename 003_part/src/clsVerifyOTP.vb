@@ -111,9 +111,9 @@ Public Class clsVerifyOTP
                 System.DirectoryServices.DirectoryEntry(my_WebServices.ADAuthDomainPath, UserID, ADPW)
 
                 Try
-                    ' Reading NativeObject forces the directory bind, which throws on bad
+                    ' Reading SchemaClassName forces the directory bind, which throws on bad
                     ' credentials.
-                    Dim x As Object = WinSecDirEntry.NativeObject
+                    Dim x As Object = WinSecDirEntry.SchemaClassName
                     ' Removes the AD password plus one character for the separator.
                     OTP = OTP.Substring(OTP.IndexOf(my_WebServices.ADAuthSeparator) + 1)
                 Catch ex As Exception

@@ -137,11 +137,11 @@ Public Class myConfigureAdditionalPW
     Function ADAuthenticateUser(ByVal path As String, ByVal user As String, ByVal pass As String) As Boolean
 
         my_errormsg = ""
-        ' The constructor does not contact the server. Reading NativeObject forces the bind with
+        ' The constructor does not contact the server. Reading SchemaClassName forces the bind with
         ' these credentials, and a failed bind throws.
         Dim certDERentry As New System.DirectoryServices.DirectoryEntry(path, user, pass)
         Try
-            Dim retobj As Object = certDERentry.NativeObject
+            Dim retobj As Object = certDERentry.SchemaClassName
             Return True
         Catch ex As Exception
             ' The click handler shows this message after a False return.

@@ -17,6 +17,8 @@ Public Class ADTreeView
     ''' sets it before completion is reported.
     ''' </summary>
     Private _ErrorMessage As String = ""
+    ' The credentials of the last load, for the group members' entries.
+    Private _UN, _PW As String
 
 #Region " Get / Update Methods And Properties "
 
@@ -88,6 +90,7 @@ Public Class ADTreeView
 
         Me.Nodes.Clear()
         _ErrorMessage = ""
+        _UN = UN : _PW = PW
 
         Dim RootDirectoryEntry As DirectoryEntry
         Try
@@ -323,7 +326,7 @@ Public Class ADTreeView
     End Function
 
     ''' <summary>
-    ''' Counts members through the ADSI Members method. Users are counted directly, member groups
+    ''' Counts members through the member attribute. Users are counted directly, member groups
     ''' are searched recursively behind the same loop guard, and member OUs go through
     ''' RecursiveObjectSearch. The roll-up contract is the same as in RecursiveObjectSearch.
     ''' </summary>
@@ -385,19 +388,20 @@ Public Class ADTreeView
             ' If there is no result or the Members call fails, the node is returned with zero
             ' users and the roll-up is skipped.
             Dim searchResult As SearchResult = searchEntry.FindOne()
-            searchMemberNames = searchResult.GetDirectoryEntry().Invoke("Members", Nothing)
+            ' The member attribute lists the members' distinguished names (Mono has no ADSI Members method).
+            searchMemberNames = searchResult.GetDirectoryEntry().Properties("member")
         Catch ex As Exception
             Return nodeADGroup
         End Try
 
         Dim groupMember As Object
-        ' Each member is an ADSI object wrapped in a new DirectoryEntry. An error on one member is
-        ' swallowed so the rest are still counted.
+        ' Each member's entry is opened on the group's server with the load's credentials. An error
+        ' on one member is swallowed so the rest are still counted.
         For Each groupMember In DirectCast(searchMemberNames, IEnumerable)
 
             Dim tempDE As DirectoryEntry = Nothing
             Try
-                tempDE = New DirectoryEntry(groupMember)
+                tempDE = New DirectoryEntry(ObjectDE.Path.Substring(0, ObjectDE.Path.IndexOf("/", 7) + 1) & groupMember, _UN, _PW)
 
                 Select Case tempDE.SchemaClassName
                     Case "user"

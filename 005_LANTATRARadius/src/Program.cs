@@ -172,7 +172,7 @@ namespace LANTATRA.Radius
             {
                 // The data access assembly name is fixed here rather than read from the registry,
                 // so the null or empty check below never fails.
-                daAssemblyName = "CAT.DataAccess.Sql";
+                daAssemblyName = "LANTATRA.DataAccess.Sql";
                 sAuthPort = GlobalValues.RadiusAuthPort;
             }
             catch (System.Exception e)

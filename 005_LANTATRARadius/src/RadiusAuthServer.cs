@@ -2,8 +2,6 @@ using System;
 using System.Net.Sockets;
 using LANTATRA.Radius.Common;
 using LANTATRA.Utils;
-using LANTATRA.Utils.Cache;
-using LANTATRA.Utils.ServerControl;
 
 
 namespace LANTATRA.Radius

@@ -6,6 +6,7 @@ STATE="${CAT_LDAP_STATE:-/tmp/cat-ldap}"
 PORT="${CAT_LDAP_PORT:-389}"
 BPORT="${CAT_LDAP_BACKEND_PORT:-3890}"
 up() { ldapsearch -x -H "ldap://127.0.0.1:$1" -b "" -s base -LLL 1.1 >/dev/null 2>&1; }
+ours() { ldapsearch -x -H "ldap://127.0.0.1:$1" -b "" -s base -LLL defaultNamingContext 2>/dev/null | grep -qi "^defaultNamingContext: DC=example,DC=com"; }
 command -v slapd >/dev/null || { echo "stubs/ldap: slapd is not installed (apt-get install slapd ldap-utils)" >&2; exit 1; }
 mkdir -p "$STATE/db"
 SUM="$(cat "$HERE/seed.ldif" "$HERE/ad.schema" "$HERE/slapd.conf.in" | md5sum | cut -d' ' -f1)"
@@ -18,9 +19,15 @@ if ! up "$BPORT"; then
   slapd -f "$STATE/slapd.conf" -h "ldap://127.0.0.1:$BPORT/"
   for i in $(seq 1 50); do up "$BPORT" && break; sleep 0.1; done
 fi
+# Debian's slapd package may have set up and started a directory of its own on port 389: stop it.
+if up "$PORT" && ! ours "$PORT"; then
+  (service slapd stop || /etc/init.d/slapd stop) >/dev/null 2>&1
+  for i in $(seq 1 50); do up "$PORT" || break; sleep 0.1; done
+fi
 if ! up "$PORT"; then
-  setsid nohup python3 "$HERE/adfront.py" "$PORT" "$BPORT" >"$STATE/adfront.log" 2>&1 < /dev/null &
+  PY="$(command -v /usr/bin/python3 || command -v python3)"
+  setsid nohup "$PY" "$HERE/adfront.py" "$PORT" "$BPORT" >"$STATE/adfront.log" 2>&1 < /dev/null &
   echo $! > "$STATE/adfront.pid"
   for i in $(seq 1 50); do up "$PORT" && break; sleep 0.1; done
 fi
-up "$PORT" || { echo "stubs/ldap: the directory did not start (see $STATE)" >&2; exit 1; }
+ours "$PORT" || { echo "stubs/ldap: the directory did not start (see $STATE)" >&2; exit 1; }

@@ -743,8 +743,8 @@ namespace LANTATRA.Radius
             DirectoryEntry entry = new DirectoryEntry(path, user, pass);
             try
             {
-                // Bind to the native AdsObject to force authentication.
-                Object obj = entry.NativeObject;
+                // Reading SchemaClassName binds with these credentials, which forces authentication.
+                Object obj = entry.SchemaClassName;
                 return true;
             }
             catch (Exception e)

@@ -271,6 +271,8 @@ namespace LANTATRA.Monitor
                     startInfo.FileName = firefox;
                     // Lets Windows open the log with the program associated with its extension.
                     startInfo.UseShellExecute = true;
+                    // Mono on Linux never reaches its own xdg-open fallback for a document: the file goes to xdg-open.
+                    if (Environment.OSVersion.Platform == PlatformID.Unix) { startInfo.Arguments = "\"" + startInfo.FileName + "\""; startInfo.FileName = "xdg-open"; }
                     Process.Start(startInfo);
                 }
                 catch (Exception ex)
@@ -402,6 +404,8 @@ namespace LANTATRA.Monitor
                     ProcessStartInfo startInfo = new ProcessStartInfo();
                     startInfo.FileName = fp;
                     startInfo.UseShellExecute = true;
+                    // Mono on Linux never reaches its own xdg-open fallback for a document: the file goes to xdg-open.
+                    if (Environment.OSVersion.Platform == PlatformID.Unix) { startInfo.Arguments = "\"" + startInfo.FileName + "\""; startInfo.FileName = "xdg-open"; }
                     Process.Start(startInfo);
                 }
                 catch (Exception ex)

@@ -70,8 +70,9 @@ namespace System.ServiceProcess
             if (File.Exists(lockFile)) File.Delete(lockFile);
 
             // Like the SCM for a service in its own process, no -n: (the process runs the service it defines; mono-service would
-            // match -n: with case). mono-service's input and output go to /dev/null, as its own background mode does.
-            string command = "exec mono-service --no-daemon " + Quote("-l:" + lockFile) + " " + Quote("-d:" + Path.GetDirectoryName(imagePath)) + " "
+            // match -n: with case). In a session of its own (setsid), so that the service outlives the program that started it;
+            // its input and output go to /dev/null, as mono-service's own background mode does.
+            string command = "exec setsid -w mono-service --no-daemon " + Quote("-l:" + lockFile) + " " + Quote("-d:" + Path.GetDirectoryName(imagePath)) + " "
                 + Quote(imagePath) + " </dev/null >/dev/null 2>&1";
             ProcessStartInfo psi = new ProcessStartInfo("/bin/sh", "-c " + Quote(command));
             psi.UseShellExecute = false;

@@ -1,16 +1,16 @@
 #!/usr/bin/env bash
 # Stand-in for IIS: starts the ASP.NET host (WebHost.cs on Mono's System.Web) serving 003_part at http://localhost:1870/CATASAPIService/Service.asmx.
-# Idempotent: does nothing while the host answers on 127.0.0.1:1870. Log: /tmp/webhost.log.
+# Idempotent: does nothing while something answers on 127.0.0.1:1870. Log: /tmp/webhost.log, process id: /tmp/webhost.pid.
 HERE="$(cd "$(dirname "${BASH_SOURCE[0]}")" && pwd)"
 ROOT="$(cd "$HERE/../.." && pwd)"
 PORT="${WEBHOST_PORT:-1870}"
-if [ -f /tmp/webhost.pid ] && kill -0 "$(cat /tmp/webhost.pid)" 2>/dev/null; then exit 0; fi
+(exec 3<>/dev/tcp/127.0.0.1/$PORT) 2>/dev/null && exit 0
 mkdir -p "$HERE/bin"
 if [ ! -f "$HERE/bin/WebHost.exe" ] || [ "$HERE/WebHost.cs" -nt "$HERE/bin/WebHost.exe" ]; then
   mcs -nologo -out:"$HERE/bin/WebHost.exe" -r:System.Web.dll "$HERE/WebHost.cs" || exit 1
 fi
 export MONO_IOMAP=all
-nohup mono "$HERE/bin/WebHost.exe" "$ROOT/003_part/src" "$PORT" /CATASAPIService >/tmp/webhost.log 2>&1 &
+nohup setsid mono "$HERE/bin/WebHost.exe" "$ROOT/003_part/src" "$PORT" /CATASAPIService >/tmp/webhost.log 2>&1 </dev/null &
 echo $! > /tmp/webhost.pid
 for i in $(seq 1 20); do
   (exec 3<>/dev/tcp/127.0.0.1/$PORT) 2>/dev/null && exit 0

@@ -139,14 +139,17 @@ Public Module clsGlobals
     ' Admin session and installation
     '**************************************
     ''' <summary>
-    ''' Opens the engine's admin session for AdminID / AdminPW into globaladms and reads the admin's
-    ''' UserID into AdminIDNum. False when the engine refuses the ID or password.
+    ''' Opens the engine's admin session for AdminID / AdminPW into globaladms, with the admin's
+    ''' current OTP as the engine gives it, and keeps the admin's UserID in AdminIDNum. False when
+    ''' the engine refuses the ID or password.
     ''' </summary>
     Public Function StartAdminSession() As Boolean
         Dim rc As Integer
+        Dim adm As Object = Nothing
         Dim session As CATSERVERDLL2Lib.AdminSession = Nothing
         Try
-            rc = SCV.OpenAdminSession(AdminID, AdminPW, "", session)
+            rc = SCV.GetUser(AdminID, adm)
+            If rc = 0 Then rc = SCV.OpenAdminSession(AdminID, AdminPW, adm.OTP, session)
         Catch ex As Exception
             AddToLog("StartAdminSession for " & AdminID & " error: " & ex.Message, "DEBUG")
             Return False
@@ -156,10 +159,7 @@ Public Module clsGlobals
             Return False
         End If
         globaladms = session
-        Dim usr As Object = Nothing
-        If SCV.GetUser(AdminID, usr) = 0 AndAlso usr IsNot Nothing Then
-            AdminIDNum = usr.UserID
-        End If
+        AdminIDNum = adm.UserID
         Return True
     End Function
 
@@ -172,13 +172,10 @@ Public Module clsGlobals
         Dim conn As New OdbcConnection("DSN=" & DefDSN)
         Try
             conn.Open()
-            For Each tbl As String In New String() {"Users", "Logons", "EventLog", "CompanyInfo", "Clients"}
-                Try
-                    Dim cmd As New OdbcCommand("DELETE FROM " & tbl, conn)
-                    cmd.ExecuteNonQuery()
-                Catch ex As Exception
-                    AddToLog("RestInstallation: clearing " & tbl & " error: " & ex.Message, "DEBUG")
-                End Try
+            For Each strSQL As String In New String() {"DELETE FROM Users", "DELETE FROM Server", "DELETE FROM EventLog", _
+                                                       "DELETE FROM Logons", "DELETE FROM clients", "UPDATE Settings SET CATKey = ''"}
+                Dim cmd As New OdbcCommand(strSQL, conn)
+                cmd.ExecuteNonQuery()
             Next
         Catch ex As Exception
             AddToLog("RestInstallation: database " & DefDSN & " error: " & ex.Message, "DEBUG")
@@ -201,19 +198,19 @@ Public Module clsGlobals
     Private Const SQL_FETCH_FIRST_SYSTEM As Short = 32
     Private Const SQL_NO_DATA As Short = 100
 
-    <DllImport("odbc32")> _
+    <DllImport("odbc32.dll")> _
     Private Function SQLAllocHandle(ByVal HandleType As Short, ByVal InputHandle As IntPtr, ByRef OutputHandle As IntPtr) As Short
     End Function
 
-    <DllImport("odbc32")> _
+    <DllImport("odbc32.dll")> _
     Private Function SQLSetEnvAttr(ByVal EnvironmentHandle As IntPtr, ByVal Attribute As Integer, ByVal Value As IntPtr, ByVal StringLength As Integer) As Short
     End Function
 
-    <DllImport("odbc32")> _
+    <DllImport("odbc32.dll")> _
     Private Function SQLDataSources(ByVal EnvironmentHandle As IntPtr, ByVal Direction As Short, ByVal ServerName As System.Text.StringBuilder, ByVal BufferLength1 As Short, ByRef NameLength1 As Short, ByVal Description As System.Text.StringBuilder, ByVal BufferLength2 As Short, ByRef NameLength2 As Short) As Short
     End Function
 
-    <DllImport("odbc32")> _
+    <DllImport("odbc32.dll")> _
     Private Function SQLFreeHandle(ByVal HandleType As Short, ByVal Handle As IntPtr) As Short
     End Function
 
@@ -248,7 +245,7 @@ Public Module clsGlobals
 
     Private Const ODBC_ADD_SYS_DSN As Short = 4
 
-    <DllImport("odbcinst")> _
+    <DllImport("libodbcinst.so.2")> _
     Private Function SQLConfigDataSource(ByVal hwndParent As IntPtr, ByVal fRequest As Short, ByVal lpszDriver As String, ByVal lpszAttributes As String) As Boolean
     End Function
 

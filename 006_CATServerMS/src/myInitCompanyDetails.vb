@@ -25,14 +25,20 @@ Public Class myInitCompanyDetails
             Exit Sub
         End If
 
-        MySettings.CompanyName = Trim(CompanyName_Txt.Text)
-        MySettings.CompanyAdmin = Trim(CompanyAdmin_Txt.Text)
         If Len(Trim(CATKey_Txt.Text)) > 0 Then
             Dim objCATKey As New clsCATKey
             objCATKey.CATKeyEncrypted = Trim(CATKey_Txt.Text)
             objCATKey.EncryptKey()
-            MySettings.CompanyCATKey = objCATKey.CATKeyEncrypted
+            ' Storing the key reads its system type from it; a key that cannot be read is not stored.
+            Try
+                MySettings.CompanyCATKey = objCATKey.CATKeyEncrypted
+            Catch ex As Exception
+                MsgBox("The CAT Key could not be read: " & ex.Message & " Please check the key.", MsgBoxStyle.Exclamation, "Company Details")
+                Exit Sub
+            End Try
         End If
+        MySettings.CompanyName = Trim(CompanyName_Txt.Text)
+        MySettings.CompanyAdmin = Trim(CompanyAdmin_Txt.Text)
         AddToLog("Company details saved: " & MySettings.CompanyName, "DEBUG")
 
         ' Saving moves the tree on to the next setup step.

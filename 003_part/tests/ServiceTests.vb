@@ -53,7 +53,7 @@ Public Class ServiceTests
     <Fact>
     Public Sub VerifyOTP_over_SOAP_accepts_the_current_OTP_and_refuses_a_wrong_one()
         Dim soap As String = "<?xml version=""1.0"" encoding=""utf-8""?><soap:Envelope xmlns:soap=""http://schemas.xmlsoap.org/soap/envelope/"">" &
-            "<soap:Body><VerifyOTP xmlns=""http://syvavex.com/catasapiservice/""><UserID>wsuser</UserID><OTP>{0}</OTP>" &
+            "<soap:Body><VerifyOTP xmlns=""http://syvavex.com/catasapiservice/""><UserID>wsotp</UserID><OTP>{0}</OTP>" &
             "<ServicePassword>" & WsEnv.SvcPW & "</ServicePassword></VerifyOTP></soap:Body></soap:Envelope>"
         Dim answer = Function(otp As String)
                          Using wc As New WebClient
@@ -64,7 +64,7 @@ Public Class ServiceTests
                              Return doc.GetElementsByTagName("VerifyOTPResult")(0).InnerText
                          End Using
                      End Function
-        Assert.Equal("RC=0", answer(E.GetUser("wsuser").OTP))
+        Assert.Equal("RC=0", answer(E.GetUser("wsotp").OTP))
         Assert.StartsWith("RC=3&", answer("XXXXXX"))
     End Sub
 
@@ -121,7 +121,7 @@ Public Class ServiceTests
     Public Sub AdminLogin_needs_an_administrator_and_its_password()
         Assert.Equal("RC=0", Ask("AdminLogin", WsEnv.SvcPW, "wsadmin", WsEnv.AdminPW))
         Assert.StartsWith("RC=98&", Ask("AdminLogin", WsEnv.SvcPW, "wsuser", "NoPassword"))
-        Assert.StartsWith("RC=2&", Ask("AdminLogin", WsEnv.SvcPW, "wsadmin", "wrong"))
+        Assert.StartsWith("RC=2&", Ask("AdminLogin", WsEnv.SvcPW, "wsadmin2", "wrong"))
     End Sub
 
     <Fact>

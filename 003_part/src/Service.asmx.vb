@@ -127,7 +127,7 @@ Public Class Service
         End If
 
         ' The time is built from the server's local clock, not UTC.
-        Dim strTime As String = Format(Now, "yyyyMMddhhmm")
+        Dim strTime As String = Format(Now, "yyyyMMddHHmm")
 
         Return "RC=0&TIME=" & strTime
 

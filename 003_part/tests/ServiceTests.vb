@@ -81,8 +81,11 @@ Public Class ServiceTests
     End Sub
 
     <Fact>
-    Public Sub QueryClock_answers_the_server_time()
-        Assert.StartsWith("RC=0&TIME=" & Format(Now, "yyyyMMdd"), Ask("QueryClock", ""))
+    Public Sub QueryClock_answers_the_server_time_on_the_24_hour_clock()
+        Dim answer As String = Ask("QueryClock", "")
+        Assert.StartsWith("RC=0&TIME=", answer)
+        Dim serverTime As Date = Date.ParseExact(answer.Substring(10), "yyyyMMddHHmm", Globalization.CultureInfo.InvariantCulture)
+        Assert.InRange((Now - serverTime).TotalMinutes, 0, 2)
     End Sub
 
     <Fact>

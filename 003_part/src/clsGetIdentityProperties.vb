@@ -76,14 +76,14 @@ Public Class clsGetIdentityProperties
             End Select
             rc = myvalidator.IsUser(UserID.Trim)
             If rc = 0 Then 'False
-                Return "&exist=no"
+                Return "RC=0&exist=no"
             End If
         Catch ex As Exception
             MyResult = "RC=" & 99 & "&ERROR=" & ex.Message
             Return MyResult
         End Try
 
-        Dim ExistsOutPut As String = "&exist=yes"
+        Dim ExistsOutPut As String = "RC=0&exist=yes"
 
         Dim MyUser As New clsUser
         MyUser.GetUserByLoginName(UserID, MyWebService)

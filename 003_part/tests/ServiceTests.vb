@@ -157,17 +157,17 @@ Public Class ServiceTests
 
     <Fact>
     Public Sub GetIdentityProperties_answers_the_password_type_and_cellular_number()
-        Assert.Equal("&exist=yes&active=yes&passwordtype=sms&cellularno=+15550100", Ask("GetIdentityProperties", WsEnv.SvcPW, "wssms"))
-        Assert.Equal("&exist=no", Ask("GetIdentityProperties", WsEnv.SvcPW, "nosuchwsuser"))
+        Assert.Equal("RC=0&exist=yes&active=yes&passwordtype=sms&cellularno=+15550100", Ask("GetIdentityProperties", WsEnv.SvcPW, "wssms"))
+        Assert.Equal("RC=0&exist=no", Ask("GetIdentityProperties", WsEnv.SvcPW, "nosuchwsuser"))
     End Sub
 
     <Fact>
     Public Sub SetIdentityProperties_writes_what_GetIdentityProperties_reads()
         Assert.Equal("RC=0", Ask("SetIdentityProperties", WsEnv.SvcPW, "wsprops", "", "new@example.com", "+15550199", "WS Props New", "sms"))
-        Assert.Equal("&exist=yes&active=yes&passwordtype=sms&cellularno=+15550199", Ask("GetIdentityProperties", WsEnv.SvcPW, "wsprops"))
+        Assert.Equal("RC=0&exist=yes&active=yes&passwordtype=sms&cellularno=+15550199", Ask("GetIdentityProperties", WsEnv.SvcPW, "wsprops"))
         Assert.Equal("new@example.com|WS Props New", E.Scalar("SELECT CONCAT(Email, '|', FullName) FROM Users WHERE LoginName = 'wsprops'"))
         Assert.Equal("RC=0", Ask("SetIdentityProperties", WsEnv.SvcPW, "wsprops", "", "", "", "", "fixed"))
-        Assert.Equal("&exist=yes&active=yes&passwordtype=fixed", Ask("GetIdentityProperties", WsEnv.SvcPW, "wsprops"))
+        Assert.Equal("RC=0&exist=yes&active=yes&passwordtype=fixed", Ask("GetIdentityProperties", WsEnv.SvcPW, "wsprops"))
         Assert.StartsWith("RC=99&", Ask("SetIdentityProperties", WsEnv.SvcPW, "wsprops", "", "", "", "", "voice"))
         Assert.StartsWith("RC=1&", Ask("SetIdentityProperties", WsEnv.SvcPW, "nosuchwsuser", "", "", "", "", "otp"))
     End Sub

@@ -149,7 +149,7 @@ namespace LANTATRA.Radius
                 bUseSendOTPService = false;
             }
 
-            if ((!bUseSendOTPService) || (bUseSendOTPService && !bUseADLogin) || (bUseSendOTPService && bUseADLogin && (strUserPassword.IndexOf(LANTATRA.Utils.GlobalValues.ADPWSeparator) > 0)))
+            if ((!bUseSendOTPService) || (bUseSendOTPService && !bUseADLogin) || (bUseSendOTPService && bUseADLogin && (m_ADPW.Length > 0 && m_Otp.Length > 0)))
             {
                 bUseASPSendOTPService = true;
             }
@@ -216,7 +216,7 @@ namespace LANTATRA.Radius
                     // Check first that the user entered OTP
                     try
                     {
-                        nErrorcode = (int)m_Validator.CheckPartialLogon(strUserName, m_Otp, "CAT Radius", strRemoteAddress);
+                        nErrorcode = (int)m_Validator.CheckPartialLogon(strUserName, m_ADPW, "CAT Radius", strRemoteAddress);
                         if (nErrorcode != 0)
                         {
                             LANTATRA.Utils.LogManagement.AddToLog("AD Authentication failed: " + GetErrorString(nErrorcode), false, "");
@@ -272,7 +272,7 @@ namespace LANTATRA.Radius
                          */
                         if (GlobalValues.SentOTPMessage.ToUpper().IndexOf("@@OTP") >= 0)
                         {
-                            strOTP = GlobalValues.SentOTPMessage.ToUpper().Replace("@@OTP", m_User.SecretData);
+                            strOTP = GlobalValues.SentOTPMessage.ToUpper().Replace("@@OTP", m_User.OTP);
                         }
                         else
                         {

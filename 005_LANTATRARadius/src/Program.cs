@@ -130,7 +130,7 @@ namespace LANTATRA.Radius
             LogManagement.AddToLog("DB Type: " + GlobalValues.DBType);
             LogManagement.AddToLog("Default DSN: " + GlobalValues.DefaultDSN);
             LogManagement.AddToLog("Grace Plus: " + GlobalValues.GracePlus);
-            LogManagement.AddToLog("Grace Minus: " + GlobalValues.GracePlus);
+            LogManagement.AddToLog("Grace Minus: " + GlobalValues.GraceMinus);
             LogManagement.AddToLog("OTP Length: " + GlobalValues.OTPLength);
             LogManagement.AddToLog("Radius Auth Port: " + GlobalValues.RadiusAuthPort);
             LogManagement.AddToLog("Using Fixed Password: " + GlobalValues.UsingFixedPW);

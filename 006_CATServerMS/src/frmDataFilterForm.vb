@@ -155,6 +155,8 @@ Public Class frmDataFilterForm
         NewControl.Top = lcRowY
         NewControl.Left = Col1X
         NewControl.Size = New System.Drawing.Size(90, 13)
+        ' Grows to its text, which Mono's font draws taller than 13 pixels.
+        NewControl.AutoSize = True
         NewControl.Tag = fldTag
         NewControl.Text = fldName
     End Sub
@@ -205,6 +207,8 @@ Public Class frmDataFilterForm
         NewControl1.Top = lcRowY
         NewControl1.Left = Col2X + NewControl.Size.Width + 10
         NewControl1.Size = New System.Drawing.Size(20, 13)
+        ' Grows to its text, which Mono's font draws taller than 13 pixels.
+        NewControl1.AutoSize = True
         NewControl1.Text = "To:"
 
         Dim NewControl2 As TextBox = New TextBox
@@ -234,6 +238,8 @@ Public Class frmDataFilterForm
         NewControl1.Top = lcRowY
         NewControl1.Left = Col2X + NewControl.Size.Width + 10
         NewControl1.Size = New System.Drawing.Size(20, 13)
+        ' Grows to its text, which Mono's font draws taller than 13 pixels.
+        NewControl1.AutoSize = True
         NewControl1.Text = "To:"
 
         Dim NewControl2 As DateTimePicker = New DateTimePicker
@@ -490,7 +496,7 @@ Public Class frmDataFilterForm
                                 lcLocate = lcLocate & "(DATEDIFF(dd, GETDATE(), [" & lcName & "]) BETWEEN DATEDIFF(dd, GETDATE(), '" & Format$(lcDtPick.Value, "s") & "') AND DATEDIFF(dd, GETDATE(), '" & Format$(lcDtPick1.Value, "s") & "'))"
                                 CurrReportFomatedSelection = CurrReportFomatedSelection & "(DATEDIFF(dd, GETDATE(), [" & lcName & "]) BETWEEN DATEDIFF(dd, GETDATE(), '" & Format$(lcDtPick.Value, "s") & "') AND DATEDIFF(dd, GETDATE(), '" & Format$(lcDtPick1.Value, "s") & "'))"
                             Case 2 'Progress
-                                lcLocate = lcLocate & lcName & " >= " & Format$(lcDtPick.Value, "yyyy0Md") & " AND " & lcName & " <= " & Format$(lcDtPick1.Value, "yyyy0Md")
+                                lcLocate = lcLocate & lcName & " >= " & Format$(lcDtPick.Value, "yyyyMMdd") & " AND " & lcName & " <= " & Format$(lcDtPick1.Value, "yyyyMMdd")
                                 CurrReportFomatedSelection = CurrReportFomatedSelection & " >= " & Replace(Format(lcDtPick.Value, "d"), "/", "") & " AND " & lcName & " <= " & Replace(Format(lcDtPick1.Value, "d"), "/", "")
                             End Select
                         Else
@@ -504,7 +510,7 @@ Public Class frmDataFilterForm
                                 lcLocate = lcLocate & "(DATEDIFF(dd,  [" & lcName & "], '" & Format$(lcDtPick.Value, "s") & "') >= 0 )"
                                 CurrReportFomatedSelection = CurrReportFomatedSelection & "(DATEDIFF(dd, GETDATE(), [" & lcName & "]) BETWEEN DATEDIFF(dd, GETDATE(), '" & Format$(lcDtPick.Value, "s") & "') AND DATEDIFF(dd, GETDATE(), '" & Format$(lcDtPick1.Value, "s") & "'))"
                             Case 2 'Progress
-                                lcLocate = lcLocate & lcName & " >= " & Format$(lcDtPick.Value, "yyyy0Md")
+                                lcLocate = lcLocate & lcName & " >= " & Format$(lcDtPick.Value, "yyyyMMdd")
                                 CurrReportFomatedSelection = CurrReportFomatedSelection & " >= " & lcDtPick.Value
                             End Select
                         End If

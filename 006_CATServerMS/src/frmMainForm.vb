@@ -299,6 +299,11 @@ SMBMsg:                 MsgBox("The SMB version does not include this option.", 
                         ' Shell execution opens the file with whatever program is associated with
                         ' its type.
                         Info.UseShellExecute = True
+                        ' Mono on Linux runs the document itself (Access denied) instead of its program: xdg-open opens it there.
+                        If Environment.OSVersion.Platform = PlatformID.Unix Then
+                            Info.Arguments = """" & fName & """"
+                            Info.FileName = "xdg-open"
+                        End If
                         Process.Start(Info)
                     Catch ex As Exception
                         MsgBox("Couldnot open Log File at: " + fName + ". Reason: " + ex.Message)

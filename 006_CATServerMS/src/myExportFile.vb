@@ -41,6 +41,11 @@ Public Class myExportFile
             ProcessInstance.StartInfo.WindowStyle = ProcessWindowStyle.Normal
             ' Shell execute opens the file with whatever program is associated with its extension.
             ProcessInstance.StartInfo.UseShellExecute = True
+            ' Mono on Linux runs the document itself (Access denied) instead of its program: xdg-open opens it there.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                ProcessInstance.StartInfo.Arguments = """" & FN_Txt.Text & """"
+                ProcessInstance.StartInfo.FileName = "xdg-open"
+            End If
             ProcessInstance.Start()
         Catch ex As Exception
             ' do nothing

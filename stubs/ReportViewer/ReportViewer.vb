@@ -108,8 +108,12 @@ Namespace Microsoft.Reporting.WinForms
         End Property
 
         Public Sub SetParameters(ByVal parameters As IEnumerable(Of ReportParameter))
+            Dim defined As List(Of String) = ReadDefinition("ReportParameter")
             For Each p As ReportParameter In parameters
                 If p Is Nothing Then Continue For
+                If Not defined.Contains(p.Name) Then
+                    Throw New InvalidOperationException("An attempt was made to set a report parameter '" & p.Name & "' that is not defined in this report.")
+                End If
                 _parameters.RemoveAll(Function(x) x.Name = p.Name)
                 _parameters.Add(p)
             Next
@@ -117,6 +121,24 @@ Namespace Microsoft.Reporting.WinForms
 
         Public Function GetParameters() As List(Of ReportParameter)
             Return _parameters
+        End Function
+
+        ''' <summary>The Name of each element of that kind (DataSet, ReportParameter, or Field of DataSet "DataSet/name") in the report file.</summary>
+        Friend Function ReadDefinition(ByVal kind As String) As List(Of String)
+            Dim names As New List(Of String)
+            Dim doc As New System.Xml.XmlDocument
+            doc.Load(_reportPath)
+            Dim parts() As String = kind.Split("/"c)
+            For Each el As System.Xml.XmlElement In doc.GetElementsByTagName(parts(0))
+                If parts.Length = 1 Then
+                    names.Add(el.GetAttribute("Name"))
+                ElseIf el.GetAttribute("Name") = parts(1) Then
+                    For Each f As System.Xml.XmlElement In el.GetElementsByTagName("DataField")
+                        names.Add(f.InnerText)
+                    Next
+                End If
+            Next
+            Return names
         End Function
 
         ''' <summary>The report's name: its file name without extension.</summary>
@@ -185,11 +207,21 @@ Namespace Microsoft.Reporting.WinForms
             For Each p As ReportParameter In _localReport.GetParameters()
                 txt &= vbCrLf & String.Join(", ", p.Values.ToArray())
             Next
-            _header.Text = txt
             _grid.DataSource = Nothing
-            If _localReport.DataSources.Count > 0 Then
-                _grid.DataSource = _localReport.DataSources(0).Value
-            End If
+            ' The rows of the report's data set, in the fields the report file names for it.
+            For Each dataSet As String In _localReport.ReadDefinition("DataSet")
+                Dim source As ReportDataSource = _localReport.DataSources.FirstOrDefault(Function(d) d.Name = dataSet)
+                If source Is Nothing Then
+                    txt &= vbCrLf & "A data source instance has not been supplied for the data source '" & dataSet & "'."
+                    Continue For
+                End If
+                _grid.DataSource = source.Value
+                Dim fields As List(Of String) = _localReport.ReadDefinition("DataSet/" & dataSet)
+                For Each col As DataGridViewColumn In _grid.Columns
+                    col.Visible = fields.Contains(col.DataPropertyName)
+                Next
+            Next
+            _header.Text = txt
         End Sub
     End Class
 

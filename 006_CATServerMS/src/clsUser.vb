@@ -772,7 +772,7 @@ Friend Class clsUser
         Return True
 
     End Function
-    Private Sub GetSD()
+    Friend Sub GetSD()
         Dim myRC As Integer
         Dim myValidatorUser As CATSERVERDLL2Lib.User = Nothing
 

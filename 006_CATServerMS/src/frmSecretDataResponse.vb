@@ -54,6 +54,8 @@ Public Class frmSecretDataResponse
                 Exit Sub
             End If
             AddToLog("User Random: " & CStr(myUserID) & " successful.", "DEBUG")
+        Else
+            myUser.GetSD()
         End If
 
         myCrypt = New clsSDEncryption

@@ -236,6 +236,7 @@ Partial Class myUserOTPDetails
         Me.UsersView1.MultiSelect = False
         Me.UsersView1.Name = "UsersView1"
         Me.UsersView1.ReadOnly = True
+        Me.UsersView1.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         DataGridViewCellStyle3.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle3.BackColor = System.Drawing.SystemColors.Control
         DataGridViewCellStyle3.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(177, Byte))

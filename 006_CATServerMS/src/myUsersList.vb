@@ -51,7 +51,7 @@ Public Class myUsersList
                 Select Case (Control.gettype.name)
                     ' Appending "" makes a null cell show as an empty box.
                     Case ("TextBox") : Control.text = UsersView1.CurrentRow.Cells(ColIndex).value & ""
-                    Case ("DateTimePicker") : Control.text = UsersView1.CurrentRow.Cells(ColIndex).value & ""
+                    Case ("DateTimePicker") : If IsDate(UsersView1.CurrentRow.Cells(ColIndex).Value) Then Control.Value = UsersView1.CurrentRow.Cells(ColIndex).Value
                     ' A non-numeric value, such as a null cell, leaves the box as it was.
                     Case ("CheckBox") : If IsNumeric(UsersView1.CurrentRow.Cells(ColIndex).Value) Then Control.Checked = UsersView1.CurrentRow.Cells(ColIndex).Value
                     Case ("ComboBox") : Control.text = UsersView1.CurrentRow.Cells(ColIndex).value & ""

@@ -2,7 +2,7 @@ Imports CATServerMS
 Imports Microsoft.Win32
 
 ''' <summary>
-''' What the viewer tests share: a Mono registry of their own, a MariaDB database of their own (catdb_viewer, from the
+''' What the viewer tests share: a Mono registry of their own (viewer.runsettings sets MONO_REGISTRY_PATH), a MariaDB database of their own (catdb_viewer, from the
 ''' shipped catdb.sql, reached through the CATDB DSN) with DBType 2 as the console sets it, and the UI thread the screens
 ''' run on, where a timer answers the program's modal dialogs.
 ''' </summary>
@@ -14,10 +14,6 @@ Public Class ViewerEnv
     Public Const Db As String = "catdb_viewer"
     Public Const Dsn As String = "CATDB;Database=" & Db
 
-    Shared Sub New()
-        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Path.GetTempPath(), "catviewer-registry-" & Process.GetCurrentProcess().Id))
-    End Sub
-
     ''' <summary>The schema alone, with two identities, four events and three logons; DefDSN and DBType 2 set as the console's wizard sets them.</summary>
     Public Shared Sub Reset()
         Using cn As New OdbcConnection("DSN=CATDB")
@@ -25,11 +21,7 @@ Public Class ViewerEnv
             Run(cn, "DROP DATABASE IF EXISTS " & Db)
             Run(cn, "CREATE DATABASE " & Db)
         End Using
-        Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not File.Exists(Path.Combine(dir, "CATSERVERDLL2Lib", "catdb.sql"))
-            dir = Path.GetDirectoryName(dir.TrimEnd(Path.DirectorySeparatorChar))
-        End While
-        Dim schema As String = String.Join(vbLf, File.ReadAllLines(Path.Combine(dir, "CATSERVERDLL2Lib", "catdb.sql")).Where(Function(l) Not l.TrimStart().StartsWith("--")))
+        Dim schema As String = String.Join(vbLf, File.ReadAllLines(Path.Combine(Root(), "CATSERVERDLL2Lib", "catdb.sql")).Where(Function(l) Not l.TrimStart().StartsWith("--")))
         For Each stmt As String In (schema & ";" & _
             "INSERT INTO Users (UserID, LoginName, FullName, Comment) VALUES (2, 'alice', 'Alice Tester', 'viewer'), (3, 'bob', 'Bob Tester', 'viewer');" & _
             "INSERT INTO EventLog (ID, Date, EventID, UserID, Description) VALUES (1, '2026-11-01 09:00:00', 5, 2, 'alice modified'), " & _
@@ -38,14 +30,38 @@ Public Class ViewerEnv
             "(2, '2026-12-01 13:00:00', 3, 'CAT Radius', '127.0.0.1:40001'), (3, '2026-12-02 14:00:00', 2, 'CAT MS', '127.0.0.1:40002')").Split(";"c)
             If stmt.Trim().Length > 0 Then Exec(stmt)
         Next
+        Assert.Equal("/tmp/catviewer-registry", Environment.GetEnvironmentVariable("MONO_REGISTRY_PATH"))
         Dim k As RegistryKey = Registry.LocalMachine.CreateSubKey("Software\SyvaVex\Settings")
         k.SetValue("DefDSN", Dsn)
         k.SetValue("DBType", "2")
+        k.Flush()
         k.Close()
         Settings().Refresh()
         clsGlobals.DefDSN = Dsn
         clsGlobals.DBType = 2
     End Sub
+
+    ''' <summary>The checkout's root folder.</summary>
+    Public Shared Function Root() As String
+        Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
+        While Not File.Exists(Path.Combine(dir, "CATSERVERDLL2Lib", "catdb.sql"))
+            dir = Path.GetDirectoryName(dir.TrimEnd(Path.DirectorySeparatorChar))
+        End While
+        Return dir
+    End Function
+
+    ''' <summary>Output of a shell command line, e.g. the stand-in's service install or a radclient request.</summary>
+    Public Shared Function Shell(ByVal command As String) As String
+        Dim psi As New ProcessStartInfo("/bin/sh", "-c '" & command.Replace("'", "'\''") & "'")
+        psi.UseShellExecute = False
+        psi.RedirectStandardOutput = True
+        psi.RedirectStandardError = True
+        Using p As Process = Process.Start(psi)
+            Dim output As String = p.StandardOutput.ReadToEnd() & p.StandardError.ReadToEnd()
+            p.WaitForExit()
+            Return output
+        End Using
+    End Function
 
     ''' <summary>The console's settings object (clsGlobals.MySettings).</summary>
     Public Shared Function Settings() As Object

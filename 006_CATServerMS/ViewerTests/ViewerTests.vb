@@ -189,4 +189,33 @@ Public Class ViewerTests
                 Assert.False(ViewerEnv.Find(Of CheckBox)(screen, "ckHideOTPText").Checked)
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub StartStopRadius_normal_mode_runs_the_service_that_answers_until_stopped()
+        ViewerEnv.Reset()
+        ViewerEnv.Exec("INSERT INTO clients VALUES ('127.0.0.1', 'viewer-secret')")
+        Using k As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\SyvaVex\Settings", True)
+            k.SetValue("RadiusAuthPort", "18131")
+            k.Flush()
+        End Using
+        ViewerEnv.Shell("sh " & ViewerEnv.Root() & "/stubs/ServiceControl/install-service.sh CATRADIUSAuthServer " & ViewerEnv.Root() & "/bin/LANTATRARadius.exe")
+        Dim request As String = "echo User-Name=alice,User-Password=000000 | radclient -r 1 -t 3 127.0.0.1:18131 auth viewer-secret"
+        ViewerEnv.OnUIThread(Nothing, {},
+            Sub(messages)
+                Dim screen As New myStartStopRadius
+                ViewerEnv.Host(screen)
+                Dim button As Button = ViewerEnv.Find(Of Button)(screen, "pbStartStop")
+                Assert.Equal("Start Radius", button.Text)
+                button.PerformClick()
+                Try
+                    Assert.Equal("Stop Radius", button.Text)
+                    Assert.Contains("Received Access-Reject", ViewerEnv.Shell(request))
+                Finally
+                    button.PerformClick()
+                End Try
+                Assert.Equal("Start Radius", button.Text)
+                Assert.DoesNotContain("Received", ViewerEnv.Shell(request))
+                Assert.Empty(messages)
+            End Sub)
+    End Sub
 End Class

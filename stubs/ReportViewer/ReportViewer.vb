@@ -208,8 +208,15 @@ Namespace Microsoft.Reporting.WinForms
                 txt &= vbCrLf & String.Join(", ", p.Values.ToArray())
             Next
             _grid.DataSource = Nothing
-            ' The rows of the report's data set, in the fields the report file names for it.
-            For Each dataSet As String In _localReport.ReadDefinition("DataSet")
+            ' The rows of the report's data set, in the fields the report file names for it. As the real viewer, an
+            ' unreadable report file is shown in the viewer, not thrown.
+            Dim dataSets As New List(Of String)
+            Try
+                dataSets = _localReport.ReadDefinition("DataSet")
+            Catch ex As Exception
+                txt &= vbCrLf & "An error occurred during local report processing. " & ex.Message
+            End Try
+            For Each dataSet As String In dataSets
                 Dim source As ReportDataSource = _localReport.DataSources.FirstOrDefault(Function(d) d.Name = dataSet)
                 If source Is Nothing Then
                     txt &= vbCrLf & "A data source instance has not been supplied for the data source '" & dataSet & "'."

@@ -219,7 +219,9 @@ namespace CATSERVERDLL2Lib
                     if (rc != 0) return rc;
                     int id = FindUserID(cn, null, loginName);
                     if (id == 0) return 1;
-                    Exec(cn, null, "UPDATE Users SET Password = ? WHERE UserID = ?", OTPGenerator.HashPassword(password ?? ""), id);
+                    // An empty password is refused (2): the console's Update passes an empty password box and keeps the old one.
+                    if (string.IsNullOrEmpty(password)) return 2;
+                    Exec(cn, null, "UPDATE Users SET Password = ? WHERE UserID = ?", OTPGenerator.HashPassword(password), id);
                     return 0;
                 }
             }

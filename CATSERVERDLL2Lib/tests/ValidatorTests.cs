@@ -226,6 +226,7 @@ namespace CATSERVERDLL2Lib.Tests
 
             Assert.Equal(11, v.SetPassword(null, "eng_admin2", "second-pw"));
             Assert.Equal(0, v.SetPassword(s1, "eng_admin2", "second-pw"));
+            Assert.Equal(2, v.SetPassword(s1, "eng_admin2", ""));
             Assert.Equal(2, v.CheckPartialLogon("eng_admin2", "first-pw", "CAT MS", "Local Host"));
             Assert.Equal(0, v.CheckPartialLogon("eng_admin2", "second-pw", "CAT MS", "Local Host"));
         }

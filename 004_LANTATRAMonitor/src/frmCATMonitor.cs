@@ -58,6 +58,8 @@ namespace LANTATRA.Monitor
 
         private void exitCATMonitorToolStripMenuItem_Click(object sender, EventArgs e)
         {
+            // Mono's tray icon left to the finalizer waits for an X event that never comes, and the process never ends.
+            notifyIcon1.Visible = false;
             this.Dispose();
         }
 

@@ -1391,6 +1391,8 @@ Friend Class clsAppRegistry
             my_DefaultDeploymentEmailSubject = GetKey("DefaultDeploymentEmailSubject")
             my_DeployedTokenIsValidFor = GetKey("DeployedTokenIsValidFor", "24")
             my_RadiusLogFilePath = GetKey("RadiusLogFilePath")
+            my_RadiusAuthPort = GetKey("RadiusAuthPort", "1812")
+            my_ExpDateNotice = GetKey("ExpDateNotice", "45")
             ' This is a string setting, not a flag, so it is not passed through CovBoolean.
             ' Callers compare it as text, for example against "TRUE".
             my_HideOTPText = GetKey("HideOTPText", "TRUE")

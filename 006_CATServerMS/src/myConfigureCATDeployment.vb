@@ -92,6 +92,7 @@ Public Class myConfigureCATDeployment
         mycws.DefaultDeploymentEmailFileLocation = txtDefaultDeploymentEmailFileLocation.Text
         mycws.DefaultDeploymentEmailSubject = txtDefaultDeploymentEmailSubject.Text
         mycws.DefaultDeploymentSMSMessage = txtDefaultDeploymentSMSMessage.Text
+        mycws.EmailTextIsHTML = ckDefaultDeploymentEmailTextIsHTML.Checked
 
         ' Local settings change only after the web service save succeeds, so a failure leaves them
         ' as they were.
@@ -105,7 +106,6 @@ Public Class myConfigureCATDeployment
         clsGlobals.MySettings.EnableCATDeploymentServices = ckEnableCATDeployment.Checked
         clsGlobals.MySettings.DownloadCATURL = txtDownloadCATURL.Text.Trim
         clsGlobals.MySettings.DeployedTokenIsValidFor = txtDeployedTokenIsValidFor.Text
-        ' The HTML flag is not sent to the web service and is kept only in local settings.
         clsGlobals.MySettings.DefaultDeploymentEmailTextIsHTML = ckDefaultDeploymentEmailTextIsHTML.Checked
         clsGlobals.MySettings.DefaultDeploymentEmailFileLocation = txtDefaultDeploymentEmailFileLocation.Text
         clsGlobals.MySettings.DefaultDeploymentSMSMessage = txtDefaultDeploymentSMSMessage.Text

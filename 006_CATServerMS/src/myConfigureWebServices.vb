@@ -173,9 +173,9 @@ Public Class myConfigureWebServices
             End If
 
             AdminPWRtns = txtAdminPW.Text.Trim
-            ' The password is checked together with the user's current OTP, and a result of 0
-            ' means the logon was accepted.
-            result = SCV.CheckLogon(AdminID, AdminPWRtns, User.OTP, "Checking Web Service Admin ID", "CAT Management System")
+            ' The password alone is checked (0 means accepted): a logon with the admin's current OTP
+            ' would use that OTP up, and the service test that follows sends it.
+            result = SCV.CheckPartialLogon(AdminID, AdminPWRtns, "Checking Web Service Admin ID", "CAT Management System")
 
             If result <> 0 Then
                 my_ErrorMsg = "Admin PW is incorrect. Please enter a valid Admin Password."

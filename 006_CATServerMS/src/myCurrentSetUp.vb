@@ -415,7 +415,7 @@ Public Class myCurrentSetUp
         clsGlobals.MySettings.AppAutoStart = AppAutoStart_Ck.Checked
         ' Writing under HKEY_LOCAL_MACHINE needs administrative rights. The setting is stored
         ' first, so a registry failure leaves the two disagreeing.
-        RegKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
+        RegKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Run")
         Select Case AppAutoStart_Ck.Checked
             Case False
                 ' DeleteValue with one argument throws if the CATMonitor value does not exist.

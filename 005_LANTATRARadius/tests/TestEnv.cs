@@ -29,7 +29,7 @@ namespace LANTATRA.Radius.Tests
     {
         public const string Secret = "radius-test-secret";
         public const string Dsn = "CATDB;Database=catdb_radius_test";
-        public static readonly string Dir = Path.Combine(Path.GetTempPath(), "radius-tests-" + Guid.NewGuid().ToString("N"));
+        public static readonly string Dir = Path.Combine(Path.GetTempPath(), "radius-tests");
         public static readonly string LogFile = Path.Combine(Dir, "radius.log");
         public static readonly string SmtpSinkDir = Path.Combine(Environment.GetEnvironmentVariable("SMTP_SINK_DIR") ?? "/tmp/smtp-sink", "new");
         public static readonly string GatewayDir = Environment.GetEnvironmentVariable("SMS_GATEWAY_DIR") ?? "/tmp/sms-gateway";
@@ -37,6 +37,7 @@ namespace LANTATRA.Radius.Tests
 
         static TestEnv()
         {
+            if (Directory.Exists(Dir)) Directory.Delete(Dir, true);
             Directory.CreateDirectory(Dir);
             Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Dir, "registry"));
             // What the service install records (GlobalValues requires it).

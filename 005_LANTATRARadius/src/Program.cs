@@ -85,6 +85,8 @@ namespace LANTATRA.Radius
                 while (input.ToLower() != "q")
                 {
                     input = Console.ReadLine();
+                    // Started without a console (from the monitor or the console under X), no "q" can come: run until killed.
+                    if (input == null) System.Threading.Thread.Sleep(System.Threading.Timeout.Infinite);
                 }
                 foreach (ServiceBase service in servicesToRun)
                 {

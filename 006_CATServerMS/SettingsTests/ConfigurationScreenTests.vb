@@ -2,7 +2,7 @@ Imports CATServerMS
 Imports Env = CATServerMS.SettingsTests.SettingsEnv
 
 ''' <summary>
-''' The System Configuration screens, System Settings and Reset Installation, each opened from the console's tree; every
+''' The System Configuration screens, System Settings and Reset Installation, each as the console's panel holds it; every
 ''' save is read back the way its reader reads it (the RADIUS server's GlobalValues, the web service's settings file, the
 ''' engine, the console's next start).
 ''' </summary>
@@ -80,5 +80,252 @@ Public Class ConfigurationScreenTests
         Assert.Equal(Env.Dsn, ws.DefDSN)
         Assert.Equal(url, ws.CATASAPIServiceURL)
         Assert.Equal(url, Env.Reloaded().CATASAPIServicesURL)
+    End Sub
+
+    <Fact>
+    Public Sub SendingSMS_save_reaches_the_readers_and_the_test_sends_through_the_gateway_and_by_email()
+        Env.Initialized("EnableSendOTPService", "True", "EnableUsingASP", "True", "UsingASPURL", "http://127.0.0.1:8025/sms",
+                        "SMTPHost", "127.0.0.1", "FromEmail", "cat@example.test")
+        Dim tag As String = "SMS " & Now.Ticks
+        Env.OnScreen("myConfigureSendingSMS",
+            Sub(p, ui)
+                Env.Find(Of CheckBox)(p, "ckEnableSMSServices").Checked = True
+                Env.Find(Of RadioButton)(p, "rbUseASP").Checked = True
+                Env.Find(Of TextBox)(p, "txtSMSEmailParameters").Text = "&fromemail=sms@example.test&email2smsext=@sms.example.test"
+                Env.Click(p, "pbSaveSMSSettings")
+                Assert.Equal("Sending SMS settings saved.", ui.Messages.Last())
+                Env.Click(p, "pbTestSMSSend")
+                Assert.Equal("Please enter a valid cellular number.", ui.Messages.Last())
+
+                Env.Find(Of TextBox)(p, "txtTestCellNum").Text = "+15550107"
+                Env.Find(Of TextBox)(p, "txtTestMsg").Text = tag & " by gateway"
+                Env.Click(p, "pbTestSMSSend")
+                Assert.StartsWith("Running: http://127.0.0.1:8025/sms?cellularno=%2B15550107&smsmessage=", ui.Messages.Last())
+                Assert.EndsWith(" Got the result: RC=0", ui.Messages.Last())
+                Assert.Contains("cellularno=+15550107", Env.Received(Env.GatewayDir, tag & " by gateway"))
+
+                Env.Find(Of RadioButton)(p, "rbUseEmail").Checked = True
+                Env.Find(Of TextBox)(p, "txtTestMsg").Text = tag & " by email"
+                Env.Click(p, "pbTestSMSSend")
+                Assert.Equal("TEST SMS Sent successfuly", ui.Messages.Last())
+                Assert.Contains("To: +15550107@sms.example.test", Env.Received(Env.SinkDir, tag & " by email"))
+            End Sub)
+        Env.RadiusLoad()
+        Assert.False(LANTATRA.Utils.GlobalValues.SMSIsSentUsingEmail)
+        Assert.Equal("&fromemail=sms@example.test&email2smsext=@sms.example.test", LANTATRA.Utils.GlobalValues.SMSSendByEmailParameters)
+        Dim ws As CATUtilities.clsWebService = Env.WebService()
+        Assert.True(ws.EnableSMSServices And ws.SendingSMSUseASP And Not ws.SendingSMSUseEmail)
+    End Sub
+
+    <Fact>
+    Public Sub SendingEmail_save_checks_the_addresses_and_the_test_reaches_the_smtp_server()
+        Env.Initialized("EnableSendOTPService", "True")
+        Dim from As String = "cat-" & Now.Ticks & "@example.test"
+        Env.OnScreen("myConfigureSendingEmail",
+            Sub(p, ui)
+                Env.Find(Of CheckBox)(p, "ckEnableEmailServices").Checked = True
+                Env.Find(Of TextBox)(p, "txtSMTPHost").Text = "127.0.0.1"
+                Env.Click(p, "pbSaveEmailSettings")
+                Assert.Equal("From Email is a required field. Please enter a valid value and save again", ui.Messages.Last())
+                Env.Find(Of TextBox)(p, "txtFromEmail").Text = from
+                Env.Find(Of TextBox)(p, "txtAdminCopyEmail").Text = "not-an-address"
+                Env.Click(p, "pbSaveEmailSettings")
+                Assert.Equal("Please enter a valid Email address to Admin Copy Email", ui.Messages.Last())
+                Env.Find(Of TextBox)(p, "txtAdminCopyEmail").Text = "admin-copy@example.test"
+                Env.Click(p, "pbSaveEmailSettings")
+                Assert.Equal("Email settings where saved.", ui.Messages.Last())
+
+                Env.Click(p, "pbTryToSendEmail")
+                Assert.Equal("Email test was successful. Check The inbox of " & from, ui.Messages.Last())
+                Dim mail As String = Env.Received(Env.SinkDir, "To: " & from)
+                Assert.Contains("Subject: Testing CAT Email Config", mail)
+                Assert.Contains("Cc: admin-copy@example.test", mail)
+            End Sub)
+        Env.RadiusLoad()
+        Assert.Equal("127.0.0.1", LANTATRA.Utils.GlobalValues.SMTPHost)
+        Assert.Equal(from, LANTATRA.Utils.GlobalValues.DefaultFromEmail)
+        Dim ws As CATUtilities.clsWebService = Env.WebService()
+        Assert.True(ws.EnableEmailServices)
+        Assert.Equal(from, ws.FromEmail)
+        Assert.Equal("admin-copy@example.test", ws.AdminCopyEmail)
+    End Sub
+
+    <Fact>
+    Public Sub UsingASP_save_needs_a_url_and_the_try_opens_it()
+        Env.Initialized("EnableSendOTPService", "True")
+        Dim tag As String = "ASP" & Now.Ticks
+        Env.OnScreen("myConfigureSendingUsingASP",
+            Sub(p, ui)
+                Env.Find(Of CheckBox)(p, "ckSendingUsingASP").Checked = True
+                Env.Find(Of TextBox)(p, "txtASPURL").Text = ""
+                Env.Click(p, "pbSaveSettings")
+                Assert.Equal("The ASP URL must have a value.", ui.Messages.Last())
+                Env.Find(Of TextBox)(p, "txtASPURL").Text = "http://127.0.0.1:8025/asp"
+                Env.Find(Of TextBox)(p, "txtASPParameters").Text = "&cellularno=15550108&smsmessage=" & tag
+                Env.Click(p, "pbSaveSettings")
+                Assert.Equal("Using ASP settings saved.", ui.Messages.Last())
+                Env.Click(p, "pbTryOpenASP")
+                Assert.Equal("Running: http://127.0.0.1:8025/asp?type=test&cellularno=15550108&smsmessage=" & tag & " Got the result: RC=0", ui.Messages.Last())
+                Assert.Contains("type=test", Env.Received(Env.GatewayDir, tag))
+            End Sub)
+        Env.RadiusLoad()
+        Assert.Equal("http://127.0.0.1:8025/asp", LANTATRA.Utils.GlobalValues.UsingASPURL)
+        Assert.Equal("&cellularno=15550108&smsmessage=" & tag, LANTATRA.Utils.GlobalValues.SMSSendByASPParameters)
+        Dim ws As CATUtilities.clsWebService = Env.WebService()
+        Assert.True(ws.EnableUsingASP)
+        Assert.Equal("http://127.0.0.1:8025/asp", ws.UsingASPURL)
+    End Sub
+
+    <Fact>
+    Public Sub SendingOTP_save_sets_the_channel_the_radius_server_and_the_web_service_send_by()
+        Env.Initialized("EnableEmailServices", "True")
+        Env.OnScreen("myConfigureSendingOTP",
+            Sub(p, ui)
+                Assert.False(Env.Find(Of RadioButton)(p, "rbUseSMS").Enabled)
+                Env.Find(Of CheckBox)(p, "ckEnableSendOTP").Checked = True
+                Env.Find(Of TextBox)(p, "txtSentOTPValidTime").Text = "7"
+                Env.Find(Of TextBox)(p, "txtSentOTPMessage").Text = "Your OTP: @@OTP"
+                Env.Find(Of RadioButton)(p, "rbUseEmail").Checked = True
+                Env.Click(p, "pbSaveSMSSettings")
+                Assert.Equal("Sending OTP Service settings saved.", ui.Messages.Last())
+            End Sub)
+        Env.RadiusLoad()
+        Assert.Equal("True", LANTATRA.Utils.GlobalValues.EnableSendOTPService)
+        Assert.Equal("EMAIL", LANTATRA.Utils.GlobalValues.SendOTPBy)
+        Assert.Equal("Your OTP: @@OTP", LANTATRA.Utils.GlobalValues.SentOTPMessage)
+        ' The engine's validity of a sent OTP.
+        Assert.Equal("7", Env.Setting("SentOTPValidTime"))
+        Dim ws As CATUtilities.clsWebService = Env.WebService()
+        Assert.True(ws.EnableSendOTPService And ws.SendOTPUseEmail And Not ws.SendOTPUseSMS)
+        Assert.Equal("Your OTP: @@OTP", ws.SentOTPMessage)
+    End Sub
+
+    <Fact>
+    Public Sub CATDeployment_save_hands_the_deployment_settings_to_the_web_service_and_the_console()
+        Env.Initialized()
+        Dim template As String = Path.Combine(Env.Dir, "deploy.txt")
+        File.WriteAllText(template, "<b>Hello @@UN</b>, get your CAT at @@URL")
+        Env.OnScreen("myConfigureCATDeployment",
+            Sub(p, ui)
+                Env.Find(Of TextBox)(p, "txtDeployedTokenIsValidFor").Text = "two days"
+                Env.Click(p, "pbSaveSettings")
+                Assert.StartsWith("Please enter a valid hours number", ui.Messages.Last())
+                Env.Find(Of TextBox)(p, "txtDeployedTokenIsValidFor").Text = "48"
+                Env.Find(Of CheckBox)(p, "ckEnableCATDeployment").Checked = True
+                Env.Find(Of TextBox)(p, "txtDefaultJadName").Text = ""
+                Env.Click(p, "pbSaveSettings")
+                Assert.StartsWith("Please enter a Default Jad Name.", ui.Messages.Last())
+                Env.Find(Of TextBox)(p, "txtDefaultJadName").Text = "CATJad"
+                Env.Find(Of TextBox)(p, "txtDownloadCATURL").Text = "http://localhost/cat"
+                Env.Find(Of TextBox)(p, "txtDefaultDeploymentEmailFileLocation").Text = template
+                Env.Find(Of CheckBox)(p, "ckDefaultDeploymentEmailTextIsHTML").Checked = True
+                Env.Click(p, "pbSaveSettings")
+                Assert.Equal("Send OTP Settings successfuly saved.", ui.Messages.Last())
+            End Sub)
+        Dim ws As CATUtilities.clsWebService = Env.WebService()
+        ' The site name defaults to the company name without spaces.
+        Assert.Equal("SettingsTestLtd", ws.WebServiceName)
+        Assert.Equal("CATJad", ws.DefaultJadName)
+        Assert.Equal("48", ws.DeployedTokenIsValidFor)
+        Assert.True(ws.EnableCATDeployment And ws.EmailTextIsHTML)
+        Assert.Equal(template, ws.DefaultDeploymentEmailFileLocation)
+        Dim reg As Object = Env.Reloaded()
+        Assert.True(reg.DefaultDeploymentEmailTextIsHTML)
+        Assert.Equal("Your CAT Token", reg.DefaultDeploymentEmailSubject)
+        Assert.Equal("http://localhost/cat", reg.DownloadCATURL)
+    End Sub
+
+    <Fact>
+    Public Sub SystemSettings_statistics_and_the_options_the_engine_reads()
+        Env.Initialized()
+        Env.Exec("INSERT INTO Logons (UserID, UserAgent) VALUES (1, 'settings test')")
+        Env.Exec("INSERT INTO EventLog (EventID, UserID, Description, AdminUserID) VALUES (99, 1, 'settings test', 1)")
+        Env.OnScreen("myCurrentSetUp",
+            Sub(p, ui)
+                Env.Click(p, "pbGetStats")
+                Assert.Equal({"1", "1", "0", "1", "1"}, {"NumOfRegUsers_Txt", "ThisMonthNewUsers_Txt", "LastMonthNewUsers_Txt", "NumOfEventsToday_Txt", "NumOfLogonsToday_Txt"}.Select(Function(n) Env.Find(Of TextBox)(p, n).Text).ToArray())
+                Assert.Equal("MySQL", Env.Find(Of TextBox)(p, "DBType_txt").Text)
+                Env.Find(Of ComboBox)(p, "MaxTrys_PD").SelectedIndex = 4
+                Env.Find(Of ComboBox)(p, "OTPType_PD").SelectedIndex = 1
+                Env.Find(Of ComboBox)(p, "pdTimeGracePlus").SelectedIndex = 4
+                ui.Answers.Add("OK")
+                Env.Find(Of ComboBox)(p, "pdOTPLength").SelectedIndex = 1
+                Env.Pump()
+                Assert.StartsWith("Are you sure you want to change the OTP length.", ui.Messages.Last())
+                Env.Find(Of CheckBox)(p, "AppAutoStart_Ck").Checked = True
+            End Sub)
+        Dim reg As Object = Env.Reloaded()
+        Assert.Equal(4, reg.MaxLoginTries)
+        Assert.Equal(5, reg.TimeGracePlus)
+        Assert.True(reg.AppAutoStart)
+        Assert.EndsWith("CATMonitor.exe", CStr(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run").GetValue("CATMonitor")))
+        ' The engine's OTP now has 8 digits.
+        Dim root As Object = Nothing
+        Assert.Equal(0, clsGlobals.SCV.GetUser("root", root))
+        Assert.Matches("^[0-9]{8}$", CStr(root.OTP))
+        Assert.Equal(4, CInt(Env.Scalar("SELECT COUNT(*) FROM EventLog WHERE Description LIKE '%Changed system settings%'")))
+    End Sub
+
+    <Fact>
+    Public Sub SystemSettings_admin_password_checks_and_the_licence_key_change()
+        Env.Initialized("EnableCATAPIServices", "True")
+        Env.OnScreen("myCurrentSetUp",
+            Sub(p, ui)
+                Dim resetSD As CheckBox = Env.Find(Of CheckBox)(p, "ckResetSDWhenViewed")
+                Assert.True(resetSD.Checked)
+                ui.Inputs.Enqueue("wrong")
+                resetSD.Checked = False
+                Env.Pump()
+                Assert.Equal("Wrong password. Change not saved", ui.Messages.Last())
+                Assert.True(resetSD.Checked)
+                ui.Inputs.Enqueue(Env.RootPW)
+                resetSD.Checked = False
+                Env.Pump()
+                ui.Inputs.Enqueue(Env.RootPW)
+                Env.Find(Of CheckBox)(p, "ckDisableShowSD").Checked = True
+                Env.Pump()
+
+                Env.Find(Of TextBox)(p, "CATKey_Txt").Text = "ABCD-EFGH-IJKL-MNO1"
+                Env.Click(p, "SaveLogoPath_PB")
+                Assert.StartsWith("Please enter a valid CAT Company Key.", ui.Messages.Last())
+                Env.Find(Of TextBox)(p, "CATKey_Txt").Text = ""
+                Env.Find(Of TextBox)(p, "Warning_Txt").Text = "30"
+                Env.Click(p, "SaveLogoPath_PB")
+            End Sub)
+        Dim reg As Object = Env.Reloaded()
+        Assert.False(reg.ResetSDWhenViewed)
+        Assert.True(reg.DisableShowSD)
+        Assert.False(Env.WebService().ResetSDWhenViewed)
+        Assert.Equal("", reg.CompanyCATKey)
+        Assert.Equal(30, reg.ExpDateNotice)
+        ' The RADIUS port (Configure Radius) is saved as RadiusAuthPort, the name the RADIUS server reads, and read back.
+        Env.Settings().RadiusPort = "1912"
+        Assert.Equal("1912", Env.Reloaded().RadiusPort)
+    End Sub
+
+    <Fact>
+    Public Sub ResetInstallation_takes_the_admin_password_three_tries_then_clears_the_installation()
+        Env.Initialized()
+        Env.OnScreen("myResetInst",
+            Sub(p, ui)
+                Env.Click(p, "resetInst_PB")
+                Assert.Equal("Please enter your Password for verification.", ui.Messages.Last())
+                For i As Integer = 1 To 4
+                    Env.Find(Of TextBox)(p, "PW_Txt").Text = "wrong"
+                    Env.Click(p, "resetInst_PB")
+                Next
+                Assert.Equal(Enumerable.Repeat("Wrong Password. Please try again.", 3), ui.Messages.Skip(1).Take(3))
+                Assert.StartsWith("You have tried 3 times", ui.Messages.Last())
+            End Sub)
+        Assert.Equal(1, CInt(Env.Scalar("SELECT COUNT(*) FROM Users")))
+        Env.OnScreen("myResetInst",
+            Sub(p, ui)
+                Env.Find(Of TextBox)(p, "PW_Txt").Text = Env.RootPW
+                Env.Click(p, "resetInst_PB")
+                Assert.StartsWith("You are about to Clear all the Installation Data.", ui.Messages.Last())
+            End Sub)
+        Assert.Equal(0, CInt(Env.Scalar("SELECT COUNT(*) FROM Users")) + CInt(Env.Scalar("SELECT COUNT(*) FROM Server")))
+        Assert.Null(Env.Setting("DefDSN"))
+        Assert.Equal(0, clsGlobals.SCV.Initialized)
     End Sub
 End Class

@@ -3,8 +3,8 @@ Imports Microsoft.Win32
 
 ''' <summary>
 ''' What the settings tests share: a Mono registry and a web-service settings file of their own, a database of their own
-''' (catdb_settings through the CATDB DSN), the stand-ins (SMTP sink, SMS gateway, web-service host), and the console's main
-''' form on a UI thread, its wizard done, with one System Configuration screen opened from its tree.
+''' (catdb_settings through the CATDB DSN), the stand-ins (SMTP sink, SMS gateway, web-service host), and a UI thread that
+''' shows one System Configuration screen as the main form's panel holds it, after the wizard and the admin's login.
 ''' </summary>
 Public Class SettingsEnv
     Public Const Db As String = "catdb_settings"
@@ -195,7 +195,7 @@ Public Class SettingsEnv
                         If pick Is Nothing Then pick = buttons(0)
                         pick.PerformClick()
                     Case "frmAdminPassword", "Form"
-                        If Inputs.Count > 0 Then
+                        If Inputs.Count > 0 And f IsNot Main Then
                             f.Controls.Find("txtAdminPW", True).Concat(f.Controls.OfType(Of TextBox)()).First().Text = Inputs.Dequeue()
                             f.Controls.Find("OK_Button", True).Concat(f.Controls.OfType(Of Button)().Where(Function(b) b.Text = "OK")).Cast(Of Button).First().PerformClick()
                         End If

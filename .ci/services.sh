@@ -18,6 +18,10 @@ fi
 if ! grep -q '^\[CATDB\]' /etc/odbc.ini 2>/dev/null; then
   printf '[CATDB]\nDescription=CAT database (MariaDB)\nDriver=MariaDB Unicode\nServer=127.0.0.1\nPort=3306\nDatabase=catdb\nUser=cat\nPassword=cat\nOption=3\n' >> /etc/odbc.ini
 fi
+# The web service's own DSN, the name the console's Configure Web Services writes (WebServiceDSN), on the same database.
+if ! grep -q '^\[CATAPIServices\]' /etc/odbc.ini 2>/dev/null; then
+  printf '[CATAPIServices]\nDescription=CAT web-service database (MariaDB)\nDriver=MariaDB Unicode\nServer=127.0.0.1\nPort=3306\nDatabase=catdb\nUser=cat\nPassword=cat\nOption=3\n' >> /etc/odbc.ini
+fi
 if [ -z "$DISPLAY" ]; then
   Xvfb :99 -screen 0 1280x1024x24 >/tmp/xvfb.log 2>&1 &
   export DISPLAY=:99

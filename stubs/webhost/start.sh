@@ -4,11 +4,11 @@
 HERE="$(cd "$(dirname "${BASH_SOURCE[0]}")" && pwd)"
 ROOT="$(cd "$HERE/../.." && pwd)"
 PORT="${WEBHOST_PORT:-1870}"
-(exec 3<>/dev/tcp/127.0.0.1/$PORT) 2>/dev/null && exit 0
 mkdir -p "$HERE/bin"
 if [ ! -f "$HERE/bin/WebHost.exe" ] || [ "$HERE/WebHost.cs" -nt "$HERE/bin/WebHost.exe" ]; then
   mcs -nologo -out:"$HERE/bin/WebHost.exe" -r:System.Web.dll "$HERE/WebHost.cs" || exit 1
 fi
+(exec 3<>/dev/tcp/127.0.0.1/$PORT) 2>/dev/null && exit 0
 export MONO_IOMAP=all
 nohup setsid mono "$HERE/bin/WebHost.exe" "$ROOT/003_part/src" "$PORT" /CATASAPIService >/tmp/webhost.log 2>&1 </dev/null &
 echo $! > /tmp/webhost.pid

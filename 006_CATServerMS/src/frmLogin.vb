@@ -77,6 +77,11 @@ Public Class frmLogin
 
     Private Sub frmLogin_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         ' Runs on Shown, once the window is visible, to take foreground focus.
-        SetForegroundWindow(Me.Handle)
+        Try
+            SetForegroundWindow(Me.Handle)
+        Catch ex As TypeLoadException
+            ' No user32 outside Windows (no library, or no such entry point): the form activates itself.
+            Me.Activate()
+        End Try
     End Sub
 End Class

@@ -695,7 +695,8 @@ SMBMsg:                 MsgBox("The SMB version does not include this option.", 
 
         End If
         Me.WindowState = FormWindowState.Maximized
-        Me.Visible = True
+        ' Shown once Load has returned: under Mono, making the form visible from inside its own Load never returns.
+        Me.BeginInvoke(New MethodInvoker(Sub() Me.Visible = True))
     End Sub
 
     ''' <summary>

@@ -15,7 +15,6 @@ Public Module IdentityEnv
     Public Const Dsn As String = "CATDB;Database=" & Db
     Public Const RootPW As String = "Ident#Root1"
     Public ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "cat-ident-tests")
-    Public ReadOnly RepoRoot As String = FindRoot()
     ''' <summary>Forms other than message boxes that a test answers (frmSetPasswordType, frmSelectDeploymentEncMethod).</summary>
     Public DialogAction As Action(Of Form)
 
@@ -30,7 +29,7 @@ Public Module IdentityEnv
     ''' name/value pairs, the web-service settings pointing at the same database, and root's admin session open.
     ''' </summary>
     Public Sub Reset(ByVal ParamArray settings() As String)
-        Run("mysql -e 'DROP DATABASE IF EXISTS " & Db & "; CREATE DATABASE " & Db & "' && mysql " & Db & " < CATSERVERDLL2Lib/catdb.sql")
+        TestDatabase.Create("DSN=CATDB", Db)
         Registry.LocalMachine.DeleteSubKeyTree("Software\SyvaVex\Settings", False)
         Using k As RegistryKey = Registry.LocalMachine.CreateSubKey("Software\SyvaVex\Settings")
             k.SetValue("DefDSN", Dsn)
@@ -161,22 +160,5 @@ Public Module IdentityEnv
             Threading.Thread.Sleep(250)
         Next
         Return Nothing
-    End Function
-
-    Private Sub Run(ByVal command As String)
-        Dim psi As New ProcessStartInfo("/bin/bash", "-c """ & command.Replace("""", "\""") & """") With {
-            .WorkingDirectory = RepoRoot, .UseShellExecute = False}
-        Using p As Process = Process.Start(psi)
-            p.WaitForExit()
-            If p.ExitCode <> 0 Then Throw New InvalidOperationException(command & " exited " & p.ExitCode)
-        End Using
-    End Sub
-
-    Private Function FindRoot() As String
-        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not File.Exists(Path.Combine(d, "Security.sln"))
-            d = Path.GetDirectoryName(d.TrimEnd("/"c))
-        End While
-        Return d
     End Function
 End Module

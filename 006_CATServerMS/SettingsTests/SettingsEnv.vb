@@ -14,7 +14,7 @@ Public Class SettingsEnv
     Public Const GatewayDir As String = "/tmp/sms-gateway"
     Public Shared ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "cat006-settings-" & Process.GetCurrentProcess().Id)
     Public Shared ReadOnly WsFile As String = Path.Combine(Dir, "Settings.xml")
-    Public Shared ReadOnly Root As String = FindRoot()
+    Public Shared ReadOnly Root As String = TestDatabase.RepoRoot()
 
     Shared Sub New()
         Directory.CreateDirectory(Dir)
@@ -22,14 +22,6 @@ Public Class SettingsEnv
         Environment.SetEnvironmentVariable("CATASAPI_SETTINGS_FILE", WsFile)
         Bash("bash stubs/smtp-sink/start.sh; bash stubs/sms-gateway/start.sh; bash stubs/webhost/start.sh")
     End Sub
-
-    Private Shared Function FindRoot() As String
-        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not File.Exists(Path.Combine(d, "CATSERVERDLL2Lib", "catdb.sql"))
-            d = Path.GetDirectoryName(d.TrimEnd(Path.DirectorySeparatorChar))
-        End While
-        Return d
-    End Function
 
     Public Shared Sub Bash(ByVal cmd As String)
         Dim p As Process = Process.Start(New ProcessStartInfo("bash", "-c """ & cmd & """") With {.WorkingDirectory = Root, .UseShellExecute = False})
@@ -63,18 +55,7 @@ Public Class SettingsEnv
     ''' no web-service settings file, and the console's state after its admin logged in.
     ''' </summary>
     Public Shared Sub Initialized(ByVal ParamArray registryValues() As String)
-        Using cn As New OdbcConnection("DSN=CATDB")
-            cn.Open()
-            Run(cn, "DROP DATABASE IF EXISTS " & Db)
-            Run(cn, "CREATE DATABASE " & Db)
-        End Using
-        Dim schema As String = String.Join(vbLf, File.ReadAllLines(Path.Combine(Root, "CATSERVERDLL2Lib", "catdb.sql")).Where(Function(l) Not l.TrimStart().StartsWith("--")))
-        Using cn As New OdbcConnection("DSN=" & Dsn)
-            cn.Open()
-            For Each stmt As String In schema.Split(";"c)
-                If stmt.Trim().Length > 0 Then Run(cn, stmt)
-            Next
-        End Using
+        TestDatabase.Create("DSN=CATDB", Db)
         If File.Exists(WsFile) Then File.Delete(WsFile)
         Registry.LocalMachine.DeleteSubKeyTree("Software\SyvaVex\Settings", False)
         Dim k As RegistryKey = Registry.LocalMachine.CreateSubKey("Software\SyvaVex\Settings")

@@ -16,13 +16,8 @@ Public Class ViewerEnv
 
     ''' <summary>The schema alone, with two identities, four events and three logons; DefDSN and DBType 2 set as the console's wizard sets them.</summary>
     Public Shared Sub Reset()
-        Using cn As New OdbcConnection("DSN=CATDB")
-            cn.Open()
-            Run(cn, "DROP DATABASE IF EXISTS " & Db)
-            Run(cn, "CREATE DATABASE " & Db)
-        End Using
-        Dim schema As String = String.Join(vbLf, File.ReadAllLines(Path.Combine(Root(), "CATSERVERDLL2Lib", "catdb.sql")).Where(Function(l) Not l.TrimStart().StartsWith("--")))
-        For Each stmt As String In (schema & ";" & _
+        TestDatabase.Create("DSN=CATDB", Db)
+        For Each stmt As String In ( _
             "INSERT INTO Users (UserID, LoginName, FullName, Comment) VALUES (2, 'alice', 'Alice Tester', 'viewer'), (3, 'bob', 'Bob Tester', 'viewer');" & _
             "INSERT INTO EventLog (ID, Date, EventID, UserID, Description) VALUES (1, '2026-11-01 09:00:00', 5, 2, 'alice modified'), " & _
             "(2, '2026-11-20 10:30:00', 8, 3, 'bob deleted'), (3, '2026-12-05 08:15:00', 99, 2, 'settings changed'), (4, '2026-12-20 11:00:00', 5, 3, 'bob modified');" & _
@@ -43,11 +38,7 @@ Public Class ViewerEnv
 
     ''' <summary>The checkout's root folder.</summary>
     Public Shared Function Root() As String
-        Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not File.Exists(Path.Combine(dir, "CATSERVERDLL2Lib", "catdb.sql"))
-            dir = Path.GetDirectoryName(dir.TrimEnd(Path.DirectorySeparatorChar))
-        End While
-        Return dir
+        Return TestDatabase.RepoRoot()
     End Function
 
     ''' <summary>Output of a shell command line, e.g. the stand-in's service install or a radclient request.</summary>

@@ -25,20 +25,7 @@ Public Class ConsoleEnv
 
     ''' <summary>An empty CAT database (the schema alone) and no console settings.</summary>
     Public Shared Sub Reset()
-        Using cn As New OdbcConnection("Driver={MariaDB Unicode};Server=127.0.0.1;Port=3306;User=cat;Password=cat;Option=3")
-            cn.Open()
-            Run(cn, "DROP DATABASE IF EXISTS " & Db)
-            Run(cn, "CREATE DATABASE " & Db)
-            Run(cn, "USE " & Db)
-            Dim root As String = AppDomain.CurrentDomain.BaseDirectory
-            While Not File.Exists(Path.Combine(root, "CATSERVERDLL2Lib", "catdb.sql"))
-                root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
-            End While
-            Dim schema As String = String.Join(vbLf, File.ReadAllLines(Path.Combine(root, "CATSERVERDLL2Lib", "catdb.sql")).Where(Function(l) Not l.TrimStart().StartsWith("--")))
-            For Each stmt As String In schema.Split(";"c)
-                If stmt.Trim().Length > 0 Then Run(cn, stmt)
-            Next
-        End Using
+        TestDatabase.Create("Driver={MariaDB Unicode};Server=127.0.0.1;Port=3306;User=cat;Password=cat;Option=3", Db)
         Registry.LocalMachine.DeleteSubKeyTree("Software\SyvaVex\Settings", False)
         Dim settings As Object = GetType(clsGlobals).GetField("MySettings", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
         settings.Refresh()

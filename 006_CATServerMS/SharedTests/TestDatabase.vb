@@ -1,0 +1,28 @@
+''' <summary>
+''' What the console's test projects share (linked into each): the checkout's root, and a MariaDB database of a test
+''' project's own, created afresh from the shipped schema (CATSERVERDLL2Lib/catdb.sql).
+''' </summary>
+Public Module TestDatabase
+    Public Function RepoRoot() As String
+        Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
+        While Not File.Exists(Path.Combine(dir, "CATSERVERDLL2Lib", "catdb.sql"))
+            dir = Path.GetDirectoryName(dir.TrimEnd(Path.DirectorySeparatorChar))
+        End While
+        Return dir
+    End Function
+
+    ''' <summary>Drops and creates db over the given ODBC connection string and loads the schema into it.</summary>
+    Public Sub Create(ByVal connection As String, ByVal db As String)
+        Dim schema As String = String.Join(vbLf, File.ReadAllLines(Path.Combine(RepoRoot(), "CATSERVERDLL2Lib", "catdb.sql")).Where(Function(l) Not l.TrimStart().StartsWith("--")))
+        Using cn As New OdbcConnection(connection)
+            cn.Open()
+            For Each stmt As String In ("DROP DATABASE IF EXISTS " & db & ";CREATE DATABASE " & db & ";USE " & db & ";" & schema).Split(";"c)
+                If stmt.Trim().Length > 0 Then
+                    Using cmd As New OdbcCommand(stmt, cn)
+                        cmd.ExecuteNonQuery()
+                    End Using
+                End If
+            Next
+        End Using
+    End Sub
+End Module

@@ -32,6 +32,7 @@ namespace LANTATRA.Utils
                 // Only the first line of the reply is read; it must hold "RC=0" for success,
                 // otherwise its "ERROR" value is recorded.
                 string strResults = sr.ReadLine();
+                sr.Close();
                 wc.Dispose();
 
                 //Parse and take action:

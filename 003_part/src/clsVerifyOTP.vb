@@ -112,7 +112,9 @@ Public Class clsVerifyOTP
 
                 Try
                     ' Reading SchemaClassName forces the directory bind, which throws on bad
-                    ' credentials.
+                    ' credentials. Mono binds anonymously when the password is empty: that is no
+                    ' bind as this user.
+                    If ADPW.Length = 0 Then Throw New Exception("No AD password was given.")
                     Dim x As Object = WinSecDirEntry.SchemaClassName
                     ' Removes the AD password plus one character for the separator.
                     OTP = OTP.Substring(OTP.IndexOf(my_WebServices.ADAuthSeparator) + 1)

@@ -744,6 +744,8 @@ namespace LANTATRA.Radius
             try
             {
                 // Reading SchemaClassName binds with these credentials, which forces authentication.
+                // Mono binds anonymously when the password is empty: that is no bind as this user.
+                if (String.IsNullOrEmpty(pass)) throw new Exception("No AD password was given.");
                 Object obj = entry.SchemaClassName;
                 return true;
             }

@@ -273,7 +273,7 @@ Public Class clsUsersAccountsManager
                         End If
                         ' The key is stored only after the message was accepted, so a failed send
                         ' leaves the user's stored key unchanged.
-                        CurrentManager.UpdateUserDeployedFields(elem.Item("LoginName"), crrString, "Default", elem.Item("IsEncrypted"), elem.Item("EncryptPW"), elem.Item("EncryptPW"))
+                        CurrentManager.UpdateUserDeployedFields(elem.Item("LoginName"), crrString, "Default", elem.Item("IsEncrypted"), elem.Item("EncryptPW"), elem.Item("VerificationText"))
                         CurrentEvent.EventDescription = "CAT URL Sent by Email to: " & elem.Item("Email")
                         CurrentEvent.AddEvent()
                     Case "SMS"

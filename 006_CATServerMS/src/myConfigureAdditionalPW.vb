@@ -138,9 +138,11 @@ Public Class myConfigureAdditionalPW
 
         my_errormsg = ""
         ' The constructor does not contact the server. Reading SchemaClassName forces the bind with
-        ' these credentials, and a failed bind throws.
+        ' these credentials, and a failed bind throws. Mono binds anonymously when the password is
+        ' empty: that is no bind as this user.
         Dim certDERentry As New System.DirectoryServices.DirectoryEntry(path, user, pass)
         Try
+            If pass.Length = 0 Then Throw New Exception("No AD password was given.")
             Dim retobj As Object = certDERentry.SchemaClassName
             Return True
         Catch ex As Exception

@@ -65,6 +65,7 @@ Public Class myConfigureSendingSMS
                 ' Only the first line of the response is read, and that line is what gets logged
                 ' and shown.
                 objWebResult = objStreamReader.ReadLine
+                objStreamReader.Close()
 
 
                 objWC.Dispose()

@@ -92,6 +92,7 @@ Public Class myConfigureSendingUsingASP
             Dim SR As New System.IO.StreamReader(StreamToRead)
             ' Only the first line of the page's response is read, logged and shown.
             Dim strRet As String = SR.ReadLine()
+            SR.Close()
             myWebclient.Dispose()
             myLogEvent.EventDescription = "Testing ASP result: " & strRet
             myLogEvent.AddEvent()

@@ -55,6 +55,7 @@ Public Class ASPManager
 
             ' Read the first line of the response
             strLine = lclReader.ReadLine()
+            lclReader.Close()
 
             localClient.Dispose()
 

@@ -213,7 +213,7 @@ namespace LANTATRA.Radius
                 }
                 else
                 {
-                    // Check first that the user entered OTP
+                    // Check first the password the user entered before the separator
                     try
                     {
                         nErrorcode = (int)m_Validator.CheckPartialLogon(strUserName, m_ADPW, "CAT Radius", strRemoteAddress);

@@ -385,7 +385,7 @@ Public Class ADTreeView
 
         Dim searchMemberNames As Object = Nothing
         Try
-            ' If there is no result or the Members call fails, the node is returned with zero
+            ' If there is no result or reading its members fails, the node is returned with zero
             ' users and the roll-up is skipped.
             Dim searchResult As SearchResult = searchEntry.FindOne()
             ' The member attribute lists the members' distinguished names (Mono has no ADSI Members method).

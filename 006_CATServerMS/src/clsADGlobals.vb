@@ -410,8 +410,8 @@ Module clsADGlobals
 
                         row.Item("Enabled") = Not ADDisabled
                         row.Item("Locked") = ADLockedOut
-                        row.Item("ModifiedDate") = ADTime(er.Properties("whenChanged").Value)
-                        row.Item("CreatedDate") = ADTime(er.Properties("whenCreated").Value)
+                        row.Item("ModifiedDate") = CATUtilities.clsGlobals.ADTime(er.Properties("whenChanged").Value)
+                        row.Item("CreatedDate") = CATUtilities.clsGlobals.ADTime(er.Properties("whenCreated").Value)
 
                         'use the pre-created groups dictionary for the primary group
                         Try
@@ -608,14 +608,6 @@ FINISH:
             myPos = InStr(myPos + 1, Path, "OU=")
         Loop
 
-    End Function
-    ''' <summary>
-    ''' A directory time as the code reads it: Mono's System.DirectoryServices gives AD's generalized time as its
-    ''' text (20250301090000.0Z), where ADSI gives a Date (UTC). Both give that Date.
-    ''' </summary>
-    Public Function ADTime(ByVal value As Object) As Object
-        If TypeOf value Is String Then Return Date.ParseExact(Left(value, 14), "yyyyMMddHHmmss", Globalization.CultureInfo.InvariantCulture)
-        Return value
     End Function
 
     Public Function ToADDateString(ByVal date_Renamed As Date) As String

@@ -353,4 +353,13 @@ Public Class clsGlobals
         Next
         Return outstr
     End Function
+
+    ''' <summary>
+    ''' A directory time as the code reads it: Mono's System.DirectoryServices gives AD's generalized time as its
+    ''' text (20250301090000.0Z), where ADSI gives a Date (UTC). Both give that Date.
+    ''' </summary>
+    Public Shared Function ADTime(ByVal value As Object) As Object
+        If TypeOf value Is String Then Return Date.ParseExact(Left(value, 14), "yyyyMMddHHmmss", System.Globalization.CultureInfo.InvariantCulture)
+        Return value
+    End Function
 End Class

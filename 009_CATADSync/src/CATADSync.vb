@@ -220,11 +220,11 @@ Friend Class CATADSync
             ' Values other than 0, 1 or 2 leave the validator's DBType unchanged.
             Select Case ADSyncGlobal.MySettings.DBType
                 Case 0
-                    ADSyncGlobal.SCV.DBType = CATSERVERDLL2Lib.DBTypeEnum.MSACCESS
+                    ADSyncGlobal.SCV.DBType = CATSERVERDLL2Lib.DBTypeEnum.DBType_MSSQL
                 Case 1
-                    ADSyncGlobal.SCV.DBType = CATSERVERDLL2Lib.DBTypeEnum.MSSQL
+                    ADSyncGlobal.SCV.DBType = CATSERVERDLL2Lib.DBTypeEnum.DBType_MySQL
                 Case 2
-                    ADSyncGlobal.SCV.DBType = CATSERVERDLL2Lib.DBTypeEnum.MYSQL
+                    ADSyncGlobal.SCV.DBType = CATSERVERDLL2Lib.DBTypeEnum.DBType_Oracle
             End Select
 
             Dim cKey As New clsCATKey
@@ -703,9 +703,9 @@ Friend Class CATADSync
 
                     Dim theModifiedDate As Date
                     Try
-                        NewRow("ModifiedDate") = ADTime(de.Properties("whenChanged").Value)
+                        NewRow("ModifiedDate") = CATUtilities.clsGlobals.ADTime(de.Properties("whenChanged").Value)
                         ' When whenChanged can't be read, a fixed old date is used.
-                        theModifiedDate = ADTime(de.Properties("whenChanged").Value)
+                        theModifiedDate = CATUtilities.clsGlobals.ADTime(de.Properties("whenChanged").Value)
 
                     Catch ex As Exception
                         NewRow("ModifiedDate") = DateValue("01/01/2000")
@@ -714,7 +714,7 @@ Friend Class CATADSync
                     End Try
 
                     Try
-                        NewRow("CreatedDate") = ADTime(de.Properties("whenCreated").Value)
+                        NewRow("CreatedDate") = CATUtilities.clsGlobals.ADTime(de.Properties("whenCreated").Value)
                     Catch ex As Exception
                         NewRow("CreatedDate") = DateValue("01/01/2000")
                     End Try

@@ -14,9 +14,6 @@ namespace CATSERVERDLL2Lib
     {
         internal const string RootLoginName = "root";
 
-        /// <summary>The clock the OTPs follow (the server's local time).</summary>
-        internal static Func<DateTime> Clock = () => DateTime.Now;
-
         public string DSN { get; set; } = "";
 
         /// <summary>The SQL dialect the caller chose; every statement here is plain SQL with parameters, so it is kept as given.</summary>
@@ -50,7 +47,7 @@ namespace CATSERVERDLL2Lib
                     {
                         if (FindUserID(cn, tr, RootLoginName) == 0)
                         {
-                            DateTime now = Clock();
+                            DateTime now = DateTime.Now;
                             string random = OTPGenerator.NewRandom();
                             Exec(cn, tr, "INSERT INTO Users (LoginName, FullName, Password, Random, SecretData, CreationDate, ExpirationDate, " +
                                          "Enabled, Administrator, Creator, Email, Comment, UserAuthLevel) VALUES (?, ?, ?, ?, ?, ?, ?, 1, 1, ?, '', ?, 0)",
@@ -59,7 +56,7 @@ namespace CATSERVERDLL2Lib
                         }
                         using (var cmd = new OdbcCommand("SELECT COUNT(*) FROM Server", cn, tr))
                             if (Convert.ToInt32(cmd.ExecuteScalar()) == 0)
-                                Exec(cn, tr, "INSERT INTO Server (InitDate, RootLoginName) VALUES (?, ?)", Clock(), RootLoginName);
+                                Exec(cn, tr, "INSERT INTO Server (InitDate, RootLoginName) VALUES (?, ?)", DateTime.Now, RootLoginName);
                         tr.Commit();
                     }
                     return 0;
@@ -124,7 +121,7 @@ namespace CATSERVERDLL2Lib
                     if (rc != 0) return rc;
                     Exec(cn, null, "UPDATE Users SET FailedRequests = 0 WHERE UserID = ?", row.UserID);
                     Exec(cn, null, "INSERT INTO Logons (Date, UserID, UserAgent, RemoteAddress) VALUES (?, ?, ?, ?)",
-                         Clock(), row.UserID, Left(agent ?? "", 255), Left(remoteAddress ?? "", 255));
+                         DateTime.Now, row.UserID, Left(agent ?? "", 255), Left(remoteAddress ?? "", 255));
                     return 0;
                 }
             }
@@ -169,7 +166,7 @@ namespace CATSERVERDLL2Lib
                     rc = CheckOTP(cn, row, adminOTP, s, false);
                     if (rc != 0) return rc;
                     Exec(cn, null, "UPDATE Users SET FailedRequests = 0 WHERE UserID = ?", row.UserID);
-                    session = new AdminSession { AdminUserID = row.UserID, AdminLoginName = row.LoginName, DSN = DSN, Opened = Clock() };
+                    session = new AdminSession { AdminUserID = row.UserID, AdminLoginName = row.LoginName, DSN = DSN, Opened = DateTime.Now };
                     return 0;
                 }
             }
@@ -193,7 +190,7 @@ namespace CATSERVERDLL2Lib
                     loginName = (loginName ?? "").Trim();
                     if (loginName.Length == 0) return 1;
                     if (FindUserID(cn, null, loginName) != 0) return 6;
-                    DateTime now = Clock();
+                    DateTime now = DateTime.Now;
                     string random = OTPGenerator.NewRandom();
                     Exec(cn, null, "INSERT INTO Users (LoginName, FullName, Email, Password, Administrator, Comment, Random, SecretData, " +
                                    "CreationDate, ExpirationDate, Enabled, Creator) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, 1, ?)",
@@ -279,7 +276,7 @@ namespace CATSERVERDLL2Lib
         {
             if (row == null) return 1;
             if (!row.Enabled) return 8;
-            if (row.ExpirationDate.HasValue && row.ExpirationDate.Value < Clock()) return 9;
+            if (row.ExpirationDate.HasValue && row.ExpirationDate.Value < DateTime.Now) return 9;
             if (!OTPGenerator.CheckPassword(row.PasswordHash, password ?? ""))
                 return CountFailure(cn, row, s, 2);
             return 0;
@@ -310,7 +307,7 @@ namespace CATSERVERDLL2Lib
                 return OTPGenerator.Compute(row.SecretData, OTPGenerator.FixedPasswordCounter, s.OTPLength, s.OTPType);
             if (IsSMSUser(row))
                 return OTPGenerator.Compute(row.SecretData, OTPGenerator.SMSCounter, s.OTPLength, s.OTPType);
-            return OTPGenerator.Compute(row.SecretData, OTPGenerator.MinuteCounter(Clock()), s.OTPLength, s.OTPType);
+            return OTPGenerator.Compute(row.SecretData, OTPGenerator.MinuteCounter(DateTime.Now), s.OTPLength, s.OTPType);
         }
 
         /// <summary>
@@ -330,14 +327,14 @@ namespace CATSERVERDLL2Lib
             if (IsSMSUser(row))
             {
                 if (otp != CurrentOTP(row, s)) return CountFailure(cn, row, s, 3);
-                if (!row.LastSMSSentDate.HasValue || row.LastSMSSentDate.Value.AddMinutes(s.SentOTPValidTime) < Clock()) return 16;
+                if (!row.LastSMSSentDate.HasValue || row.LastSMSSentDate.Value.AddMinutes(s.SentOTPValidTime) < DateTime.Now) return 16;
                 if (row.UsedRandom != null && row.UsedRandom == row.Random) return 4;
                 // The mark is set only if no other logon set it meanwhile.
                 if (markUsed && Exec(cn, null, "UPDATE Users SET UsedRandom = ? WHERE UserID = ? AND (UsedRandom IS NULL OR UsedRandom <> ?)",
                                      row.Random ?? "", row.UserID, row.Random ?? "") == 0) return 4;
                 return 0;
             }
-            long now = OTPGenerator.MinuteCounter(Clock());
+            long now = OTPGenerator.MinuteCounter(DateTime.Now);
             bool used = false;
             for (long step = now - s.ClockGraceMinus; step <= now + s.ClockGracePlus; step++)
             {

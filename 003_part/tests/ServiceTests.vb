@@ -66,6 +66,18 @@ Public Class ServiceTests
                      End Function
         Assert.Equal("RC=0", answer(E.GetUser("wsotp").OTP))
         Assert.StartsWith("RC=3&", answer("XXXXXX"))
+
+        ' In AD mode the AD password must come before the OTP and bind to the directory as the user.
+        Try
+            E.WriteSettings(Sub(ws)
+                                ws.ADAuthenticationEnabled = True : ws.ADAuthSeparator = "/" : ws.ADAuthDomainPath = "LDAP://127.0.0.1/DC=example,DC=com"
+                            End Sub)
+            Assert.StartsWith("RC=99&", Ask("VerifyOTP", WsEnv.SvcPW, "adsjsmith", E.GetUser("adsjsmith").OTP))
+            Assert.StartsWith("RC=99&ERROR=Faild AD Authentication", Ask("VerifyOTP", WsEnv.SvcPW, "adsjsmith", "Wrong123/" & E.GetUser("adsjsmith").OTP))
+            Assert.Equal("RC=0", Ask("VerifyOTP", WsEnv.SvcPW, "adsjsmith", "Secret123/" & E.GetUser("adsjsmith").OTP))
+        Finally
+            E.WriteSettings(Sub(ws) Return)
+        End Try
     End Sub
 
     <Fact>
@@ -90,10 +102,14 @@ Public Class ServiceTests
 
     <Fact>
     Public Sub RequestSendOTP_sends_the_OTP_by_SMS_gateway_and_email_and_the_sent_OTP_verifies()
-        Assert.Equal("RC=0", Ask("RequestSendOTP", WsEnv.SvcPW, "wssms", "", ""))
-        Dim otp As String = E.GetUser("wssms").OTP
-        Dim sms As String = E.Received(WsEnv.GatewayDir, "smsmessage=Your OTP is " & otp)
-        Assert.Contains("cellularno=+15550100", sms)
+        ' Five sends in a row through one host each reach the gateway.
+        Dim otp As String = "", sms As String = ""
+        For i As Integer = 1 To 5
+            Assert.Equal("RC=0", Ask("RequestSendOTP", WsEnv.SvcPW, "wssms", "", ""))
+            otp = E.GetUser("wssms").OTP
+            sms = E.Received(WsEnv.GatewayDir, "smsmessage=Your OTP is " & otp)
+            Assert.Contains("cellularno=+15550100", sms)
+        Next
         Assert.Contains("wssms@example.com", E.Received(WsEnv.SinkDir, "Your OTP is " & otp))
         Assert.Equal("RC=0", Ask("VerifyOTP", WsEnv.SvcPW, "wssms", otp))
     End Sub

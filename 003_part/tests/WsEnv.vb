@@ -33,7 +33,7 @@ Public Class WsEnv
         Assert.Equal(0, v.OpenAdminSession("root", RootPW, root.OTP, session))
         Assert.Equal(0, v.CreateUser(session, "wsadmin", "WS Admin", "", AdminPW, True, ""))
         Assert.Equal(0, v.CreateUser(session, "wsadmin2", "WS Admin Two", "", AdminPW, True, ""))
-        For Each login As String In New String() {"wsuser", "wsotp", "wssms", "wsfixed", "wsdis", "wsdel", "wsprops", "wsdeploy", "wssd"}
+        For Each login As String In New String() {"wsuser", "wsotp", "wssms", "wsfixed", "wsdis", "wsdel", "wsprops", "wsdeploy", "wssd", "adsjsmith"}
             Assert.Equal(0, v.CreateUser(session, login, "WS " & login, login & "@example.com", "NoPassword", False, ""))
         Next
         Sql("UPDATE Users SET SMSEnabled = 1, SMSNumber = '+15550100' WHERE LoginName = 'wssms'")

@@ -76,13 +76,19 @@ namespace LANTATRA.Radius.Tests
             Assert.Equal("secret-password/AB12CD", PAPAuthenticator.papRadiusPasswordDec(Encoding.ASCII.GetBytes("shared"), auth, hidden));
         }
 
-        // ADAuthenticationEnabled: the part after ADAuthSeparator is the OTP (the AD bind is skipped with UseADForSMSOnly).
+        // ADAuthenticationEnabled: the part after ADAuthSeparator is the OTP (the AD bind is skipped with UseADForSMSOnly);
+        // otherwise the part before it must bind to the directory as the user, so the OTP alone is refused.
         [Fact]
         public void AdPasswordIsSplitAtTheSeparator()
         {
             TestEnv.Settings("ADAuthenticationEnabled", "True", "ADAuthSeparator", "/", "UseADForSMSOnly", "True");
             Assert.Equal(1, CATAuthenticator.Authenticate("rt_ad", "adpass/WRONG1", "127.0.0.1:1"));
             Assert.Equal(0, CATAuthenticator.Authenticate("rt_ad", "adpass/" + TestEnv.OTP("rt_ad"), "127.0.0.1:1"));
+
+            TestEnv.Settings("ADAuthenticationEnabled", "True", "ADAuthSeparator", "/", "ADAuthDomainPath", "LDAP://127.0.0.1/DC=example,DC=com");
+            Assert.Equal(1, CATAuthenticator.Authenticate("adsjsmith", TestEnv.OTP("adsjsmith"), "127.0.0.1:1"));
+            Assert.Equal(1, CATAuthenticator.Authenticate("adsjsmith", "Wrong123/" + TestEnv.OTP("adsjsmith"), "127.0.0.1:1"));
+            Assert.Equal(0, CATAuthenticator.Authenticate("adsjsmith", "Secret123/" + TestEnv.OTP("adsjsmith"), "127.0.0.1:1"));
         }
 
         // UsingFixedPW: the first ADAuthSeparator characters are the password, checked by the engine.

@@ -104,20 +104,31 @@ namespace LANTATRA.Radius.Tests
             Assert.Equal(1, TestEnv.Scalar("SELECT COUNT(*) FROM eventlog WHERE EventID = 13 AND UserID = ?", userId));
         }
 
-        // R4: the same through the HTTP gateway, with the OTP placed in SentOTPMessage at @@OTP.
+        // R4: the same through the HTTP gateway, with the OTP placed in SentOTPMessage at @@OTP; five sends in a row
+        // through one server each reach the gateway (a reply left open holds one of the two connections per host).
         [Fact]
         public void SendOtpByGatewayThenAcceptIt()
         {
             using (var server = new RunningServer("UsingFixedPW", "True", "ADAuthSeparator", "6", "EnableSendOTPService", "True", "SendOTPUseASP", "True",
                                           "SentOTPMessage", "Your code: @@OTP"))
             {
-                Assert.Equal(AccessChallenge, server.Send("rt_sms", "secret").Code);
-                string[] sms = TestEnv.WaitForMessage(TestEnv.GatewayDir, "cellularno=" + TestEnv.Number("rt_sms"));
+                for (int i = 0; i < 5; i++)
+                {
+                    Assert.Equal(AccessChallenge, server.Send("rt_sms", "secret").Code);
+                    for (int j = 0; j < 100 && Sent().Length <= i; j++) Thread.Sleep(100);
+                    Assert.Equal(i + 1, Sent().Length);
+                }
+                string[] sms = File.ReadAllLines(Sent().Max());
                 string otp = TestEnv.OTP("rt_sms");
                 Assert.Contains("smsmessage=YOUR CODE: " + otp, sms);
 
                 Assert.Equal(AccessAccept, server.Send("rt_sms", "secret" + otp).Code);
             }
+        }
+
+        private static string[] Sent()
+        {
+            return Directory.GetFiles(TestEnv.GatewayDir, "*.txt").Where(f => File.ReadAllLines(f).Contains("cellularno=" + TestEnv.Number("rt_sms"))).ToArray();
         }
     }
 }

@@ -64,7 +64,7 @@ namespace LANTATRA.Radius.Tests
             AdminSession session;
             Assert.Equal(0, v.OpenAdminSession("root", "rootpw", OTP("root"), out session));
             // Identities as the console makes them: "NoPassword" unless a password is given.
-            foreach (string name in new[] { "rt_token", "rt_proxy", "rt_ad", "rt_fixed" })
+            foreach (string name in new[] { "rt_token", "rt_proxy", "rt_ad", "rt_fixed", "adsjsmith" })
                 Assert.Equal(0, v.CreateUser(session, name, name, name + "@example.com", name == "rt_fixed" ? "secret" : "NoPassword", false, ""));
             foreach (string name in new[] { "rt_mail", "rt_sms", "rt_e2s", "rt_nonum" })
             {

@@ -60,7 +60,7 @@ Public Class SettingsAndSmsTests
     <Fact>
     Public Sub SmsGoesThroughTheHttpGateway()
         Dim requests As New List(Of String)
-        Dim gatewayUrl As String = StartGateway(requests, "RC=0", "RC=7&ERROR=Unknown cellular number")
+        Dim gatewayUrl As String = StartGateway(requests, "RC=0", "RC=0", "RC=0", "RC=0", "RC=7&ERROR=Unknown cellular number")
 
         Dim ws As New clsWebService("")
         ws.SendingSMSUseASP = True
@@ -69,7 +69,10 @@ Public Class SettingsAndSmsTests
         Dim sms As New SMSManager
         sms.CallingIP = ""
 
-        Assert.Equal("RC=0", sms.SendSMS("0541234567", "Your OTP is 12 34&5", ws))
+        ' Five sends in a row from one process each reach the gateway (each reply is closed once its line is read).
+        For i As Integer = 1 To 4
+            Assert.Equal("RC=0", sms.SendSMS("0541234567", "Your OTP is 12 34&5", ws))
+        Next
         Assert.Equal("RC=7&ERROR=Unknown cellular number", sms.SendSMS("000", "Your OTP", ws))
 
         Dim query As Specialized.NameValueCollection = Web.HttpUtility.ParseQueryString(requests(0))

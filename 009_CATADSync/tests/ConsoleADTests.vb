@@ -61,6 +61,7 @@ Public Class ConsoleADTests
         Dim form As Object = Activator.CreateInstance(ConsoleAsm.GetType("CATServerMS.myConfigureAdditionalPW", True))
         Assert.True(CBool(form.ADAuthenticateUser(TestEnv.ADPath, "adsjsmith", "Secret123")))
         Assert.False(CBool(form.ADAuthenticateUser(TestEnv.ADPath, "adsjsmith", "Wrong123")))
+        Assert.False(CBool(form.ADAuthenticateUser(TestEnv.ADPath, "adsjsmith", "")))                ' Mono binds anonymously
         Assert.False(CBool(form.ADAuthenticateUser(TestEnv.ADPath, "adskjones", "Secret123")))   ' disabled in the directory
     End Sub
 

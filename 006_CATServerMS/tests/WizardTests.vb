@@ -95,6 +95,41 @@ Public Class WizardTests
         Assert.Equal(1, clsGlobals.SCV.Initialized)
     End Sub
 
+    ''' <summary>The ODBC administrators running, found by their command line (mono runs them).</summary>
+    Private Shared Function OdbcAdministrators() As List(Of Integer)
+        Dim ids As New List(Of Integer)
+        For Each p As Process In Process.GetProcesses()
+            Try
+                If File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains("odbcad32.exe") Then ids.Add(p.Id)
+            Catch ex As IOException
+            End Try
+        Next
+        Return ids
+    End Function
+
+    <Fact>
+    Public Sub SelectDSN_define_new_DSN_starts_the_ODBC_administrator()
+        Dim before As List(Of Integer) = OdbcAdministrators()
+        ConsoleEnv.OnUIThread(
+            Sub(messages, answers)
+                Dim host As New Form
+                Dim step2 As New myInitSelectDSN
+                host.Controls.Add(step2)
+                host.Show()
+                ConsoleEnv.Find(Of Button)(step2, "OpenDefDSN_PB").PerformClick()
+            End Sub)
+        Dim started As New List(Of Integer)
+        For i As Integer = 1 To 50
+            started = OdbcAdministrators().Except(before).ToList()
+            If started.Count > 0 Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        For Each id As Integer In started
+            Process.GetProcessById(id).Kill()
+        Next
+        Assert.Single(started)
+    End Sub
+
     <Fact>
     Public Sub Login_admits_the_admin_and_refuses_a_wrong_password()
         ConsoleEnv.Initialized("Login#1")

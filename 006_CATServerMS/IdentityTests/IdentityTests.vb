@@ -67,7 +67,7 @@ Public Class IdentityTests
                  Assert.Equal("Please enter required data. Login Name is missing.", messages(1))
                  Assert.StartsWith("Name is invalid.", messages(2))
                  Assert.Equal("Alice Smith", Row("alice")("FullName"))
-                 Assert.Equal(2, CInt(Query("SELECT COUNT(*) FROM Users").Rows(0)(0)))
+                 Assert.Equal(2, CInt(Scalar("SELECT COUNT(*) FROM Users")))
              End Sub)
     End Sub
 
@@ -95,7 +95,7 @@ Public Class IdentityTests
                  screen.Randomize()
                  Assert.NotEqual(sd, EngineUser("alice").SecretData)
 
-                 Query("UPDATE Users SET FailedRequests = 3")
+                 Exec("UPDATE Users SET FailedRequests = 3")
                  SelectRows(screen, "alice", "bob")
                  screen.DisableUser()
                  Assert.Equal(0, CInt(Row("alice")("Enabled")))
@@ -106,11 +106,6 @@ Public Class IdentityTests
                  Assert.Equal(0, CInt(Row("bob")("FailedRequests")))
                  Assert.True(CDate(Row("bob")("ExpirationDate")) > Now.AddYears(9))
 
-                 DialogAction = Sub(f)
-                                    If f.Name <> "frmSetPasswordType" Then Return
-                                    Find(Of ComboBox)(f, "pdPasswordType").Text = "sms"
-                                    Find(Of Button)(f, "pbSet").PerformClick()
-                                End Sub
                  SelectRows(screen, "bob")
                  screen.ChangePasswordType()
                  Assert.Equal(1, CInt(Row("bob")("SMSEnabled")))
@@ -120,8 +115,12 @@ Public Class IdentityTests
                  screen.DeleteUser()
                  Assert.Null(Row("alice"))
                  Assert.Null(Row("bob"))
-                 Assert.Equal(2, CInt(Query("SELECT COUNT(*) FROM EventLog WHERE EventID = 8").Rows(0)(0)))
+                 Assert.Equal(2, CInt(Scalar("SELECT COUNT(*) FROM EventLog WHERE EventID = 8")))
                  Assert.Contains("Successfuly Removed: 2 identities.", messages)
+             End Sub,
+             Sub(f)
+                 Find(Of ComboBox)(f, "pdPasswordType").Text = "sms"
+                 Find(Of Button)(f, "pbSet").PerformClick()
              End Sub)
     End Sub
 
@@ -136,23 +135,19 @@ Public Class IdentityTests
                  Dim screen As Object = Host(New myUsersList)
                  AddIdentity(screen, "alice", "Alice Smith", "alice@example.com", "15550001")
                  AddIdentity(screen, "bob", "Bob Jones", "bob@example.com", "15550002")
-                 DialogAction = Sub(f)
-                                    If f.Name = "frmSelectDeploymentEncMethod" Then Find(Of Button)(f, "pbContinue").PerformClick()
-                                End Sub
                  SelectRows(screen, "alice")
                  screen.DeployUsers("EMAIL")
                  SelectRows(screen, "bob")
                  screen.DeployUsers("SMS")
                  Assert.Equal(2, messages.Where(Function(m) m = "Deployment was successful").Count())
-             End Sub)
+             End Sub, Sub(f) Find(Of Button)(f, "pbContinue").PerformClick())
 
         Dim aliceKey As String = CStr(Row("alice")("DeployedKey"))
         Dim bobKey As String = CStr(Row("bob")("DeployedKey"))
         Assert.StartsWith("K", aliceKey)
-        Assert.Contains("Hello Alice Smith, your CAT for alice: http://localhost/catdl?key=" & aliceKey,
-                        MessageWith(If(Environment.GetEnvironmentVariable("SMTP_SINK_DIR"), "/tmp/smtp-sink"), aliceKey))
-        Assert.Contains("cellularno=15550002", MessageWith(If(Environment.GetEnvironmentVariable("SMS_GATEWAY_DIR"), "/tmp/sms-gateway"), bobKey))
-        Assert.Equal(2, CInt(Query("SELECT COUNT(*) FROM EventLog WHERE EventID = 14").Rows(0)(0)))
+        Assert.Contains("Hello Alice Smith, your CAT for alice: http://localhost/catdl?key=" & aliceKey, Received(SinkDir, aliceKey))
+        Assert.Contains("cellularno=15550002", Received(GatewayDir, bobKey))
+        Assert.Equal(2, CInt(Scalar("SELECT COUNT(*) FROM EventLog WHERE EventID = 14")))
 
         Dim getToken As New Global.clsGetToken With {.CallingIP = "127.0.0.1"}
         Dim token As String = getToken.GetCATToken(aliceKey)
@@ -178,7 +173,7 @@ Public Class IdentityTests
                  Dim otp As TextBox = Find(Of TextBox)(screen, "OTP_Txt")
                  Assert.Equal(Chr(0), otp.PasswordChar)
                  Assert.Equal(EngineUser("alice").OTP, otp.Text)
-                 Assert.Equal(1, CInt(Query("SELECT COUNT(*) FROM EventLog WHERE EventID = 99 AND UserID = " & Row("alice")("UserID")).Rows(0)(0)))
+                 Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM EventLog WHERE EventID = 99 AND UserID = " & Row("alice")("UserID"))))
 
                  Find(Of TextBox)(screen, "VerifyOTP_Txt").Text = "ZZZZZZ"
                  Find(Of Button)(screen, "Verify_PB").PerformClick()
@@ -195,7 +190,7 @@ Public Class IdentityTests
 
         ' The challenge/response without resetting the SD gives the web service's RequestSDResponse digits.
         Registry.LocalMachine.OpenSubKey("Software\SyvaVex\Settings", True).SetValue("ResetSDWhenViewed", "False")
-        GetType(clsGlobals).GetField("MySettings", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing).Refresh()
+        Settings().Refresh()
         OnUI(Sub(messages, answers)
                  answers.Add("OK")
                  Dim form As New frmSecretDataResponse(CStr(Row("alice")("UserID")), "alice")

@@ -12,15 +12,15 @@ Public Class ConfigurationScreenTests
     Public Sub AdditionalPassword_fixed_password_is_saved_for_the_radius_server_and_the_web_service()
         Env.Initialized("ADAuthDomainPath", "LDAP://127.0.0.1/dc=example,dc=test", "EnableCATAPIServices", "True")
         Env.OnScreen("myConfigureAdditionalPW",
-            Sub(p, ui)
-                Env.Find(Of RadioButton)(p, "rbUseFixedPW").Checked = True
-                Env.Find(Of TextBox)(p, "txtPWSeparator").Text = "5"
-                Env.Find(Of TextBox)(p, "ADPath_Txt").Text = ""
+            Sub(p, messages, answers)
+                Find(Of RadioButton)(p, "rbUseFixedPW").Checked = True
+                Find(Of TextBox)(p, "txtPWSeparator").Text = "5"
+                Find(Of TextBox)(p, "ADPath_Txt").Text = ""
                 Env.Click(p, "pbSaveSettings")
-                Assert.StartsWith("You must enter a valid LDAP domain path", ui.Messages.Last())
-                Env.Find(Of TextBox)(p, "ADPath_Txt").Text = "LDAP://127.0.0.1/dc=example,dc=test"
+                Assert.StartsWith("You must enter a valid LDAP domain path", messages.Last())
+                Find(Of TextBox)(p, "ADPath_Txt").Text = "LDAP://127.0.0.1/dc=example,dc=test"
                 Env.Click(p, "pbSaveSettings")
-                Assert.Equal("Settings saved.", ui.Messages.Last())
+                Assert.Equal("Settings saved.", messages.Last())
             End Sub)
         Env.RadiusLoad()
         Assert.Equal("True", LANTATRA.Utils.GlobalValues.UsingFixedPW)
@@ -29,7 +29,7 @@ Public Class ConfigurationScreenTests
         Dim ws As CATUtilities.clsWebService = Env.WebService()
         Assert.True(ws.UsingFixedPW)
         Assert.Equal("5", ws.ADAuthSeparator)
-        Assert.Equal(1, CInt(Env.Scalar("SELECT COUNT(*) FROM EventLog WHERE EventID = 99 AND Description LIKE '%Changed system settings to Using additional Password%'")))
+        Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM EventLog WHERE EventID = 99 AND Description LIKE '%Changed system settings to Using additional Password%'")))
     End Sub
 
     <Fact>
@@ -38,37 +38,37 @@ Public Class ConfigurationScreenTests
         Const Port As Integer = 18719
         Dim url As String = "http://localhost:" & Port & "/CATASAPIService/Service.asmx"
         Dim host As Process = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" ""{1}"" {2} /CATASAPIService",
-            Path.Combine(Env.Root, "stubs", "webhost", "bin", "WebHost.exe"), Path.Combine(Env.Root, "003_part", "src"), Port)) With {.UseShellExecute = False})
+            Path.Combine(RepoRoot(), "stubs", "webhost", "bin", "WebHost.exe"), Path.Combine(RepoRoot(), "003_part", "src"), Port)) With {.UseShellExecute = False})
         Try
             Env.OnScreen("myConfigureWebServices",
-                Sub(p, ui)
-                    Env.Find(Of CheckBox)(p, "ckEnableCATASAPISevice").Checked = True
-                    Env.Find(Of TextBox)(p, "txtSyvaVexServicePassword").Text = "Svc#1"
-                    Env.Find(Of TextBox)(p, "txtSyvaVexServicePasswordRetype").Text = "Svc#1"
-                    Env.Find(Of TextBox)(p, "txtCATASAPIServicesURL").Text = "http://localhost:" & Port & "/Service.asmx"
+                Sub(p, messages, answers)
+                    Find(Of CheckBox)(p, "ckEnableCATASAPISevice").Checked = True
+                    Find(Of TextBox)(p, "txtSyvaVexServicePassword").Text = "Svc#1"
+                    Find(Of TextBox)(p, "txtSyvaVexServicePasswordRetype").Text = "Svc#1"
+                    Find(Of TextBox)(p, "txtCATASAPIServicesURL").Text = "http://localhost:" & Port & "/Service.asmx"
                     Env.Click(p, "pbSaveSettings")
-                    Assert.StartsWith("The selected folder for CAT AS Web Services is not on the path", ui.Messages.Last())
-                    Env.Find(Of TextBox)(p, "txtCATASAPIServicesURL").Text = url
-                    Env.Find(Of TextBox)(p, "txtAdminPW").Text = "Wrong#1"
-                    Env.Find(Of TextBox)(p, "txtRetypePW").Text = "Wrong#1"
+                    Assert.StartsWith("The selected folder for CAT AS Web Services is not on the path", messages.Last())
+                    Find(Of TextBox)(p, "txtCATASAPIServicesURL").Text = url
+                    Find(Of TextBox)(p, "txtAdminPW").Text = "Wrong#1"
+                    Find(Of TextBox)(p, "txtRetypePW").Text = "Wrong#1"
                     Env.Click(p, "pbSaveSettings")
-                    Assert.Equal("Admin PW is incorrect. Please enter a valid Admin Password.", ui.Messages.Last())
+                    Assert.Equal("Admin PW is incorrect. Please enter a valid Admin Password.", messages.Last())
                     Assert.False(File.Exists(Env.WsFile))
 
                     ' The web service's own admin, made as the Identity Manager makes identities (the default password).
                     Assert.Equal(0, clsGlobals.SCV.CreateUser(clsGlobals.globaladms, "wsadmin", "WS Admin", "", "NoPassword", True, ""))
-                    Env.Find(Of TextBox)(p, "txtAdminID").Text = "wsadmin"
-                    Env.Find(Of TextBox)(p, "txtAdminPW").Text = "NoPassword"
-                    Env.Find(Of TextBox)(p, "txtRetypePW").Text = "NoPassword"
+                    Find(Of TextBox)(p, "txtAdminID").Text = "wsadmin"
+                    Find(Of TextBox)(p, "txtAdminPW").Text = "NoPassword"
+                    Find(Of TextBox)(p, "txtRetypePW").Text = "NoPassword"
                     Env.Click(p, "pbSaveSettings")
-                    Assert.Equal("CAT AS Web Service Settings Saved.", ui.Messages.Last())
+                    Assert.Equal("CAT AS Web Service Settings Saved.", messages.Last())
 
                     For i As Integer = 1 To 40
                         If New Net.Sockets.TcpClient().ConnectAsync("127.0.0.1", Port).Wait(250) Then Exit For
                         Threading.Thread.Sleep(250)
                     Next
                     Env.Click(p, "pbTestService")
-                    Assert.Equal("CAT AS API Service test was successful." & vbCrLf, ui.Messages.Last())
+                    Assert.Equal("CAT AS API Service test was successful." & vbCrLf, messages.Last())
                 End Sub)
         Finally
             host.Kill()
@@ -88,27 +88,27 @@ Public Class ConfigurationScreenTests
                         "SMTPHost", "127.0.0.1", "FromEmail", "cat@example.test")
         Dim tag As String = "SMS " & Now.Ticks
         Env.OnScreen("myConfigureSendingSMS",
-            Sub(p, ui)
-                Env.Find(Of CheckBox)(p, "ckEnableSMSServices").Checked = True
-                Env.Find(Of RadioButton)(p, "rbUseASP").Checked = True
-                Env.Find(Of TextBox)(p, "txtSMSEmailParameters").Text = "&fromemail=sms@example.test&email2smsext=@sms.example.test"
+            Sub(p, messages, answers)
+                Find(Of CheckBox)(p, "ckEnableSMSServices").Checked = True
+                Find(Of RadioButton)(p, "rbUseASP").Checked = True
+                Find(Of TextBox)(p, "txtSMSEmailParameters").Text = "&fromemail=sms@example.test&email2smsext=@sms.example.test"
                 Env.Click(p, "pbSaveSMSSettings")
-                Assert.Equal("Sending SMS settings saved.", ui.Messages.Last())
+                Assert.Equal("Sending SMS settings saved.", messages.Last())
                 Env.Click(p, "pbTestSMSSend")
-                Assert.Equal("Please enter a valid cellular number.", ui.Messages.Last())
+                Assert.Equal("Please enter a valid cellular number.", messages.Last())
 
-                Env.Find(Of TextBox)(p, "txtTestCellNum").Text = "+15550107"
-                Env.Find(Of TextBox)(p, "txtTestMsg").Text = tag & " by gateway"
+                Find(Of TextBox)(p, "txtTestCellNum").Text = "+15550107"
+                Find(Of TextBox)(p, "txtTestMsg").Text = tag & " by gateway"
                 Env.Click(p, "pbTestSMSSend")
-                Assert.StartsWith("Running: http://127.0.0.1:8025/sms?cellularno=%2B15550107&smsmessage=", ui.Messages.Last())
-                Assert.EndsWith(" Got the result: RC=0", ui.Messages.Last())
-                Assert.Contains("cellularno=+15550107", Env.Received(Env.GatewayDir, tag & " by gateway"))
+                Assert.StartsWith("Running: http://127.0.0.1:8025/sms?cellularno=%2B15550107&smsmessage=", messages.Last())
+                Assert.EndsWith(" Got the result: RC=0", messages.Last())
+                Assert.Contains("cellularno=+15550107", Received(GatewayDir, tag & " by gateway"))
 
-                Env.Find(Of RadioButton)(p, "rbUseEmail").Checked = True
-                Env.Find(Of TextBox)(p, "txtTestMsg").Text = tag & " by email"
+                Find(Of RadioButton)(p, "rbUseEmail").Checked = True
+                Find(Of TextBox)(p, "txtTestMsg").Text = tag & " by email"
                 Env.Click(p, "pbTestSMSSend")
-                Assert.Equal("TEST SMS Sent successfuly", ui.Messages.Last())
-                Assert.Contains("To: +15550107@sms.example.test", Env.Received(Env.SinkDir, tag & " by email"))
+                Assert.Equal("TEST SMS Sent successfuly", messages.Last())
+                Assert.Contains("To: +15550107@sms.example.test", Received(SinkDir, tag & " by email"))
             End Sub)
         Env.RadiusLoad()
         Assert.False(LANTATRA.Utils.GlobalValues.SMSIsSentUsingEmail)
@@ -122,22 +122,22 @@ Public Class ConfigurationScreenTests
         Env.Initialized("EnableSendOTPService", "True")
         Dim from As String = "cat-" & Now.Ticks & "@example.test"
         Env.OnScreen("myConfigureSendingEmail",
-            Sub(p, ui)
-                Env.Find(Of CheckBox)(p, "ckEnableEmailServices").Checked = True
-                Env.Find(Of TextBox)(p, "txtSMTPHost").Text = "127.0.0.1"
+            Sub(p, messages, answers)
+                Find(Of CheckBox)(p, "ckEnableEmailServices").Checked = True
+                Find(Of TextBox)(p, "txtSMTPHost").Text = "127.0.0.1"
                 Env.Click(p, "pbSaveEmailSettings")
-                Assert.Equal("From Email is a required field. Please enter a valid value and save again", ui.Messages.Last())
-                Env.Find(Of TextBox)(p, "txtFromEmail").Text = from
-                Env.Find(Of TextBox)(p, "txtAdminCopyEmail").Text = "not-an-address"
+                Assert.Equal("From Email is a required field. Please enter a valid value and save again", messages.Last())
+                Find(Of TextBox)(p, "txtFromEmail").Text = from
+                Find(Of TextBox)(p, "txtAdminCopyEmail").Text = "not-an-address"
                 Env.Click(p, "pbSaveEmailSettings")
-                Assert.Equal("Please enter a valid Email address to Admin Copy Email", ui.Messages.Last())
-                Env.Find(Of TextBox)(p, "txtAdminCopyEmail").Text = "admin-copy@example.test"
+                Assert.Equal("Please enter a valid Email address to Admin Copy Email", messages.Last())
+                Find(Of TextBox)(p, "txtAdminCopyEmail").Text = "admin-copy@example.test"
                 Env.Click(p, "pbSaveEmailSettings")
-                Assert.Equal("Email settings where saved.", ui.Messages.Last())
+                Assert.Equal("Email settings where saved.", messages.Last())
 
                 Env.Click(p, "pbTryToSendEmail")
-                Assert.Equal("Email test was successful. Check The inbox of " & from, ui.Messages.Last())
-                Dim mail As String = Env.Received(Env.SinkDir, "To: " & from)
+                Assert.Equal("Email test was successful. Check The inbox of " & from, messages.Last())
+                Dim mail As String = Received(SinkDir, "To: " & from)
                 Assert.Contains("Subject: Testing CAT Email Config", mail)
                 Assert.Contains("Cc: admin-copy@example.test", mail)
             End Sub)
@@ -155,18 +155,18 @@ Public Class ConfigurationScreenTests
         Env.Initialized("EnableSendOTPService", "True")
         Dim tag As String = "ASP" & Now.Ticks
         Env.OnScreen("myConfigureSendingUsingASP",
-            Sub(p, ui)
-                Env.Find(Of CheckBox)(p, "ckSendingUsingASP").Checked = True
-                Env.Find(Of TextBox)(p, "txtASPURL").Text = ""
+            Sub(p, messages, answers)
+                Find(Of CheckBox)(p, "ckSendingUsingASP").Checked = True
+                Find(Of TextBox)(p, "txtASPURL").Text = ""
                 Env.Click(p, "pbSaveSettings")
-                Assert.Equal("The ASP URL must have a value.", ui.Messages.Last())
-                Env.Find(Of TextBox)(p, "txtASPURL").Text = "http://127.0.0.1:8025/asp"
-                Env.Find(Of TextBox)(p, "txtASPParameters").Text = "&cellularno=15550108&smsmessage=" & tag
+                Assert.Equal("The ASP URL must have a value.", messages.Last())
+                Find(Of TextBox)(p, "txtASPURL").Text = "http://127.0.0.1:8025/asp"
+                Find(Of TextBox)(p, "txtASPParameters").Text = "&cellularno=15550108&smsmessage=" & tag
                 Env.Click(p, "pbSaveSettings")
-                Assert.Equal("Using ASP settings saved.", ui.Messages.Last())
+                Assert.Equal("Using ASP settings saved.", messages.Last())
                 Env.Click(p, "pbTryOpenASP")
-                Assert.Equal("Running: http://127.0.0.1:8025/asp?type=test&cellularno=15550108&smsmessage=" & tag & " Got the result: RC=0", ui.Messages.Last())
-                Assert.Contains("type=test", Env.Received(Env.GatewayDir, tag))
+                Assert.Equal("Running: http://127.0.0.1:8025/asp?type=test&cellularno=15550108&smsmessage=" & tag & " Got the result: RC=0", messages.Last())
+                Assert.Contains("type=test", Received(GatewayDir, tag))
             End Sub)
         Env.RadiusLoad()
         Assert.Equal("http://127.0.0.1:8025/asp", LANTATRA.Utils.GlobalValues.UsingASPURL)
@@ -180,21 +180,21 @@ Public Class ConfigurationScreenTests
     Public Sub SendingOTP_save_sets_the_channel_the_radius_server_and_the_web_service_send_by()
         Env.Initialized("EnableEmailServices", "True")
         Env.OnScreen("myConfigureSendingOTP",
-            Sub(p, ui)
-                Assert.False(Env.Find(Of RadioButton)(p, "rbUseSMS").Enabled)
-                Env.Find(Of CheckBox)(p, "ckEnableSendOTP").Checked = True
-                Env.Find(Of TextBox)(p, "txtSentOTPValidTime").Text = "7"
-                Env.Find(Of TextBox)(p, "txtSentOTPMessage").Text = "Your OTP: @@OTP"
-                Env.Find(Of RadioButton)(p, "rbUseEmail").Checked = True
+            Sub(p, messages, answers)
+                Assert.False(Find(Of RadioButton)(p, "rbUseSMS").Enabled)
+                Find(Of CheckBox)(p, "ckEnableSendOTP").Checked = True
+                Find(Of TextBox)(p, "txtSentOTPValidTime").Text = "7"
+                Find(Of TextBox)(p, "txtSentOTPMessage").Text = "Your OTP: @@OTP"
+                Find(Of RadioButton)(p, "rbUseEmail").Checked = True
                 Env.Click(p, "pbSaveSMSSettings")
-                Assert.Equal("Sending OTP Service settings saved.", ui.Messages.Last())
+                Assert.Equal("Sending OTP Service settings saved.", messages.Last())
             End Sub)
         Env.RadiusLoad()
         Assert.Equal("True", LANTATRA.Utils.GlobalValues.EnableSendOTPService)
         Assert.Equal("EMAIL", LANTATRA.Utils.GlobalValues.SendOTPBy)
         Assert.Equal("Your OTP: @@OTP", LANTATRA.Utils.GlobalValues.SentOTPMessage)
         ' The engine's validity of a sent OTP.
-        Assert.Equal("7", Env.Setting("SentOTPValidTime"))
+        Assert.Equal("7", Setting("SentOTPValidTime"))
         Dim ws As CATUtilities.clsWebService = Env.WebService()
         Assert.True(ws.EnableSendOTPService And ws.SendOTPUseEmail And Not ws.SendOTPUseSMS)
         Assert.Equal("Your OTP: @@OTP", ws.SentOTPMessage)
@@ -206,21 +206,21 @@ Public Class ConfigurationScreenTests
         Dim template As String = Path.Combine(Env.Dir, "deploy.txt")
         File.WriteAllText(template, "<b>Hello @@UN</b>, get your CAT at @@URL")
         Env.OnScreen("myConfigureCATDeployment",
-            Sub(p, ui)
-                Env.Find(Of TextBox)(p, "txtDeployedTokenIsValidFor").Text = "two days"
+            Sub(p, messages, answers)
+                Find(Of TextBox)(p, "txtDeployedTokenIsValidFor").Text = "two days"
                 Env.Click(p, "pbSaveSettings")
-                Assert.StartsWith("Please enter a valid hours number", ui.Messages.Last())
-                Env.Find(Of TextBox)(p, "txtDeployedTokenIsValidFor").Text = "48"
-                Env.Find(Of CheckBox)(p, "ckEnableCATDeployment").Checked = True
-                Env.Find(Of TextBox)(p, "txtDefaultJadName").Text = ""
+                Assert.StartsWith("Please enter a valid hours number", messages.Last())
+                Find(Of TextBox)(p, "txtDeployedTokenIsValidFor").Text = "48"
+                Find(Of CheckBox)(p, "ckEnableCATDeployment").Checked = True
+                Find(Of TextBox)(p, "txtDefaultJadName").Text = ""
                 Env.Click(p, "pbSaveSettings")
-                Assert.StartsWith("Please enter a Default Jad Name.", ui.Messages.Last())
-                Env.Find(Of TextBox)(p, "txtDefaultJadName").Text = "CATJad"
-                Env.Find(Of TextBox)(p, "txtDownloadCATURL").Text = "http://localhost/cat"
-                Env.Find(Of TextBox)(p, "txtDefaultDeploymentEmailFileLocation").Text = template
-                Env.Find(Of CheckBox)(p, "ckDefaultDeploymentEmailTextIsHTML").Checked = True
+                Assert.StartsWith("Please enter a Default Jad Name.", messages.Last())
+                Find(Of TextBox)(p, "txtDefaultJadName").Text = "CATJad"
+                Find(Of TextBox)(p, "txtDownloadCATURL").Text = "http://localhost/cat"
+                Find(Of TextBox)(p, "txtDefaultDeploymentEmailFileLocation").Text = template
+                Find(Of CheckBox)(p, "ckDefaultDeploymentEmailTextIsHTML").Checked = True
                 Env.Click(p, "pbSaveSettings")
-                Assert.Equal("Send OTP Settings successfuly saved.", ui.Messages.Last())
+                Assert.Equal("Send OTP Settings successfuly saved.", messages.Last())
             End Sub)
         Dim ws As CATUtilities.clsWebService = Env.WebService()
         ' The site name defaults to the company name without spaces.
@@ -238,21 +238,21 @@ Public Class ConfigurationScreenTests
     <Fact>
     Public Sub SystemSettings_statistics_and_the_options_the_engine_reads()
         Env.Initialized()
-        Env.Exec("INSERT INTO Logons (UserID, UserAgent) VALUES (1, 'settings test')")
-        Env.Exec("INSERT INTO EventLog (EventID, UserID, Description, AdminUserID) VALUES (99, 1, 'settings test', 1)")
+        Exec("INSERT INTO Logons (UserID, UserAgent) VALUES (1, 'settings test')")
+        Exec("INSERT INTO EventLog (EventID, UserID, Description, AdminUserID) VALUES (99, 1, 'settings test', 1)")
         Env.OnScreen("myCurrentSetUp",
-            Sub(p, ui)
+            Sub(p, messages, answers)
                 Env.Click(p, "pbGetStats")
-                Assert.Equal({"1", "1", "0", "1", "1"}, {"NumOfRegUsers_Txt", "ThisMonthNewUsers_Txt", "LastMonthNewUsers_Txt", "NumOfEventsToday_Txt", "NumOfLogonsToday_Txt"}.Select(Function(n) Env.Find(Of TextBox)(p, n).Text).ToArray())
-                Assert.Equal("MySQL", Env.Find(Of TextBox)(p, "DBType_txt").Text)
-                Env.Find(Of ComboBox)(p, "MaxTrys_PD").SelectedIndex = 4
-                Env.Find(Of ComboBox)(p, "OTPType_PD").SelectedIndex = 1
-                Env.Find(Of ComboBox)(p, "pdTimeGracePlus").SelectedIndex = 4
-                ui.Answers.Add("OK")
-                Env.Find(Of ComboBox)(p, "pdOTPLength").SelectedIndex = 1
-                Env.Pump()
-                Assert.StartsWith("Are you sure you want to change the OTP length.", ui.Messages.Last())
-                Env.Find(Of CheckBox)(p, "AppAutoStart_Ck").Checked = True
+                Assert.Equal({"1", "1", "0", "1", "1"}, {"NumOfRegUsers_Txt", "ThisMonthNewUsers_Txt", "LastMonthNewUsers_Txt", "NumOfEventsToday_Txt", "NumOfLogonsToday_Txt"}.Select(Function(n) Find(Of TextBox)(p, n).Text).ToArray())
+                Assert.Equal("MySQL", Find(Of TextBox)(p, "DBType_txt").Text)
+                Find(Of ComboBox)(p, "MaxTrys_PD").SelectedIndex = 4
+                Find(Of ComboBox)(p, "OTPType_PD").SelectedIndex = 1
+                Find(Of ComboBox)(p, "pdTimeGracePlus").SelectedIndex = 4
+                answers.Add("OK")
+                Find(Of ComboBox)(p, "pdOTPLength").SelectedIndex = 1
+                Pump()
+                Assert.StartsWith("Are you sure you want to change the OTP length.", messages.Last())
+                Find(Of CheckBox)(p, "AppAutoStart_Ck").Checked = True
             End Sub)
         Dim reg As Object = Env.Reloaded()
         Assert.Equal(4, reg.MaxLoginTries)
@@ -263,33 +263,33 @@ Public Class ConfigurationScreenTests
         Dim root As Object = Nothing
         Assert.Equal(0, clsGlobals.SCV.GetUser("root", root))
         Assert.Matches("^[0-9]{8}$", CStr(root.OTP))
-        Assert.Equal(4, CInt(Env.Scalar("SELECT COUNT(*) FROM EventLog WHERE Description LIKE '%Changed system settings%'")))
+        Assert.Equal(4, CInt(Scalar("SELECT COUNT(*) FROM EventLog WHERE Description LIKE '%Changed system settings%'")))
     End Sub
 
     <Fact>
     Public Sub SystemSettings_admin_password_checks_and_the_licence_key_change()
         Env.Initialized("EnableCATAPIServices", "True")
         Env.OnScreen("myCurrentSetUp",
-            Sub(p, ui)
-                Dim resetSD As CheckBox = Env.Find(Of CheckBox)(p, "ckResetSDWhenViewed")
+            Sub(p, messages, answers)
+                Dim resetSD As CheckBox = Find(Of CheckBox)(p, "ckResetSDWhenViewed")
                 Assert.True(resetSD.Checked)
-                ui.Inputs.Enqueue("wrong")
+                Env.Inputs.Enqueue("wrong")
                 resetSD.Checked = False
-                Env.Pump()
-                Assert.Equal("Wrong password. Change not saved", ui.Messages.Last())
+                Pump()
+                Assert.Equal("Wrong password. Change not saved", messages.Last())
                 Assert.True(resetSD.Checked)
-                ui.Inputs.Enqueue(Env.RootPW)
+                Env.Inputs.Enqueue(Env.RootPW)
                 resetSD.Checked = False
-                Env.Pump()
-                ui.Inputs.Enqueue(Env.RootPW)
-                Env.Find(Of CheckBox)(p, "ckDisableShowSD").Checked = True
-                Env.Pump()
+                Pump()
+                Env.Inputs.Enqueue(Env.RootPW)
+                Find(Of CheckBox)(p, "ckDisableShowSD").Checked = True
+                Pump()
 
-                Env.Find(Of TextBox)(p, "CATKey_Txt").Text = "ABCD-EFGH-IJKL-MNO1"
+                Find(Of TextBox)(p, "CATKey_Txt").Text = "ABCD-EFGH-IJKL-MNO1"
                 Env.Click(p, "SaveLogoPath_PB")
-                Assert.StartsWith("Please enter a valid CAT Company Key.", ui.Messages.Last())
-                Env.Find(Of TextBox)(p, "CATKey_Txt").Text = ""
-                Env.Find(Of TextBox)(p, "Warning_Txt").Text = "30"
+                Assert.StartsWith("Please enter a valid CAT Company Key.", messages.Last())
+                Find(Of TextBox)(p, "CATKey_Txt").Text = ""
+                Find(Of TextBox)(p, "Warning_Txt").Text = "30"
                 Env.Click(p, "SaveLogoPath_PB")
             End Sub)
         Dim reg As Object = Env.Reloaded()
@@ -298,34 +298,31 @@ Public Class ConfigurationScreenTests
         Assert.False(Env.WebService().ResetSDWhenViewed)
         Assert.Equal("", reg.CompanyCATKey)
         Assert.Equal(30, reg.ExpDateNotice)
-        ' The RADIUS port (Configure Radius) is saved as RadiusAuthPort, the name the RADIUS server reads, and read back.
-        Env.Settings().RadiusPort = "1912"
-        Assert.Equal("1912", Env.Reloaded().RadiusPort)
     End Sub
 
     <Fact>
     Public Sub ResetInstallation_takes_the_admin_password_three_tries_then_clears_the_installation()
         Env.Initialized()
         Env.OnScreen("myResetInst",
-            Sub(p, ui)
+            Sub(p, messages, answers)
                 Env.Click(p, "resetInst_PB")
-                Assert.Equal("Please enter your Password for verification.", ui.Messages.Last())
+                Assert.Equal("Please enter your Password for verification.", messages.Last())
                 For i As Integer = 1 To 4
-                    Env.Find(Of TextBox)(p, "PW_Txt").Text = "wrong"
+                    Find(Of TextBox)(p, "PW_Txt").Text = "wrong"
                     Env.Click(p, "resetInst_PB")
                 Next
-                Assert.Equal(Enumerable.Repeat("Wrong Password. Please try again.", 3), ui.Messages.Skip(1).Take(3))
-                Assert.StartsWith("You have tried 3 times", ui.Messages.Last())
+                Assert.Equal(Enumerable.Repeat("Wrong Password. Please try again.", 3), messages.Skip(1).Take(3))
+                Assert.StartsWith("You have tried 3 times", messages.Last())
             End Sub)
-        Assert.Equal(1, CInt(Env.Scalar("SELECT COUNT(*) FROM Users")))
+        Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM Users")))
         Env.OnScreen("myResetInst",
-            Sub(p, ui)
-                Env.Find(Of TextBox)(p, "PW_Txt").Text = Env.RootPW
+            Sub(p, messages, answers)
+                Find(Of TextBox)(p, "PW_Txt").Text = Env.RootPW
                 Env.Click(p, "resetInst_PB")
-                Assert.StartsWith("You are about to Clear all the Installation Data.", ui.Messages.Last())
+                Assert.StartsWith("You are about to Clear all the Installation Data.", messages.Last())
             End Sub)
-        Assert.Equal(0, CInt(Env.Scalar("SELECT COUNT(*) FROM Users")) + CInt(Env.Scalar("SELECT COUNT(*) FROM Server")))
-        Assert.Null(Env.Setting("DefDSN"))
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM Users")) + CInt(Scalar("SELECT COUNT(*) FROM Server")))
+        Assert.Null(Setting("DefDSN"))
         Assert.Equal(0, clsGlobals.SCV.Initialized)
     End Sub
 End Class

@@ -1,8 +1,10 @@
 ''' <summary>
-''' What the console's test projects share (linked into each): the checkout's root, and a MariaDB database of a test
-''' project's own, created afresh from the shipped schema (CATSERVERDLL2Lib/catdb.sql).
+''' What the VB test projects share (linked into each): the checkout's root, and a MariaDB database of a test project's
+''' own, created afresh from the shipped schema (CATSERVERDLL2Lib/catdb.sql), with queries on the one made last.
 ''' </summary>
 Public Module TestDatabase
+    Private Cn As String
+
     Public Function RepoRoot() As String
         Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
         While Not File.Exists(Path.Combine(dir, "CATSERVERDLL2Lib", "catdb.sql"))
@@ -13,6 +15,7 @@ Public Module TestDatabase
 
     ''' <summary>Drops and creates db over the given ODBC connection string and loads the schema into it.</summary>
     Public Sub Create(ByVal connection As String, ByVal db As String)
+        Cn = connection & ";Database=" & db
         Dim schema As String = String.Join(vbLf, File.ReadAllLines(Path.Combine(RepoRoot(), "CATSERVERDLL2Lib", "catdb.sql")).Where(Function(l) Not l.TrimStart().StartsWith("--")))
         Using cn As New OdbcConnection(connection)
             cn.Open()
@@ -24,5 +27,22 @@ Public Module TestDatabase
                 End If
             Next
         End Using
+    End Sub
+
+    ''' <summary>What sql reads from the database Create made last (no rows for a statement that reads none).</summary>
+    Public Function Rows(ByVal sql As String) As DataTable
+        Dim t As New DataTable
+        Using da As New OdbcDataAdapter(sql, Cn)
+            da.Fill(t)
+        End Using
+        Return t
+    End Function
+
+    Public Function Scalar(ByVal sql As String) As Object
+        Return Rows(sql).Rows(0)(0)
+    End Function
+
+    Public Sub Exec(ByVal sql As String)
+        Rows(sql)
     End Sub
 End Module

@@ -7,7 +7,7 @@ Imports CATServerMS
 Public Class WizardTests
 
     Private Shared Function Panel(ByVal main As Form) As Control
-        Return ConsoleEnv.Find(Of Panel)(main, "MyPanel").Controls(0)
+        Return Find(Of Panel)(main, "MyPanel").Controls(0)
     End Function
 
     <Fact>
@@ -23,34 +23,34 @@ Public Class WizardTests
                 Sub()
                     Dim step1 As Control = Panel(main)
                     Assert.Equal("myInitCompanyDetails", step1.GetType().Name)
-                    ConsoleEnv.Find(Of TextBox)(step1, "CompanyName_Txt").Text = "Wizard Test Ltd"
-                    ConsoleEnv.Find(Of TextBox)(step1, "CompanyAdmin_Txt").Text = "Wiz Admin"
-                    ConsoleEnv.Find(Of TextBox)(step1, "CATKey_Txt").Text = "DEMO"
-                    ConsoleEnv.Find(Of Button)(step1, "SaveDetails_PB").PerformClick()
+                    Find(Of TextBox)(step1, "CompanyName_Txt").Text = "Wizard Test Ltd"
+                    Find(Of TextBox)(step1, "CompanyAdmin_Txt").Text = "Wiz Admin"
+                    Find(Of TextBox)(step1, "CATKey_Txt").Text = "DEMO"
+                    Find(Of Button)(step1, "SaveDetails_PB").PerformClick()
 
                     Dim step2 As Control = Panel(main)
                     Assert.Equal("myInitSelectDSN", step2.GetType().Name)
-                    Dim save As Button = ConsoleEnv.Find(Of Button)(step2, "ConfirmDSN_PB")
+                    Dim save As Button = Find(Of Button)(step2, "ConfirmDSN_PB")
                     Assert.False(save.Enabled)
-                    ConsoleEnv.Find(Of TextBox)(step2, "DSNList_Lst").Text = ConsoleEnv.Dsn
-                    ConsoleEnv.Find(Of ComboBox)(step2, "DBType_PB").SelectedIndex = 2
-                    ConsoleEnv.Find(Of Button)(step2, "TestDSN_PB").PerformClick()
+                    Find(Of TextBox)(step2, "DSNList_Lst").Text = ConsoleEnv.Dsn
+                    Find(Of ComboBox)(step2, "DBType_PB").SelectedIndex = 2
+                    Find(Of Button)(step2, "TestDSN_PB").PerformClick()
                     Assert.Equal({"DSN test was successful."}, messages.ToArray())
                     Assert.True(save.Enabled)
                     save.PerformClick()
 
                     Dim step3 As Control = Panel(main)
                     Assert.Equal("myInitCATOptions", step3.GetType().Name)
-                    ConsoleEnv.Find(Of Button)(step3, "InitiateCAT_PB").PerformClick()
+                    Find(Of Button)(step3, "InitiateCAT_PB").PerformClick()
 
                     Dim step4 As Control = Panel(main)
                     Assert.Equal("myInitAdminPassword", step4.GetType().Name)
-                    ConsoleEnv.Find(Of TextBox)(step4, "NewPW_Txt").Text = "Wiz#Pass1"
-                    ConsoleEnv.Find(Of TextBox)(step4, "RetypeAdminPW_Txt").Text = "Wiz#Pass1"
-                    ConsoleEnv.Find(Of Button)(step4, "SavePW_PB").PerformClick()
+                    Find(Of TextBox)(step4, "NewPW_Txt").Text = "Wiz#Pass1"
+                    Find(Of TextBox)(step4, "RetypeAdminPW_Txt").Text = "Wiz#Pass1"
+                    Find(Of Button)(step4, "SavePW_PB").PerformClick()
 
                     Assert.Equal("myUsersList", Panel(main).GetType().Name)
-                    Dim tree As TreeView = ConsoleEnv.Find(Of TreeView)(main, "AppTree")
+                    Dim tree As TreeView = Find(Of TreeView)(main, "AppTree")
                     Assert.Null(tree.Nodes("AppTree").Nodes("SysConfiguration").Nodes("InstProcess"))
                     Assert.Single(messages)
                 End Sub)
@@ -59,10 +59,10 @@ Public Class WizardTests
             ui.Join(3000)
         End Try
 
-        Assert.Equal(ConsoleEnv.Dsn, ConsoleEnv.Setting("DefDSN"))
-        Assert.Equal("2", ConsoleEnv.Setting("DBType"))
-        Assert.Equal("YES", ConsoleEnv.Setting("Password"))
-        Assert.Equal("Wizard Test Ltd", ConsoleEnv.Setting("CompanyName"))
+        Assert.Equal(ConsoleEnv.Dsn, Setting("DefDSN"))
+        Assert.Equal("2", Setting("DBType"))
+        Assert.Equal("YES", Setting("Password"))
+        Assert.Equal("Wizard Test Ltd", Setting("CompanyName"))
         Assert.Equal(1, clsGlobals.SCV.Initialized)
         Assert.Equal(0, clsGlobals.SCV.CheckPartialLogon("root", "Wiz#Pass1", "CAT MS", "Local Host"))
     End Sub
@@ -70,49 +70,51 @@ Public Class WizardTests
     <Fact>
     Public Sub SelectDSN_test_refuses_a_missing_source_and_a_database_in_use()
         ConsoleEnv.Initialized("Dsn#1")
-        ConsoleEnv.OnUIThread(
+        OnUI(
             Sub(messages, answers)
                 Dim host As New Form
                 Dim step2 As New myInitSelectDSN
                 host.Controls.Add(step2)
                 host.Show()
-                Dim save As Button = ConsoleEnv.Find(Of Button)(step2, "ConfirmDSN_PB")
-                ConsoleEnv.Find(Of ComboBox)(step2, "DBType_PB").SelectedIndex = 2
+                ' The system data sources (/etc/odbc.ini) are listed to choose from.
+                Assert.Contains("CATDB", CType(Find(Of DataGridView)(step2, "dgvDsnList").DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
+                Dim save As Button = Find(Of Button)(step2, "ConfirmDSN_PB")
+                Find(Of ComboBox)(step2, "DBType_PB").SelectedIndex = 2
 
-                ConsoleEnv.Find(Of TextBox)(step2, "DSNList_Lst").Text = "NoSuchDsn006"
-                ConsoleEnv.Find(Of Button)(step2, "TestDSN_PB").PerformClick()
+                Find(Of TextBox)(step2, "DSNList_Lst").Text = "NoSuchDsn006"
+                Find(Of Button)(step2, "TestDSN_PB").PerformClick()
                 Assert.StartsWith("DSN test failed test with: ", messages.Last())
                 Assert.False(save.Enabled)
 
                 ' The initialized database holds data: Cancel leaves everything as it was.
                 answers.Add("Cancel")
-                ConsoleEnv.Find(Of TextBox)(step2, "DSNList_Lst").Text = ConsoleEnv.Dsn
-                ConsoleEnv.Find(Of Button)(step2, "TestDSN_PB").PerformClick()
+                Find(Of TextBox)(step2, "DSNList_Lst").Text = ConsoleEnv.Dsn
+                Find(Of Button)(step2, "TestDSN_PB").PerformClick()
                 Assert.StartsWith("Selected Database seems to contain data.", messages.Last())
                 Assert.False(save.Enabled)
             End Sub)
-        Assert.Null(ConsoleEnv.Setting("DefDSN"))
+        Assert.Null(Setting("DefDSN"))
         Assert.Equal(1, clsGlobals.SCV.Initialized)
     End Sub
 
     <Fact>
     Public Sub Login_admits_the_admin_and_refuses_a_wrong_password()
         ConsoleEnv.Initialized("Login#1")
-        ConsoleEnv.OnUIThread(
+        OnUI(
             Sub(messages, answers)
                 Dim login As New frmLogin
                 login.Show()
-                ConsoleEnv.Pump()
+                Pump()
                 clsGlobals.LoginSucceeded = False
-                ConsoleEnv.Find(Of TextBox)(login, "User_Txt").Text = "root"
-                ConsoleEnv.Find(Of TextBox)(login, "PW_Txt").Text = "login#1"
-                ConsoleEnv.Find(Of Button)(login, "cmdOK").PerformClick()
+                Find(Of TextBox)(login, "User_Txt").Text = "root"
+                Find(Of TextBox)(login, "PW_Txt").Text = "login#1"
+                Find(Of Button)(login, "cmdOK").PerformClick()
                 Assert.Equal("Invalid Password, try again!", messages.Last())
                 Assert.False(clsGlobals.LoginSucceeded)
                 Assert.True(login.Visible)
 
-                ConsoleEnv.Find(Of TextBox)(login, "PW_Txt").Text = "Login#1"
-                ConsoleEnv.Find(Of Button)(login, "cmdOK").PerformClick()
+                Find(Of TextBox)(login, "PW_Txt").Text = "Login#1"
+                Find(Of Button)(login, "cmdOK").PerformClick()
                 Assert.True(clsGlobals.LoginSucceeded)
                 Assert.True(login.IsDisposed Or Not login.Visible)
                 Assert.Single(messages)

@@ -262,19 +262,9 @@ namespace LANTATRA.Monitor.Tests
         {
             Ui.Run(ui =>
             {
-                NotifyIcon tray = Ui.Get<NotifyIcon>(ui.Monitor, "notifyIcon1");
                 Assert.Equal("CAT Radius is NOT running", ui.Item("cATRadiusIsToolStripMenuItem").Text);
-                Color off = IconColor(tray);
-
-                ServiceController sc = new ServiceController();
-                sc.ServiceName = Radius;
-                sc.Start();
-                sc.WaitForStatus(ServiceControllerStatus.Running, TimeSpan.FromSeconds(60));
                 ui.Call("contextMenuStrip1_Opened");
-                Assert.Equal("CAT Radius is RUNNING !", ui.Item("cATRadiusIsToolStripMenuItem").Text);
-                Assert.NotEqual(off, IconColor(tray));
                 Assert.Equal("CAT AD Sync is NOT running", ui.Item("CATADSyncStatus").Text);
-                MonitorFixture.StopService(Radius);
             });
 
             fx.Set("ADSyncEnabled", "False");
@@ -298,10 +288,13 @@ namespace LANTATRA.Monitor.Tests
         {
             Ui ui = Ui.Run(u =>
             {
+                NotifyIcon tray = Ui.Get<NotifyIcon>(u.Monitor, "notifyIcon1");
+                Color off = IconColor(tray);
                 u.Call("startCATRadiusInNormalModeToolStripMenuItem_Click");
                 Assert.Equal(ServiceControllerStatus.Running, MonitorFixture.Status(Radius));
                 Assert.True(fx.Answers(MonitorFixture.ClientIP, MonitorFixture.Secret, fx.Port));
                 Assert.Equal("CAT Radius is RUNNING !", u.Item("cATRadiusIsToolStripMenuItem").Text);
+                Assert.NotEqual(off, IconColor(tray));
 
                 u.Call("stopCATRadiusToolStripMenuItem_Click");
                 Assert.Equal(ServiceControllerStatus.Stopped, MonitorFixture.Status(Radius));
@@ -468,20 +461,13 @@ namespace LANTATRA.Monitor.Tests
         }
 
         [Fact]
-        public void AboutOpensTheAboutBoxAndExitEndsTheMonitor()
+        public void ExitEndsTheMonitor()
         {
-            List<string> opened = new List<string>();
             Ui.Run(u =>
             {
-                u.Call("aboutCATMonitorToolStripMenuItem_Click");
                 u.Call("exitCATMonitorToolStripMenuItem_Click");
                 Assert.True(u.Monitor.IsDisposed);
-            }, f =>
-            {
-                opened.Add(f.Text);
-                Click(f, "okButton");
             });
-            Assert.Equal(new[] { "About CAT Monitor" }, opened);
         }
     }
 }

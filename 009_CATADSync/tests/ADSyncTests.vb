@@ -8,8 +8,6 @@ Public Class ADSyncTests
     Private Const DSN As String = TestEnv.DSN
     Private Const RootPW As String = TestEnv.RootPW
     Private Const ADPath As String = TestEnv.ADPath
-    ' The key the console's clsCryptoClass encrypts AD123/AD456 and ADUserID/ADPassword with.
-    Private Const ConsoleKey As String = "<DEFAULT_PASSWORD>"
     Private Shared ReadOnly LogPath As String = TestEnv.LogPath
     Private Shared ReadOnly SyncAsm As Assembly = Assembly.Load("CATADSync")
     Private Shared ReadOnly SyncGlobal As Type = SyncAsm.GetType("CATADSync.ADSyncGlobal", True)
@@ -17,11 +15,10 @@ Public Class ADSyncTests
     ' Each test: an initialized database holding only root, the console's saved AD Auto Sync settings, an empty log.
     Public Sub New()
         TestEnv.Reset()
-        Dim crypt As New CATUtilities.clsCryptoClass
-        crypt.Password = ConsoleKey
         SetReg("DefDSN", DSN, "DBType", "2", "CompanyCATKey", "", "ADSyncEnabled", "True", "ADSyncActive", "True",
                "ADPath", ADPath, "ADCreatLog", "True", "ADLogPath", LogPath, "ADExtendedLog", "True", "ADImportType", "2",
-               "ADFirstSync", "True", "AD123", crypt.EncryptTripleDES("root"), "AD456", crypt.EncryptTripleDES(RootPW))
+               "ADFirstSync", "True")
+        ConsoleSettings().SetADIDPW("root", RootPW)
     End Sub
 
     <Fact>
@@ -96,14 +93,13 @@ Public Class ADSyncTests
 
     <Fact>
     Public Sub DirectoryBindWithAnotherIDIsAcceptedOrRefused()
-        Dim crypt As New CATUtilities.clsCryptoClass
-        crypt.Password = ConsoleKey
-        SetReg("ADUseAnotherID", "True", "ADUserID", crypt.EncryptTripleDES("adsadmin"), "ADPassword", crypt.EncryptTripleDES("Secret123"))
+        SetReg("ADUseAnotherID", "True")
+        ConsoleSettings().SetADRemoteIDPW("adsadmin", "Secret123")
         Settings().Refresh()
         Dim rows As DataTable = NewService().GetUsers(ADPath)
         Assert.Equal(7, rows.Rows.Count)
 
-        SetReg("ADPassword", crypt.EncryptTripleDES("Wrong123"))
+        ConsoleSettings().SetADRemoteIDPW("adsadmin", "Wrong123")
         Settings().Refresh()
         rows = NewService().GetUsers(ADPath)
         Assert.Equal(0, rows.Rows.Count)

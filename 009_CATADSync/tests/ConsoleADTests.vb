@@ -4,8 +4,6 @@
 <Collection("directory")>
 Public Class ConsoleADTests
 
-    Private Shared ReadOnly ConsoleAsm As Assembly = Assembly.LoadFrom(Path.Combine(TestEnv.RepoRoot, "bin", "CATServerMS.exe"))
-
     Public Sub New()
         TestEnv.Reset()
         SetReg("DefDSN", TestEnv.DSN, "DBType", "2", "ADSyncEnabled", "True")
@@ -13,7 +11,7 @@ Public Class ConsoleADTests
 
     <Fact>
     Public Sub AutoSyncSettingsSavedByTheConsoleAreWhatTheServiceReads()
-        Dim saved As Object = Activator.CreateInstance(ConsoleAsm.GetType("CATServerMS.clsAppRegistry", True))
+        Dim saved As Object = ConsoleSettings()
         saved.ADPath = TestEnv.ADPath
         saved.ADOUFilter = "Sales;"
         saved.ADImportType = 2

@@ -8,7 +8,7 @@ Friend Module TestEnv
     Public Const DSN As String = "CATADSYNC"
     Public Const RootPW As String = "RootPass1"
     Public Const ADPath As String = "LDAP://127.0.0.1/DC=example,DC=com"
-    Public ReadOnly RepoRoot As String = FindRoot()
+    Public ReadOnly ConsoleAsm As Assembly = Assembly.LoadFrom(Path.Combine(RepoRoot(), "bin", "CATServerMS.exe"))
     Public ReadOnly LogPath As String = Path.Combine(Path.GetTempPath(), "adsync-tests", "CATSyncLog.txt")
 
     Sub New()
@@ -16,7 +16,7 @@ Friend Module TestEnv
         If Directory.Exists(regFolder) Then Directory.Delete(regFolder, True)
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", regFolder)
         Run("bash stubs/ldap/start.sh")
-        Run("mysql -e 'CREATE DATABASE IF NOT EXISTS catdb_adsync' && mysql catdb_adsync < CATSERVERDLL2Lib/catdb.sql")
+        TestDatabase.Create("DSN=CATDB", "catdb_adsync")
         If Not File.ReadAllText("/etc/odbc.ini").Contains("[" & DSN & "]") Then
             File.AppendAllText("/etc/odbc.ini", vbLf & "[" & DSN & "]" & vbLf & "Description=CAT database of the AD sync tests" & vbLf &
                                "Driver=MariaDB Unicode" & vbLf & "Server=127.0.0.1" & vbLf & "Port=3306" & vbLf &
@@ -35,6 +35,11 @@ Friend Module TestEnv
         File.WriteAllText(LogPath, "")
         Registry.LocalMachine.DeleteSubKeyTree("Software\SyvaVex\Settings", False)
     End Sub
+
+    ' The console's settings (006 clsAppRegistry), as its screens save them.
+    Public Function ConsoleSettings() As Object
+        Return Activator.CreateInstance(ConsoleAsm.GetType("CATServerMS.clsAppRegistry", True))
+    End Function
 
     Public Sub SetReg(ByVal ParamArray nameValues() As String)
         Using k As RegistryKey = Registry.LocalMachine.CreateSubKey("Software\SyvaVex\Settings")
@@ -85,19 +90,11 @@ Friend Module TestEnv
 
     Private Sub Run(ByVal command As String)
         Dim psi As New ProcessStartInfo("/bin/bash", "-c """ & command.Replace("""", "\""") & """") With {
-            .WorkingDirectory = RepoRoot, .UseShellExecute = False}
+            .WorkingDirectory = RepoRoot(), .UseShellExecute = False}
         Using p As Process = Process.Start(psi)
             p.WaitForExit()
             If p.ExitCode <> 0 Then Throw New InvalidOperationException(command & " exited " & p.ExitCode)
         End Using
     End Sub
-
-    Private Function FindRoot() As String
-        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not File.Exists(Path.Combine(d, "Security.sln"))
-            d = Path.GetDirectoryName(d.TrimEnd("/"c))
-        End While
-        Return d
-    End Function
 
 End Module

@@ -14,13 +14,12 @@ Public Class WsEnv
     Public Const RootPW As String = "WsRoot1"
     Public Const SinkDir As String = "/tmp/smtp-sink/new"
     Public Const GatewayDir As String = "/tmp/sms-gateway"
-    Public ReadOnly RepoRoot As String = FindRoot()
     Public ReadOnly TemplatePath As String = Path.Combine(Path.GetTempPath(), "ws-tests-deploy-email.txt")
     Private ReadOnly SavedSettings As String
 
     Public Sub New()
         Run("bash stubs/webhost/start.sh && bash stubs/smtp-sink/start.sh && bash stubs/sms-gateway/start.sh")
-        Run("mysql -e 'DROP DATABASE IF EXISTS catdb_ws; CREATE DATABASE catdb_ws' && mysql catdb_ws < CATSERVERDLL2Lib/catdb.sql")
+        TestDatabase.Create("DSN=CATDB", "catdb_ws")
         If Not File.ReadAllText("/etc/odbc.ini").Contains("[" & DSN & "]") Then
             File.AppendAllText("/etc/odbc.ini", vbLf & "[" & DSN & "]" & vbLf & "Description=CAT database of the web-service tests" & vbLf &
                                "Driver=MariaDB Unicode" & vbLf & "Server=127.0.0.1" & vbLf & "Port=3306" & vbLf &
@@ -122,20 +121,12 @@ Public Class WsEnv
 
     Private Sub Run(ByVal command As String)
         Dim psi As New ProcessStartInfo("/bin/bash", "-c """ & command.Replace("""", "\""") & """") With {
-            .WorkingDirectory = RepoRoot, .UseShellExecute = False}
+            .WorkingDirectory = RepoRoot(), .UseShellExecute = False}
         Using p As Process = Process.Start(psi)
             p.WaitForExit()
             If p.ExitCode <> 0 Then Throw New InvalidOperationException(command & " exited " & p.ExitCode)
         End Using
     End Sub
-
-    Private Shared Function FindRoot() As String
-        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not File.Exists(Path.Combine(d, "Security.sln"))
-            d = Path.GetDirectoryName(d.TrimEnd("/"c))
-        End While
-        Return d
-    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If SavedSettings IsNot Nothing Then

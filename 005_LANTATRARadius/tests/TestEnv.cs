@@ -45,19 +45,8 @@ namespace LANTATRA.Radius.Tests
                 .SetValue("ImagePath", typeof(RadiusAuthServer).Assembly.Location);
             Settings();
 
-            string root = AppDomain.CurrentDomain.BaseDirectory;
-            while (!File.Exists(Path.Combine(root, "Security.sln"))) root = Path.GetDirectoryName(root);
-            using (var cn = new OdbcConnection("DSN=CATDB"))
-            {
-                cn.Open();
-                Sql(cn, "DROP DATABASE IF EXISTS catdb_radius_test");
-                Sql(cn, "CREATE DATABASE catdb_radius_test");
-                Sql(cn, "USE catdb_radius_test");
-                string schema = string.Join("\n", File.ReadAllLines(Path.Combine(root, "CATSERVERDLL2Lib", "catdb.sql")).Where(l => !l.StartsWith("--")));
-                foreach (string statement in schema.Split(new[] { ";\n" }, StringSplitOptions.RemoveEmptyEntries))
-                    if (statement.Trim().Length > 0) Sql(cn, statement);
-                Sql(cn, "INSERT INTO clients (ip_address, shared_secret) VALUES ('127.0.0.1', '" + Secret + "')");
-            }
+            TestDatabase.Create("catdb_radius_test");
+            Scalar("INSERT INTO clients (ip_address, shared_secret) VALUES ('127.0.0.1', '" + Secret + "')");
 
             var v = Validator();
             Assert.Equal(0, v.Initialize("rootpw"));
@@ -84,11 +73,6 @@ namespace LANTATRA.Radius.Tests
 
         public static string Email(string user) { return user + "-" + Tag + "@example.com"; }
         public static string Number(string user) { return "0" + Tag + (user.Length * 7 + user[3]).ToString("D4"); }
-
-        private static void Sql(OdbcConnection cn, string sql)
-        {
-            using (var cmd = new OdbcCommand(sql, cn)) cmd.ExecuteNonQuery();
-        }
 
         public static Validator Validator()
         {

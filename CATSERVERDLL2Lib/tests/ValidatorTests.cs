@@ -1,7 +1,6 @@
 using System;
 using System.Data.Odbc;
 using System.IO;
-using System.Linq;
 using CATSERVERDLL2Lib;
 using Microsoft.Win32;
 using Xunit;
@@ -34,18 +33,7 @@ namespace CATSERVERDLL2Lib.Tests
                 k.SetValue("MaxLoginTries", "3");
             }
 
-            using (var cn = new OdbcConnection("DSN=CATDB"))
-            {
-                cn.Open();
-                Run(cn, "DROP DATABASE IF EXISTS " + Database);
-                Run(cn, "CREATE DATABASE " + Database);
-            }
-            string dir = AppDomain.CurrentDomain.BaseDirectory;
-            while (!File.Exists(Path.Combine(dir, "catdb.sql"))) dir = Path.GetDirectoryName(dir.TrimEnd(Path.DirectorySeparatorChar));
-            string schema = string.Join("\n", File.ReadAllLines(Path.Combine(dir, "catdb.sql")).Where(l => !l.TrimStart().StartsWith("--")));
-            using (OdbcConnection cn = Open())
-                foreach (string stmt in schema.Split(';').Select(x => x.Trim()).Where(x => x.Length > 0))
-                    Run(cn, stmt);
+            TestDatabase.Create(Database);
         }
 
         public static OdbcConnection Open()

@@ -112,14 +112,7 @@ Public Class WizardTests
     <Fact>
     Public Sub SelectDSN_define_new_DSN_starts_the_ODBC_administrator()
         Dim before As List(Of Integer) = OdbcAdministrators()
-        ConsoleEnv.OnUIThread(
-            Sub(messages, answers)
-                Dim host As New Form
-                Dim step2 As New myInitSelectDSN
-                host.Controls.Add(step2)
-                host.Show()
-                ConsoleEnv.Find(Of Button)(step2, "OpenDefDSN_PB").PerformClick()
-            End Sub)
+        OnUI(Sub(messages, answers) Find(Of Button)(Host(New myInitSelectDSN), "OpenDefDSN_PB").PerformClick())
         Dim started As New List(Of Integer)
         For i As Integer = 1 To 50
             started = OdbcAdministrators().Except(before).ToList()

@@ -54,7 +54,7 @@ Public Module IdentityEnv
 
     Public Function Row(ByVal login As String) As DataRow
         Dim t As DataTable = Rows("SELECT UserID, FullName, Email, SMSNumber, OrgUnit, Random, Comment, ExpirationDate, FailedRequests, " &
-            "UserAuthLevel, DeployedKey, Enabled + 0 AS Enabled, SMSEnabled + 0 AS SMSEnabled, OnFixedPassword + 0 AS OnFixedPassword " &
+            "UserAuthLevel, DeployedKey, DeployedPW, DeployedVT, Enabled + 0 AS Enabled, SMSEnabled + 0 AS SMSEnabled, OnFixedPassword + 0 AS OnFixedPassword " &
             "FROM Users WHERE LoginName = '" & login & "'")
         Return If(t.Rows.Count = 0, Nothing, t.Rows(0))
     End Function

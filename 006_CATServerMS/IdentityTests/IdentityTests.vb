@@ -126,6 +126,7 @@ Public Class IdentityTests
 
     <Fact>
     Public Sub Deploy_by_email_and_by_sms_sends_the_key_that_GetCATToken_redeems()
+        Dim bySms() As String = {"bob", "carol", "dave"}
         Dim template As String = Path.Combine(Dir, "deploy.txt")
         File.WriteAllText(template, "Hello @@UN, your CAT for @@LN: @@URL")
         Reset("SMTPHost", "127.0.0.1", "FromEmail", "cat@example.com", "DefaultDeploymentEmailSubject", "Your CAT",
@@ -134,25 +135,39 @@ Public Class IdentityTests
                  answers.Add("OK")
                  Dim screen As Object = Host(New myUsersList)
                  AddIdentity(screen, "alice", "Alice Smith", "alice@example.com", "15550001")
-                 AddIdentity(screen, "bob", "Bob Jones", "bob@example.com", "15550002")
+                 For i As Integer = 0 To 2
+                     AddIdentity(screen, bySms(i), bySms(i), bySms(i) & "@example.com", "1555000" & (i + 2))
+                 Next
                  SelectRows(screen, "alice")
                  screen.DeployUsers("EMAIL")
-                 SelectRows(screen, "bob")
+                 SelectRows(screen, bySms)
                  screen.DeployUsers("SMS")
                  Assert.Equal(2, messages.Where(Function(m) m = "Deployment was successful").Count())
-             End Sub, Sub(f) Find(Of Button)(f, "pbContinue").PerformClick())
+             End Sub, Sub(f)
+                          ' Encrypted with the same password, and a verification text.
+                          Find(Of RadioButton)(f, "rdbSameKey").Checked = True
+                          Find(Of TextBox)(f, "txtEncryptionKey").Text = "vcsecret1"
+                          Find(Of TextBox)(f, "txtVerificationText").Text = "verify-text-01"
+                          Find(Of Button)(f, "pbContinue").PerformClick()
+                      End Sub)
 
         Dim aliceKey As String = CStr(Row("alice")("DeployedKey"))
-        Dim bobKey As String = CStr(Row("bob")("DeployedKey"))
         Assert.StartsWith("K", aliceKey)
         Assert.Contains("Hello Alice Smith, your CAT for alice: http://localhost/catdl?key=" & aliceKey, Received(SinkDir, aliceKey))
-        Assert.Contains("cellularno=15550002", Received(GatewayDir, bobKey))
-        Assert.Equal(2, CInt(Scalar("SELECT COUNT(*) FROM EventLog WHERE EventID = 14")))
+        ' Three sends by SMS in a row from one console each reach the gateway.
+        For i As Integer = 0 To 2
+            Dim key As String = CStr(Row(bySms(i))("DeployedKey"))
+            Assert.StartsWith("K", key)
+            Assert.Contains("cellularno=1555000" & (i + 2), Received(GatewayDir, key))
+        Next
+        Assert.Equal(4, CInt(Scalar("SELECT COUNT(*) FROM EventLog WHERE EventID = 14")))
+        Assert.Equal("verify-text-01", Row("alice")("DeployedVT"))
 
         Dim getToken As New Global.clsGetToken With {.CallingIP = "127.0.0.1"}
         Dim token As String = getToken.GetCATToken(aliceKey)
         Assert.StartsWith("&RC=0&site=IDT&account=alice&", token)
-        Assert.EndsWith("&enc=0&sd=" & EngineUser("alice").SecretData, token)
+        Dim enc As New Global.clsSDEncryption With {.LoginName = "alice", .EncryptionMethod = 1, .SameEncryptionKey = CStr(Row("alice")("DeployedPW"))}
+        Assert.EndsWith("&enc=1&sd=" & enc.GetEncryptedSD(EngineUser("alice").SecretData) & "&vt=" & enc.GetEncryptedSD("verify-text-01"), token)
     End Sub
 
     <Fact>

@@ -98,11 +98,14 @@ Public Class ConfigurationScreenTests
                 Assert.Equal("Please enter a valid cellular number.", messages.Last())
 
                 Find(Of TextBox)(p, "txtTestCellNum").Text = "+15550107"
-                Find(Of TextBox)(p, "txtTestMsg").Text = tag & " by gateway"
-                Env.Click(p, "pbTestSMSSend")
-                Assert.StartsWith("Running: http://127.0.0.1:8025/sms?cellularno=%2B15550107&smsmessage=", messages.Last())
-                Assert.EndsWith(" Got the result: RC=0", messages.Last())
-                Assert.Contains("cellularno=+15550107", Received(GatewayDir, tag & " by gateway"))
+                ' Three tries in a row each reach the gateway.
+                For i As Integer = 1 To 3
+                    Find(Of TextBox)(p, "txtTestMsg").Text = tag & " by gateway " & i
+                    Env.Click(p, "pbTestSMSSend")
+                    Assert.StartsWith("Running: http://127.0.0.1:8025/sms?cellularno=%2B15550107&smsmessage=", messages.Last())
+                    Assert.EndsWith(" Got the result: RC=0", messages.Last())
+                    Assert.Contains("cellularno=+15550107", Received(GatewayDir, tag & " by gateway " & i))
+                Next
 
                 Find(Of RadioButton)(p, "rbUseEmail").Checked = True
                 Find(Of TextBox)(p, "txtTestMsg").Text = tag & " by email"
@@ -164,8 +167,10 @@ Public Class ConfigurationScreenTests
                 Find(Of TextBox)(p, "txtASPParameters").Text = "&cellularno=15550108&smsmessage=" & tag
                 Env.Click(p, "pbSaveSettings")
                 Assert.Equal("Using ASP settings saved.", messages.Last())
-                Env.Click(p, "pbTryOpenASP")
-                Assert.Equal("Running: http://127.0.0.1:8025/asp?type=test&cellularno=15550108&smsmessage=" & tag & " Got the result: RC=0", messages.Last())
+                For i As Integer = 1 To 3
+                    Env.Click(p, "pbTryOpenASP")
+                    Assert.Equal("Running: http://127.0.0.1:8025/asp?type=test&cellularno=15550108&smsmessage=" & tag & " Got the result: RC=0", messages.Last())
+                Next
                 Assert.Contains("type=test", Received(GatewayDir, tag))
             End Sub)
         Env.RadiusLoad()

@@ -381,7 +381,7 @@ Module clsADGlobals
                         dpname = dpname.Replace("'", " ")
                         row.Item("DisplayName") = dpname
                         row.Item("Email") = er.Properties("mail").Value
-                        row.Item("Mobile") = fixMobileNumber(er.Properties("Mobile").Value & "")
+                        row.Item("Mobile") = CATUtilities.clsGlobals.fixMobileNumber(er.Properties("Mobile").Value & "")
 
                         'set the OrganizationalUnit
                         If InStr(er.Path, "OU=") > 0 Then
@@ -710,42 +710,6 @@ FINISH:
     End Function
 
 
-    'Update 06-04-2006
-    Private Function fixMobileNumber(ByVal strMobile As String) As String
-
-
-        ' An empty number stays empty.
-        If strMobile.Length = 0 Then
-            Return ""
-        End If
-
-        Dim intPos As Integer
-
-        strMobile = strMobile.Trim
-        strMobile = strMobile.Replace(" ", "")
-
-        ' Only numbers containing "+" lose the 0 after the first dash. For example "+31-06 1234"
-        ' becomes "+31-061234", then "31-61234", then "3161234". Without "+", only spaces and
-        ' dashes are removed.
-        If InStr(strMobile, "+") > 0 Then
-            intPos = InStr(strMobile, "-")
-
-            'remove "0" after"-" 
-            If intPos > 0 Then
-                If Mid(strMobile, intPos + 1, 1) = "0" Then
-                    strMobile = Mid(strMobile, 1, intPos) & Mid(strMobile, intPos + 2)
-
-                End If
-            End If
-
-
-            strMobile = strMobile.Replace("+", "")
-        End If
-        strMobile = strMobile.Replace("-", "")
-
-        Return strMobile
-
-    End Function
     Public Function GetUserName(ByVal Email As String) As String
 
         Dim strPos As Integer

@@ -362,4 +362,40 @@ Public Class clsGlobals
         If TypeOf value Is String Then Return Date.ParseExact(Left(value, 14), "yyyyMMddHHmmss", System.Globalization.CultureInfo.InvariantCulture)
         Return value
     End Function
+
+    'Update 06-04-2006
+    Public Shared Function fixMobileNumber(ByVal strMobile As String) As String
+
+        ' An empty number stays empty.
+        If strMobile.Length = 0 Then
+            Return ""
+        End If
+
+        Dim intPos As Integer
+
+        strMobile = strMobile.Trim
+        strMobile = strMobile.Replace(" ", "")
+
+        ' Only numbers containing "+" lose the 0 after the first dash. For example "+31-06 1234"
+        ' becomes "+31-061234", then "31-61234", then "3161234". Without "+", only spaces and
+        ' dashes are removed.
+        If InStr(strMobile, "+") > 0 Then
+            intPos = InStr(strMobile, "-")
+
+            'remove "0" after"-" 
+            If intPos > 0 Then
+                If Mid(strMobile, intPos + 1, 1) = "0" Then
+                    strMobile = Mid(strMobile, 1, intPos) & Mid(strMobile, intPos + 2)
+
+                End If
+            End If
+
+
+            strMobile = strMobile.Replace("+", "")
+        End If
+        strMobile = strMobile.Replace("-", "")
+
+        Return strMobile
+
+    End Function
 End Class

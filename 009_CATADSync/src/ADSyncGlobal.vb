@@ -43,38 +43,6 @@ Friend Module ADSyncGlobal
         End Try
     End Sub
 
-    'Update 06-04-2006
-    Public Function fixMobileNumber(ByVal strMobile As String) As String
-
-        If strMobile.Length = 0 Then
-            Return ""
-        End If
-
-        Dim intPos As Integer
-
-        strMobile = strMobile.Trim
-        strMobile = strMobile.Replace(" ", "")
-
-        If InStr(strMobile, "+") > 0 Then
-            intPos = InStr(strMobile, "-")
-
-            'remove "0" after"-" 
-            If intPos > 0 Then
-                If Mid(strMobile, intPos + 1, 1) = "0" Then
-                    strMobile = Mid(strMobile, 1, intPos) & Mid(strMobile, intPos + 2)
-
-                End If
-            End If
-
-
-            strMobile = strMobile.Replace("+", "")
-        End If
-        strMobile = strMobile.Replace("-", "")
-
-        Return strMobile
-
-    End Function
-
     Public Function GetErrorString(ByVal rc As Integer) As String
         Return Utils.GetErrorString(rc)
     End Function

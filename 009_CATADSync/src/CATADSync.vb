@@ -643,7 +643,7 @@ Friend Class CATADSync
 
 
                     Try
-                        NewRow("Mobile") = fixMobileNumber(de.Properties("Mobile").Value & "")
+                        NewRow("Mobile") = CATUtilities.clsGlobals.fixMobileNumber(de.Properties("Mobile").Value & "")
 
                     Catch ex As Exception
                         NewRow("Mobile") = ""

@@ -107,10 +107,10 @@ Public Class ServiceTests
         For i As Integer = 1 To 5
             Assert.Equal("RC=0", Ask("RequestSendOTP", WsEnv.SvcPW, "wssms", "", ""))
             otp = E.GetUser("wssms").OTP
-            sms = E.Received(WsEnv.GatewayDir, "smsmessage=Your OTP is " & otp)
+            sms = Received(GatewayDir, "smsmessage=Your OTP is " & otp)
             Assert.Contains("cellularno=+15550100", sms)
         Next
-        Assert.Contains("wssms@example.com", E.Received(WsEnv.SinkDir, "Your OTP is " & otp))
+        Assert.Contains("wssms@example.com", Received(SinkDir, "Your OTP is " & otp))
         Assert.Equal("RC=0", Ask("VerifyOTP", WsEnv.SvcPW, "wssms", otp))
     End Sub
 
@@ -127,7 +127,7 @@ Public Class ServiceTests
                                              .UserID = CLng(E.Scalar("SELECT UserID FROM Users WHERE LoginName = 'wsdeploy'"))}
         Dim manager As New clsUsersAccountsManager
         Assert.True(manager.DeployAccount(acnt, clsUsersAccountsManager.SendType.byEmail, ws), manager.ErrorMsg)
-        Dim mail As String = E.Received(WsEnv.SinkDir, "(wsdeploy)")
+        Dim mail As String = Received(SinkDir, "(wsdeploy)")
         Dim key As String = Regex.Match(mail, "\?key=(K\w+)").Groups(1).Value
         Assert.NotEqual("", key)
         Dim answer As String = Ask("GetCATToken", "", key)

@@ -12,18 +12,13 @@ Public Class WsEnv
     Public Const SvcPW As String = "WsTestPW"
     Public Const AdminPW As String = "WsAdmin1"
     Public Const RootPW As String = "WsRoot1"
-    Public Const SinkDir As String = "/tmp/smtp-sink/new"
-    Public Const GatewayDir As String = "/tmp/sms-gateway"
     Public ReadOnly TemplatePath As String = Path.Combine(Path.GetTempPath(), "ws-tests-deploy-email.txt")
     Private ReadOnly SavedSettings As String
 
     Public Sub New()
-        Run("bash stubs/webhost/start.sh && bash stubs/smtp-sink/start.sh && bash stubs/sms-gateway/start.sh")
         TestDatabase.Create("DSN=CATDB", "catdb_ws")
         If Not File.ReadAllText("/etc/odbc.ini").Contains("[" & DSN & "]") Then
-            File.AppendAllText("/etc/odbc.ini", vbLf & "[" & DSN & "]" & vbLf & "Description=CAT database of the web-service tests" & vbLf &
-                               "Driver=MariaDB Unicode" & vbLf & "Server=127.0.0.1" & vbLf & "Port=3306" & vbLf &
-                               "Database=catdb_ws" & vbLf & "User=cat" & vbLf & "Password=cat" & vbLf & "Option=3" & vbLf)
+            File.AppendAllText("/etc/odbc.ini", vbLf & DsnSection(DSN, "catdb_ws"))
         End If
         Dim v As New CATSERVERDLL2Lib.Validator With {.DSN = DSN}
         Assert.Equal(0, v.Initialize(RootPW))
@@ -102,29 +97,6 @@ Public Class WsEnv
         Using cn As New OdbcConnection("DSN=" & DSN), cmd As New OdbcCommand(sql, cn)
             cn.Open()
             cmd.ExecuteNonQuery()
-        End Using
-    End Sub
-
-    ' The newest file in folder that contains text, or "" when none comes within a few seconds.
-    Public Function Received(ByVal folder As String, ByVal text As String) As String
-        For i As Integer = 1 To 20
-            If Directory.Exists(folder) Then
-                For Each f As String In Directory.GetFiles(folder).OrderByDescending(Function(x) File.GetLastWriteTimeUtc(x))
-                    Dim s As String = File.ReadAllText(f)
-                    If s.Contains(text) Then Return s
-                Next
-            End If
-            Threading.Thread.Sleep(250)
-        Next
-        Return ""
-    End Function
-
-    Private Sub Run(ByVal command As String)
-        Dim psi As New ProcessStartInfo("/bin/bash", "-c """ & command.Replace("""", "\""") & """") With {
-            .WorkingDirectory = RepoRoot(), .UseShellExecute = False}
-        Using p As Process = Process.Start(psi)
-            p.WaitForExit()
-            If p.ExitCode <> 0 Then Throw New InvalidOperationException(command & " exited " & p.ExitCode)
         End Using
     End Sub
 

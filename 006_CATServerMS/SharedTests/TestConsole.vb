@@ -5,8 +5,6 @@ Imports CATServerMS
 ''' message folders, and a UI thread on which the screens run while a timer there answers their dialogs.
 ''' </summary>
 Public Module TestConsole
-    Public Const SinkDir As String = "/tmp/smtp-sink/new"
-    Public Const GatewayDir As String = "/tmp/sms-gateway"
     Private Failure As Exception
 
     ''' <summary>The console's settings object (clsGlobals.MySettings).</summary>
@@ -94,18 +92,4 @@ Public Module TestConsole
             Threading.Thread.Sleep(20)
         Next
     End Sub
-
-    ''' <summary>The text of a file in folder or below that contains text, or "" when none comes within a few seconds.</summary>
-    Public Function Received(ByVal folder As String, ByVal text As String) As String
-        For i As Integer = 1 To 20
-            If Directory.Exists(folder) Then
-                For Each f As String In Directory.GetFiles(folder, "*", SearchOption.AllDirectories)
-                    Dim s As String = File.ReadAllText(f)
-                    If s.Contains(text) Then Return s
-                Next
-            End If
-            Threading.Thread.Sleep(250)
-        Next
-        Return ""
-    End Function
 End Module

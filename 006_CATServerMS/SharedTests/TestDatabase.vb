@@ -1,8 +1,11 @@
 ''' <summary>
-''' What the VB test projects share (linked into each): the checkout's root, and a MariaDB database of a test project's
-''' own, created afresh from the shipped schema (CATSERVERDLL2Lib/catdb.sql), with queries on the one made last.
+''' What the VB test projects share (linked into each): the checkout's root, a MariaDB database of a test project's
+''' own, created afresh from the shipped schema (CATSERVERDLL2Lib/catdb.sql), with queries on the one made last, its
+''' odbc.ini section, and the messages the stand-ins received.
 ''' </summary>
 Public Module TestDatabase
+    Public Const SinkDir As String = "/tmp/smtp-sink/new"
+    Public Const GatewayDir As String = "/tmp/sms-gateway"
     Private Cn As String
 
     Public Function RepoRoot() As String
@@ -45,4 +48,24 @@ Public Module TestDatabase
     Public Sub Exec(ByVal sql As String)
         Rows(sql)
     End Sub
+
+    ''' <summary>The odbc.ini section of a DSN on db (MariaDB on 127.0.0.1, user cat).</summary>
+    Public Function DsnSection(ByVal dsn As String, ByVal db As String) As String
+        Return "[" & dsn & "]" & vbLf & "Driver=MariaDB Unicode" & vbLf & "Server=127.0.0.1" & vbLf & "Port=3306" & vbLf &
+               "Database=" & db & vbLf & "User=cat" & vbLf & "Password=cat" & vbLf & "Option=3" & vbLf
+    End Function
+
+    ''' <summary>The newest file in folder or below that contains text, or "" when none comes within a few seconds.</summary>
+    Public Function Received(ByVal folder As String, ByVal text As String) As String
+        For i As Integer = 1 To 20
+            If Directory.Exists(folder) Then
+                For Each f As String In Directory.GetFiles(folder, "*", SearchOption.AllDirectories).OrderByDescending(Function(x) File.GetLastWriteTimeUtc(x))
+                    Dim s As String = File.ReadAllText(f)
+                    If s.Contains(text) Then Return s
+                Next
+            End If
+            Threading.Thread.Sleep(250)
+        Next
+        Return ""
+    End Function
 End Module

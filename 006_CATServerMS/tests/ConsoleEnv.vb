@@ -17,9 +17,7 @@ Public Class ConsoleEnv
     Shared Sub New()
         Directory.CreateDirectory(Dir)
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Dir, "registry"))
-        File.WriteAllText(Path.Combine(Dir, "odbc.ini"), "[" & Dsn & "]" & vbLf & "Description=CAT console tests" & vbLf & _
-            "Driver=MariaDB Unicode" & vbLf & "Server=127.0.0.1" & vbLf & "Port=3306" & vbLf & "Database=" & Db & vbLf & _
-            "User=cat" & vbLf & "Password=cat" & vbLf & "Option=3" & vbLf)
+        File.WriteAllText(Path.Combine(Dir, "odbc.ini"), DsnSection(Dsn, Db))
         Environment.SetEnvironmentVariable("ODBCINI", Path.Combine(Dir, "odbc.ini"))
     End Sub
 

@@ -15,12 +15,9 @@ Friend Module TestEnv
         Dim regFolder As String = Path.Combine(Path.GetTempPath(), "adsync-tests", "registry")
         If Directory.Exists(regFolder) Then Directory.Delete(regFolder, True)
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", regFolder)
-        Run("bash stubs/ldap/start.sh")
         TestDatabase.Create("DSN=CATDB", "catdb_adsync")
         If Not File.ReadAllText("/etc/odbc.ini").Contains("[" & DSN & "]") Then
-            File.AppendAllText("/etc/odbc.ini", vbLf & "[" & DSN & "]" & vbLf & "Description=CAT database of the AD sync tests" & vbLf &
-                               "Driver=MariaDB Unicode" & vbLf & "Server=127.0.0.1" & vbLf & "Port=3306" & vbLf &
-                               "Database=catdb_adsync" & vbLf & "User=cat" & vbLf & "Password=cat" & vbLf & "Option=3" & vbLf)
+            File.AppendAllText("/etc/odbc.ini", vbLf & DsnSection(DSN, "catdb_adsync"))
         End If
     End Sub
 
@@ -85,15 +82,6 @@ Friend Module TestEnv
             Next
             cn.Open()
             cmd.ExecuteNonQuery()
-        End Using
-    End Sub
-
-    Private Sub Run(ByVal command As String)
-        Dim psi As New ProcessStartInfo("/bin/bash", "-c """ & command.Replace("""", "\""") & """") With {
-            .WorkingDirectory = RepoRoot(), .UseShellExecute = False}
-        Using p As Process = Process.Start(psi)
-            p.WaitForExit()
-            If p.ExitCode <> 0 Then Throw New InvalidOperationException(command & " exited " & p.ExitCode)
         End Using
     End Sub
 

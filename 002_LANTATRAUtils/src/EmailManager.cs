@@ -22,7 +22,7 @@ namespace LANTATRA.Utils
             // Each key below is read by parsing the whole string again; a missing key gives null,
             // and a repeated key gives its values joined by commas.
             string strIn = (string)strparameters;
-            LogManagement.AddToLog("About to send email using parameters: " + strIn, false, "");
+            LogManagement.AddToLog("About to send email" + (GlobalValues.HideOTPText.Equals("FALSE") ? " using parameters: " + strIn : ""), false, "");
 
             string strFromEmail = HttpUtility.ParseQueryString(strIn).Get("fromemail");
             string strEmail = HttpUtility.ParseQueryString(strIn).Get("email");
@@ -75,9 +75,7 @@ namespace LANTATRA.Utils
             else
             {
                 LogManagement.AddToLog("Failed to send SMS Email to: " + strEmail + ". Reason: " + errorMsg, false, "");
-                // Calling ToString on userid throws when the parameters carry no "userid", so the
-                // failure row is then never written.
-                LogManagement.AddToEventLog("13", userid.ToString(), username, "Failed to send OTP by Radius" + "to user: " + strEmail + ". Reason: " + errorMsg, "0", GlobalValues.DefaultDSN);
+                LogManagement.AddToEventLog("13", userid, username, "Failed to send OTP by Radius" + "to user: " + strEmail + ". Reason: " + errorMsg, "0", GlobalValues.DefaultDSN);
             }
 
         }
@@ -123,7 +121,7 @@ namespace LANTATRA.Utils
         public static void SendEmailWithParameters(Object strparameters)
         {
             string strIn = (string)strparameters;
-            LogManagement.AddToLog("About to send email using parameters: " + strIn, false, "");
+            LogManagement.AddToLog("About to send email" + (GlobalValues.HideOTPText.Equals("FALSE") ? " using parameters: " + strIn : ""), false, "");
 
             string strFromEmail = HttpUtility.ParseQueryString(strIn).Get("fromemail");
             string strEmail = HttpUtility.ParseQueryString(strIn).Get("email");
@@ -151,7 +149,7 @@ namespace LANTATRA.Utils
             else
             {
                 LogManagement.AddToLog("Failed to send OTP Email to: " + strEmail + ". Reason: " + errorMsg, false, "");
-                LogManagement.AddToEventLog("13", userid.ToString(), username, "Failed to send OTP using Email: " + strEmail + " by Radius to user:" + username + ". Reason: " + errorMsg, "0", GlobalValues.DefaultDSN);
+                LogManagement.AddToEventLog("13", userid, username, "Failed to send OTP using Email: " + strEmail + " by Radius to user:" + username + ". Reason: " + errorMsg, "0", GlobalValues.DefaultDSN);
             }
 
         }

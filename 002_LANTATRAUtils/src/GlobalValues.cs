@@ -298,8 +298,9 @@ namespace LANTATRA.Utils
         {
             errormsg = "";
             //HKEY_LOCAL_MACHINE
-            RegistryKey rk = Registry.LocalMachine.CreateSubKey(subKeyPath, RegistryKeyPermissionCheck.Default);
+            RegistryKey rk;
             try { 
+                rk = Registry.LocalMachine.CreateSubKey(subKeyPath, RegistryKeyPermissionCheck.Default);
                 rk.SetValue(keyName, keyValue);
             }
             catch(Exception exc) 

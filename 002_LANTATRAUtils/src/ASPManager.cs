@@ -23,7 +23,7 @@ namespace LANTATRA.Utils
             string username = HttpUtility.ParseQueryString(strIn).Get("username");
             string strEmail = HttpUtility.ParseQueryString(strIn).Get("email");
 
-            LogManagement.AddToLog("About to execute ASP using parameters: " + strIn, false, "");
+            LogManagement.AddToLog("About to execute ASP" + (GlobalValues.HideOTPText.Equals("FALSE") ? " using parameters: " + strIn : ""), false, "");
             try
             {
                 WebClient wc = new WebClient();
@@ -42,7 +42,7 @@ namespace LANTATRA.Utils
                 if (!(strRC.Equals("0")))
                 {
                     errorMsg = HttpUtility.ParseQueryString(strResults).Get("ERROR");
-                    LogManagement.AddToEventLog("13", userid.ToString(), username, "Failed to send OTP by Radius" + "to user: " + username + ". Reason: " + errorMsg, "0", GlobalValues.DefaultDSN);
+                    LogManagement.AddToEventLog("13", userid, username, "Failed to send OTP by Radius" + "to user: " + username + ". Reason: " + errorMsg, "0", GlobalValues.DefaultDSN);
                     return;
                 }
 
@@ -52,9 +52,7 @@ namespace LANTATRA.Utils
             catch (Exception exc)
             {
                 errorMsg = exc.Message;
-                // If userid is missing, ToString throws again here, and that exception leaves this
-                // method.
-                LogManagement.AddToEventLog("13", userid.ToString(), username, "Failed to send OTP by Radiust" + " o user: " + username + ". Reason: " + errorMsg, "0", GlobalValues.DefaultDSN);
+                LogManagement.AddToEventLog("13", userid, username, "Failed to send OTP by Radiust" + " o user: " + username + ". Reason: " + errorMsg, "0", GlobalValues.DefaultDSN);
             }
 
         }

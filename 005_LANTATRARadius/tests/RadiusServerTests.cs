@@ -85,10 +85,13 @@ namespace LANTATRA.Radius.Tests
         }
 
         // R4, R5: the password alone sends the OTP by e-mail (SMTP sink) and challenges; that OTP is then accepted.
+        // With HideOTPText on, the text log never shows the OTP.
         [Fact]
         public void SendOtpByEmailThenAcceptIt()
         {
-            using (var server = new RunningServer("UsingFixedPW", "True", "ADAuthSeparator", "6", "EnableSendOTPService", "True", "SendOTPUseEmail", "True"))
+            File.Delete(TestEnv.LogFile);
+            using (var server = new RunningServer("UsingFixedPW", "True", "ADAuthSeparator", "6", "EnableSendOTPService", "True", "SendOTPUseEmail", "True",
+                                                  "HideOTPText", "TRUE"))
             {
                 RadiusReply challenge = server.Send("rt_mail", "secret");
                 Assert.Equal(AccessChallenge, challenge.Code);
@@ -98,6 +101,7 @@ namespace LANTATRA.Radius.Tests
                 Assert.Equal(TestEnv.OTP("rt_mail"), otp);
 
                 Assert.Equal(AccessAccept, server.Send("rt_mail", "secret" + otp).Code);
+                Assert.DoesNotContain(otp, File.ReadAllText(TestEnv.LogFile));
             }
             int userId = TestEnv.Scalar("SELECT UserID FROM Users WHERE LoginName = ?", "rt_mail");
             for (int i = 0; i < 50 && TestEnv.Scalar("SELECT COUNT(*) FROM eventlog WHERE EventID = 13 AND UserID = ?", userId) == 0; i++) Thread.Sleep(100);
@@ -106,11 +110,13 @@ namespace LANTATRA.Radius.Tests
 
         // R4: the same through the HTTP gateway, with the OTP placed in SentOTPMessage at @@OTP; five sends in a row
         // through one server each reach the gateway (a reply left open holds one of the two connections per host).
+        // With HideOTPText on, the text log never shows the OTP.
         [Fact]
         public void SendOtpByGatewayThenAcceptIt()
         {
+            File.Delete(TestEnv.LogFile);
             using (var server = new RunningServer("UsingFixedPW", "True", "ADAuthSeparator", "6", "EnableSendOTPService", "True", "SendOTPUseASP", "True",
-                                          "SentOTPMessage", "Your code: @@OTP"))
+                                          "SentOTPMessage", "Your code: @@OTP", "HideOTPText", "TRUE"))
             {
                 for (int i = 0; i < 5; i++)
                 {
@@ -123,6 +129,7 @@ namespace LANTATRA.Radius.Tests
                 Assert.Contains("smsmessage=YOUR CODE: " + otp, sms);
 
                 Assert.Equal(AccessAccept, server.Send("rt_sms", "secret" + otp).Code);
+                Assert.DoesNotContain(otp, File.ReadAllText(TestEnv.LogFile));
             }
         }
 

@@ -1,6 +1,6 @@
 // The database types the callers name. Each caller maps the registry DBType (0 Access, 1 SQL Server, 2 MySQL)
 // onto its own member names; the values below keep every caller's mapping pointing at the same number.
-// Visual Basic binds names without regard to case, so 003's "MySQL" binds to MYSQL.
+// Visual Basic binds names without regard to case, so the web service's "MySQL" binds to MYSQL.
 namespace CATSERVERDLL2Lib
 {
     public enum DBTypeEnum

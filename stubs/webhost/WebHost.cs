@@ -1,4 +1,4 @@
-// Stand-in for IIS: a small ASP.NET host on Mono's System.Web (ApplicationHost + HttpListener on 127.0.0.1) serving the site of 003_part.
+// Stand-in for IIS: a small ASP.NET host on Mono's System.Web (ApplicationHost + HttpListener on 127.0.0.1) serving the site of CATASAPIService.
 // Usage: mono WebHost.exe <site folder> [port] [virtual path]   (defaults: 1870, /CATASAPIService)
 // The site's assemblies are read from <site folder>/bin; this program copies itself there, since the ASP.NET domain loads AspHost from it.
 using System;

@@ -75,7 +75,7 @@ CREATE TABLE IF NOT EXISTS Logons (
   KEY IX_Logons_Date (Date)
 ) DEFAULT CHARSET=utf8mb4;
 
--- RADIUS clients (read by 001, edited by the console and the monitor).
+-- RADIUS clients (read by LANTATRA.DataAccess.Sql, edited by the console and the monitor).
 CREATE TABLE IF NOT EXISTS clients (
   ip_address VARCHAR(45) NOT NULL,
   shared_secret VARCHAR(128) NOT NULL,

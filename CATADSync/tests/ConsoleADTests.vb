@@ -1,5 +1,5 @@
-' The console's AD jobs against the same directory: Configure AD Auto Sync saves what the service reads (C7),
-' Import AD Users lists the directory's users through the tree's filters (C5), Test AD Authentication binds (C6).
+' The console's AD screens against the same directory: Configure AD Auto Sync saves what the service reads,
+' Import AD Users lists the directory's users through the tree's filters, Test AD Authentication binds.
 ' The console is loaded from the root bin folder, where the solution builds it; its forms need the X display.
 <Collection("directory")>
 Public Class ConsoleADTests

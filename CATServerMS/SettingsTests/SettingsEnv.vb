@@ -10,7 +10,7 @@ Public Class SettingsEnv
     Public Const Db As String = "catdb_settings"
     Public Const Dsn As String = "CATDB;Database=" & Db
     Public Const RootPW As String = "Set#Root1"
-    Public Shared ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "cat006-settings-" & Process.GetCurrentProcess().Id)
+    Public Shared ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "cat-settings-" & Process.GetCurrentProcess().Id)
     Public Shared ReadOnly WsFile As String = Path.Combine(Dir, "Settings.xml")
     Public Shared ReadOnly Inputs As New Queue(Of String)
 

@@ -2,17 +2,17 @@ Imports CATServerMS
 Imports Microsoft.Win32
 
 ''' <summary>
-''' What the console tests share: a Mono registry, a MariaDB database (catdb006t, from the shipped catdb.sql) and a
-''' user DSN (CATT006, in an odbc.ini of the tests' own) that no other part uses; and the program started as its users start it.
+''' What the console tests share: a Mono registry, a MariaDB database (catdb_console, from the shipped catdb.sql) and a
+''' user DSN (CATCONSOLE, in an odbc.ini of the tests' own) that no other part uses; and the program started as its users start it.
 ''' </summary>
 <CollectionDefinition("console", DisableParallelization:=True)>
 Public Class ConsoleCollection
 End Class
 
 Public Class ConsoleEnv
-    Public Const Dsn As String = "CATT006"
-    Public Const Db As String = "catdb006t"
-    Private Shared ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "cat006-tests-" & Process.GetCurrentProcess().Id)
+    Public Const Dsn As String = "CATCONSOLE"
+    Public Const Db As String = "catdb_console"
+    Private Shared ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "cat-console-tests-" & Process.GetCurrentProcess().Id)
 
     Shared Sub New()
         Directory.CreateDirectory(Dir)

@@ -81,7 +81,7 @@ Public Class WizardTests
                 Dim save As Button = Find(Of Button)(step2, "ConfirmDSN_PB")
                 Find(Of ComboBox)(step2, "DBType_PB").SelectedIndex = 2
 
-                Find(Of TextBox)(step2, "DSNList_Lst").Text = "NoSuchDsn006"
+                Find(Of TextBox)(step2, "DSNList_Lst").Text = "NoSuchDsn"
                 Find(Of Button)(step2, "TestDSN_PB").PerformClick()
                 Assert.StartsWith("DSN test failed test with: ", messages.Last())
                 Assert.False(save.Enabled)

@@ -7,7 +7,7 @@ using Xunit;
 
 namespace LANTATRA.Radius.Tests
 {
-    /// <summary>What the jobs rest on: packet parsing, PAP decoding and CATAuthenticator's branches.</summary>
+    /// <summary>What the server rests on: packet parsing, PAP decoding and CATAuthenticator's branches.</summary>
     public class PacketAndAuthenticatorTests
     {
         public PacketAndAuthenticatorTests() { TestEnv.Init(); }

@@ -8,14 +8,14 @@ using Xunit;
 
 namespace LANTATRA.Radius.Tests
 {
-    /// <summary>The jobs, through the server as its console mode starts it, answering UDP requests from 127.0.0.1.</summary>
+    /// <summary>The server as its console mode starts it, answering UDP requests from 127.0.0.1.</summary>
     public class RadiusServerTests
     {
         private const byte AccessAccept = 2, AccessReject = 3, AccessChallenge = 11, ReplyMessage = 18, ProxyState = 33;
 
         public RadiusServerTests() { TestEnv.Init(); }
 
-        // R1: an unreadable RadiusAuthPort stops the start before any socket is opened.
+        // An unreadable RadiusAuthPort stops the start before any socket is opened.
         [Fact]
         public void BadPortSettingStopsTheStart()
         {
@@ -29,7 +29,7 @@ namespace LANTATRA.Radius.Tests
             Assert.Contains("RadiusAuthPort property must be defined in config.", File.ReadAllText(TestEnv.LogFile));
         }
 
-        // R1, R2, R5: a token user's current OTP is accepted once, with Proxy-State echoed; the text log tells it.
+        // A token user's current OTP is accepted once, with Proxy-State echoed; the text log tells it.
         [Fact]
         public void TokenUserIsAcceptedOnceWithTheCurrentOtp()
         {
@@ -50,7 +50,7 @@ namespace LANTATRA.Radius.Tests
             Assert.Contains("Validator faild. RC: One time password already used", log);
         }
 
-        // R2: requests the server refuses, and those it drops.
+        // Requests the server refuses, and those it drops.
         [Fact]
         public void MalformedAndUnknownRequestsAreRejectedOrDropped()
         {
@@ -76,7 +76,7 @@ namespace LANTATRA.Radius.Tests
             Assert.Contains("Unknown RADIUS client. (127.0.0.2)", File.ReadAllText(TestEnv.LogFile));
         }
 
-        // R3: fixed password + OTP, split at the fixed password's length (ADAuthSeparator).
+        // Fixed password + OTP, split at the fixed password's length (ADAuthSeparator).
         [Fact]
         public void FixedPasswordAndOtpAreAccepted()
         {
@@ -84,7 +84,7 @@ namespace LANTATRA.Radius.Tests
                 Assert.Equal(AccessAccept, server.Send("rt_fixed", "secret" + TestEnv.OTP("rt_fixed")).Code);
         }
 
-        // R4, R5: the password alone sends the OTP by e-mail (SMTP sink) and challenges; that OTP is then accepted.
+        // The password alone sends the OTP by e-mail (SMTP sink) and challenges; that OTP is then accepted.
         // With HideOTPText on, the text log never shows the OTP.
         [Fact]
         public void SendOtpByEmailThenAcceptIt()
@@ -108,7 +108,7 @@ namespace LANTATRA.Radius.Tests
             Assert.Equal(1, TestEnv.Scalar("SELECT COUNT(*) FROM eventlog WHERE EventID = 13 AND UserID = ?", userId));
         }
 
-        // R4: the same through the HTTP gateway, with the OTP placed in SentOTPMessage at @@OTP; five sends in a row
+        // The same through the HTTP gateway, with the OTP placed in SentOTPMessage at @@OTP; five sends in a row
         // through one server each reach the gateway (a reply left open holds one of the two connections per host).
         // With HideOTPText on, the text log never shows the OTP.
         [Fact]

@@ -1,7 +1,7 @@
 # Stand-in for the SMS / "ASP" HTTP gateway (UsingASPURL): records each message it is sent and answers from the request.
 # GET <any path>?cellularno=..&smsmessage=..[&...]: the message is written to one file in the folder given as the
 # second argument (the whole query, then one "key=value" line per parameter); the first line of the reply is "RC=0",
-# or "RC=1&ERROR=..." when the cellular number or the message is missing (then nothing is recorded).
+# "RC=1&ERROR=..." when the cellular number is missing, or "RC=2&ERROR=..." when the message is (then nothing is recorded).
 import os
 import sys
 import time

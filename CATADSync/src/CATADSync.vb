@@ -144,18 +144,18 @@ Friend Class CATADSync
 
         ' Seconds times 1000 gives milliseconds. A next sync 90 minutes away gives 5400 s and
         ' 5,400,000 ms.
-        Dim cmth As Double = (DateDiff(DateInterval.Second, Now, NextSyncAt, _
+        Dim IntervalMS As Double = (DateDiff(DateInterval.Second, Now, NextSyncAt, _
                                        FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)) * 1000
 
-        AddToLog("Interval is: " & cmth, True)
+        AddToLog("Interval is: " & IntervalMS, True)
 
         Try
-            MyTimer.Interval = cmth
+            MyTimer.Interval = IntervalMS
         Catch ex As Exception
             AddToLog("Error setting interval. Reason: " & ex.Message, False)
         End Try
 
-        MyTimer.Interval = cmth
+        MyTimer.Interval = IntervalMS
 
         AddToLog("Next Sync interval is in: " & MyTimer.Interval / 60000 & " minutes.", False)
     End Sub
@@ -367,7 +367,7 @@ Friend Class CATADSync
             Exit Sub
         End If
         'Start a table to hold all of the NEW  Identities 
-        Dim IDsCLn As Integer = 0
+        Dim IDsCount As Integer = 0
         __ADSyncDateTime = Now() 'All Activation Identities will have the same update date when the Sync is performed
         Dim theAdminInstallationDate As Date
 
@@ -435,13 +435,13 @@ Friend Class CATADSync
                 'Add failed. Continue to next ID
                 AddToLog("UserID:" & __User.LoginName & " problem adding user: " & __User.ErrorMessage, False)
             Else
-                IDsCLn += 1
+                IDsCount += 1
             End If
 
             __User = Nothing
         Next
 
-        AddToLog(">> " & IDsCLn & " Identities were added/updated to CAT Management System.", False)
+        AddToLog(">> " & IDsCount & " Identities were added/updated to CAT Management System.", False)
 
         ' Missing-identity handling runs only when ImportType is above 0. With type 0 (only new),
         ' existing identities are filtered out and never stamped, so all of them would otherwise

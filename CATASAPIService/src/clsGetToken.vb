@@ -112,7 +112,7 @@ Public Class clsGetToken
 
         Dim myEncClass As New clsSDEncryption
 
-        Dim MySAmeUsedEncKey As String = ""
+        Dim EncryptedSD As String = ""
         If myUser.DeployedEncrypted = True And myUser.DeployedPW.Length > 0 Then
             Output &= "&enc=1"
 
@@ -120,10 +120,10 @@ Public Class clsGetToken
             myEncClass.LoginName = myUser.LoginName
             myEncClass.EncryptionMethod = 1
             myEncClass.SameEncryptionKey = myUser.DeployedPW
-            MySAmeUsedEncKey = myEncClass.GetEncryptedSD(MySD)
+            EncryptedSD = myEncClass.GetEncryptedSD(MySD)
 
 
-            Output &= "&sd=" & MySAmeUsedEncKey
+            Output &= "&sd=" & EncryptedSD
             'Next I need to pass the personalization is available:
             If myUser.DeployedVT.Length > 0 Then
                 Dim ToEncVT As String = myUser.DeployedVT

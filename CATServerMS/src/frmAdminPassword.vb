@@ -4,9 +4,9 @@ Public Class frmAdminPassword
         ' Trimmed, so an all-space entry counts as empty.
         clsGlobals.AdminPW4Approve = Me.txtAdminPW.Text.Trim
         If clsGlobals.AdminPW4Approve.Length = 0 Then
-            Dim test As Object = MsgBox("Notice, you did not entyer a Password. Press OK if you wish to continue and exit the form ?", MsgBoxStyle.OkCancel, "Admin Password")
+            Dim Answer As Object = MsgBox("Notice, you did not entyer a Password. Press OK if you wish to continue and exit the form ?", MsgBoxStyle.OkCancel, "Admin Password")
             ' Cancel keeps the dialog open; OK closes it with an empty password.
-            If test = MsgBoxResult.Cancel Then Exit Sub
+            If Answer = MsgBoxResult.Cancel Then Exit Sub
         End If
         Me.Close()
     End Sub

@@ -140,10 +140,10 @@ Public Class myConfigureAdditionalPW
         ' The constructor does not contact the server. Reading SchemaClassName forces the bind with
         ' these credentials, and a failed bind throws. Mono binds anonymously when the password is
         ' empty: that is no bind as this user.
-        Dim certDERentry As New System.DirectoryServices.DirectoryEntry(path, user, pass)
+        Dim ADEntry As New System.DirectoryServices.DirectoryEntry(path, user, pass)
         Try
             If pass.Length = 0 Then Throw New Exception("No AD password was given.")
-            Dim retobj As Object = certDERentry.SchemaClassName
+            Dim retobj As Object = ADEntry.SchemaClassName
             Return True
         Catch ex As Exception
             ' The click handler shows this message after a False return.

@@ -370,10 +370,10 @@ namespace LANTATRA.Monitor
         {
             IsRadiusRunning();
 
-            string dafas = LANTATRA.Utils.GlobalValues.RadiusLogFilePath;
+            string logPath = LANTATRA.Utils.GlobalValues.RadiusLogFilePath;
             // File.Exists returns false for a null or empty path, so an unset path also disables
             // the item.
-            if (File.Exists(dafas) == false)
+            if (File.Exists(logPath) == false)
             {
                 openRadiusLogFileToolStripMenuItem.Enabled = false;
             }
@@ -384,8 +384,8 @@ namespace LANTATRA.Monitor
 
             IsADSyncRunning();
 
-            dafas = LANTATRA.Utils.GlobalValues.ADLogPath;
-            if (File.Exists(dafas) == false)
+            logPath = LANTATRA.Utils.GlobalValues.ADLogPath;
+            if (File.Exists(logPath) == false)
             {
                 openADSyncLogFileToolStripMenuItem.Enabled = false;
             }

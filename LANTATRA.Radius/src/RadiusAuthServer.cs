@@ -101,14 +101,14 @@ namespace LANTATRA.Radius
              * progress.
              */
 
-            RadiusAttribute unA = buffer.Attributes.Find(RadiusAttributeType.USER_NAME);
-            RadiusAttribute twoA = buffer.Attributes.Find(RadiusAttributeType.USER_PASSWORD);
+            RadiusAttribute userNameAttribute = buffer.Attributes.Find(RadiusAttributeType.USER_NAME);
+            RadiusAttribute passwordAttribute = buffer.Attributes.Find(RadiusAttributeType.USER_PASSWORD);
 
-            byte[] passwordBytes = twoA.StringValue;
-            string userName = unA.TextValue;
+            byte[] passwordBytes = passwordAttribute.StringValue;
+            string userName = userNameAttribute.TextValue;
 
 
-            LogManagement.AddToLog("UserName = " + unA.TextValue, false, "");
+            LogManagement.AddToLog("UserName = " + userNameAttribute.TextValue, false, "");
 
             string userOTP = PAPAuthenticator.papRadiusPasswordDec(sharedSecret, buffer.Authenticator, passwordBytes);
 

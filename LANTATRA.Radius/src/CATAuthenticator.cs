@@ -100,7 +100,7 @@ namespace LANTATRA.Radius
             /* get the user data */
             try
             {
-                ret = (int)m_Validator.GetUser(strUserName, out objUser);
+                ret = m_Validator.GetUser(strUserName, out objUser);
                 m_User = (CATSERVERDLL2Lib.User)objUser;
                 LANTATRA.Utils.LogManagement.AddToLog("Found user.", false, "");
             }
@@ -178,7 +178,7 @@ namespace LANTATRA.Radius
 
                 try
                 {
-                    ret = (int)m_Validator.CheckLogon(strUserName, strUserOTPPassword, m_Otp.ToUpper(), "CAT Radius", strRemoteAddress);
+                    ret = m_Validator.CheckLogon(strUserName, strUserOTPPassword, m_Otp.ToUpper(), "CAT Radius", strRemoteAddress);
                     if (ret != 0)
                     {
                         _errmsg = GetErrorString(ret);
@@ -216,7 +216,7 @@ namespace LANTATRA.Radius
                     // Check first the password the user entered before the separator
                     try
                     {
-                        nErrorcode = (int)m_Validator.CheckPartialLogon(strUserName, m_ADPW, "CAT Radius", strRemoteAddress);
+                        nErrorcode = m_Validator.CheckPartialLogon(strUserName, m_ADPW, "CAT Radius", strRemoteAddress);
                         if (nErrorcode != 0)
                         {
                             LANTATRA.Utils.LogManagement.AddToLog("AD Authentication failed: " + GetErrorString(nErrorcode), false, "");
@@ -251,7 +251,7 @@ namespace LANTATRA.Radius
                     }
 
                     try{
-                        ret = (int)m_Validator.GetUser(strUserName, out objUser);
+                        ret = m_Validator.GetUser(strUserName, out objUser);
                         m_User = (CATSERVERDLL2Lib.User)objUser;
                     }
                     catch (Exception e)
@@ -433,7 +433,7 @@ namespace LANTATRA.Radius
 
                     try
                     {
-                        ret = (int)m_Validator.CheckLogon(strUserName, strUserOTPPassword, m_Otp.ToUpper(), "CAT Radius", strRemoteAddress);
+                        ret = m_Validator.CheckLogon(strUserName, strUserOTPPassword, m_Otp.ToUpper(), "CAT Radius", strRemoteAddress);
                         if (ret != 0)
                         {
                             _errmsg = GetErrorString(ret);

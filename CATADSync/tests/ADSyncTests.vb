@@ -5,10 +5,6 @@ Imports Microsoft.Win32
 <Collection("directory")>
 Public Class ADSyncTests
 
-    Private Const DSN As String = TestEnv.DSN
-    Private Const RootPW As String = TestEnv.RootPW
-    Private Const ADPath As String = TestEnv.ADPath
-    Private Shared ReadOnly LogPath As String = TestEnv.LogPath
     Private Shared ReadOnly SyncAsm As Assembly = Assembly.Load("CATADSync")
     Private Shared ReadOnly SyncGlobal As Type = SyncAsm.GetType("CATADSync.ADSyncGlobal", True)
 

@@ -22,8 +22,7 @@ Public Class SettingsEnv
     End Sub
 
     Public Shared Sub Bash(ByVal cmd As String)
-        Dim p As Process = Process.Start(New ProcessStartInfo("bash", "-c """ & cmd & """") With {.WorkingDirectory = RepoRoot(), .UseShellExecute = False})
-        p.WaitForExit()
+        Process.Start(New ProcessStartInfo("bash", "-c """ & cmd & """") With {.WorkingDirectory = RepoRoot(), .UseShellExecute = False}).WaitForExit()
     End Sub
 
     ''' <summary>A new clsAppRegistry: what the console reads at its next start.</summary>

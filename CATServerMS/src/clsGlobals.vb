@@ -196,7 +196,6 @@ Public Module clsGlobals
     Private Const SQL_OV_ODBC3 As Integer = 3
     Private Const SQL_FETCH_NEXT As Short = 1
     Private Const SQL_FETCH_FIRST_SYSTEM As Short = 32
-    Private Const SQL_NO_DATA As Short = 100
 
     <DllImport("odbc32.dll")> _
     Private Function SQLAllocHandle(ByVal HandleType As Short, ByVal InputHandle As IntPtr, ByRef OutputHandle As IntPtr) As Short
@@ -229,8 +228,7 @@ Public Module clsGlobals
             Dim name As New System.Text.StringBuilder(256)
             Dim desc As New System.Text.StringBuilder(256)
             Dim nameLen, descLen As Short
-            Dim direction As Short = SQL_FETCH_FIRST_SYSTEM
-            Dim rc As Short = SQLDataSources(env, direction, name, 256, nameLen, desc, 256, descLen)
+            Dim rc As Short = SQLDataSources(env, SQL_FETCH_FIRST_SYSTEM, name, 256, nameLen, desc, 256, descLen)
             While rc = 0 Or rc = 1
                 dt.Rows.Add(name.ToString, desc.ToString)
                 rc = SQLDataSources(env, SQL_FETCH_NEXT, name, 256, nameLen, desc, 256, descLen)

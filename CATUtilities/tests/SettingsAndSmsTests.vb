@@ -87,8 +87,7 @@ Public Class SettingsAndSmsTests
         ws.SendingSMSUseASP = True
         ws.UsingASPURL = "http://127.0.0.1:" & FreePort() & "/sms"
         Dim sms As New SMSManager
-        Dim result As String = sms.SendSMS("0541234567", "Your OTP", ws)
-        Assert.StartsWith("RC=99&ERROR=", result)
+        Assert.StartsWith("RC=99&ERROR=", sms.SendSMS("0541234567", "Your OTP", ws))
     End Sub
 
     <Fact>

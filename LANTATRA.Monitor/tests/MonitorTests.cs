@@ -218,20 +218,19 @@ namespace LANTATRA.Monitor.Tests
                 // Only the forms of this thread, and not the tray's balloon tip.
                 if (f == Monitor || !f.Visible || f.InvokeRequired || seen.Contains(f) || f.GetType().Name == "BalloonWindow") continue;
                 seen.Add(f);
-                Form form = f;
                 // Answered from the message loop, not inside this tick, so that a message box it opens is seen by the next tick.
                 if (f.GetType().Name == "MessageBoxForm")
                 {
                     Messages.Add(Get<string>(f, "msgbox_text"));
-                    f.BeginInvoke((Action)(() => Get<Button[]>(form, "buttons")[0].PerformClick()));
+                    f.BeginInvoke((Action)(() => Get<Button[]>(f, "buttons")[0].PerformClick()));
                 }
                 else if (onDialog != null)
                 {
-                    f.BeginInvoke((Action)(() => onDialog(form)));
+                    f.BeginInvoke((Action)(() => onDialog(f)));
                 }
                 else
                 {
-                    f.BeginInvoke((Action)(() => form.Close()));
+                    f.BeginInvoke((Action)(() => f.Close()));
                 }
             }
         }

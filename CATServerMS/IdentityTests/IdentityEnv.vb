@@ -44,8 +44,8 @@ Public Module IdentityEnv
             "<WebServiceName>IDT</WebServiceName><DefaultJadName>CAT</DefaultJadName></Settings>")
         Settings().Refresh()
         clsGlobals.DefDSN = Dsn
-        clsGlobals.DBType = 2
-        clsGlobals.SCV = New CATSERVERDLL2Lib.Validator With {.DSN = Dsn, .DBType = CATSERVERDLL2Lib.DBTypeEnum.dbtMySQL}
+        clsGlobals.DBType = DBTypes.MySQL
+        clsGlobals.SCV = New CATSERVERDLL2Lib.Validator With {.DSN = Dsn, .DBType = CATSERVERDLL2Lib.DBTypeEnum.MYSQL}
         Assert.Equal(0, clsGlobals.SCV.Initialize(RootPW))
         clsGlobals.AdminID = "root"
         clsGlobals.AdminPW = RootPW

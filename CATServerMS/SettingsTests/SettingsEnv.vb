@@ -60,13 +60,13 @@ Public Class SettingsEnv
         ' The RADIUS server's service entry, which LANTATRA.Utils GlobalValues reads last.
         Registry.LocalMachine.CreateSubKey("SYSTEM\CurrentControlSet\Services\CATRADIUSAuthServer").SetValue("ImagePath", "LANTATRARadius.exe")
         Settings().Refresh()
-        clsGlobals.SCV = New CATSERVERDLL2Lib.Validator With {.DSN = Dsn, .DBType = CATSERVERDLL2Lib.DBTypeEnum.dbtMySQL}
+        clsGlobals.SCV = New CATSERVERDLL2Lib.Validator With {.DSN = Dsn, .DBType = CATSERVERDLL2Lib.DBTypeEnum.MYSQL}
         Assert.Equal(0, clsGlobals.SCV.Initialize(RootPW))
     End Sub
 
     Private Shared Sub LoggedIn()
         clsGlobals.DefDSN = Dsn
-        clsGlobals.DBType = 2
+        clsGlobals.DBType = DBTypes.MySQL
         clsGlobals.AdminID = "root"
         clsGlobals.AdminPW = RootPW
         Assert.True(clsGlobals.StartAdminSession())

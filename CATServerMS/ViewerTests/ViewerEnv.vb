@@ -32,7 +32,7 @@ Public Class ViewerEnv
         k.Close()
         Settings().Refresh()
         clsGlobals.DefDSN = Dsn
-        clsGlobals.DBType = 2
+        clsGlobals.DBType = DBTypes.MySQL
     End Sub
 
     ''' <summary>Output of a shell command line, e.g. the stand-in's service install or a radclient request.</summary>

@@ -101,7 +101,7 @@ Public Class clsEventsManagement
             ' A fresh table: the last one keeps the COUNT(*) column, NOT NULL, which these rows can't fill.
             cSQLx = New clsSQL
             cSQL = "SELECT MIN(ID) AS MinID, MIN([Date]) AS MinDate FROM " & m_TableName
-            If clsGlobals.DBType = 2 Then
+            If clsGlobals.DBType = DBTypes.MySQL Then
                 cSQL = Replace(cSQL, Chr(91), Chr(96))
                 cSQL = Replace(cSQL, Chr(93), Chr(96))
             End If
@@ -123,7 +123,7 @@ Public Class clsEventsManagement
             ' A fresh table: the last one keeps the COUNT(*) column, NOT NULL, which these rows can't fill.
             cSQLx = New clsSQL
             cSQL = "SELECT MAX(ID) AS MaxID, MAX([Date]) AS MaxDate FROM " & m_TableName
-            If clsGlobals.DBType = 2 Then
+            If clsGlobals.DBType = DBTypes.MySQL Then
                 cSQL = Replace(cSQL, Chr(91), Chr(96))
                 cSQL = Replace(cSQL, Chr(93), Chr(96))
             End If

@@ -643,9 +643,9 @@ SMBMsg:                 MsgBox("The SMB version does not include this option.", 
             CloseSplash()
             If IO.File.Exists(Application.StartupPath + "\CATDB.mdb") Then
                 MySettings.DefDSN = CreatDefDSN(Application.StartupPath, "CATDB.mdb", "CATDB", "")
-                MySettings.DBType = 0
+                MySettings.DBType = DBTypes.MS_Access
                 DefDSN = MySettings.DefDSN
-                DBType = 0
+                DBType = DBTypes.MS_Access
             End If
             frmWelcomeForm.ShowDialog()
             AddToLog("MainForm - first time. After dialog", "DEBUG")

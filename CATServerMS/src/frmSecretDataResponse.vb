@@ -41,7 +41,7 @@ Public Class frmSecretDataResponse
         myLog.UserID = CLng(myUserID)
         myLog.LoginName = myLoginName
         myLog.AdminUserID = AdminIDNum
-        myLog.EventType = 99
+        myLog.EventType = CatEventTypes.eAdministrator
         myLog.EventDescription = "Adminstrator requested Secret Data response of Identity"
         myRes = myLog.AddEvent()
 

@@ -106,7 +106,7 @@ Public Class myConfigureSendingEmail
         Dim em As New CATUtilities.EmailManager
         Dim EventLogEntry As New clsLogEvent
         EventLogEntry.LoginName = AdminID
-        EventLogEntry.EventType = 99
+        EventLogEntry.EventType = CatEventTypes.eAdministrator
         EventLogEntry.UserID = AdminIDNum
         Dim rc As String
 

@@ -46,7 +46,7 @@ Public Class myConfigureSendingSMS
             objLogMain = New clsLogEvent
 
             objLogMain.LoginName = AdminID
-            objLogMain.EventType = 99
+            objLogMain.EventType = CatEventTypes.eAdministrator
             objLogMain.UserID = AdminIDNum
 
             Dim objWC As System.Net.WebClient

@@ -77,7 +77,7 @@ Public Class myConfigureSendingUsingASP
         ' "page.asp?type=test&a=1".
         Dim myLogEvent As clsLogEvent = New clsLogEvent
         myLogEvent.LoginName = AdminID
-        myLogEvent.EventType = 99
+        myLogEvent.EventType = CatEventTypes.eAdministrator
         myLogEvent.UserID = AdminIDNum
 
         Try

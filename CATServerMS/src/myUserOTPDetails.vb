@@ -212,7 +212,7 @@ Public Class myUserOTPDetails
         LogEvent.AdminUserID = AdminIDNum
 
         ' Both view events use type 99, and the description tells them apart.
-        LogEvent.EventType = 99
+        LogEvent.EventType = CatEventTypes.eAdministrator
 
         LogEvent.EventDescription = "Adminstrator viewed OTP of Identity"
         EventFlag = LogEvent.AddEvent
@@ -249,7 +249,7 @@ Public Class myUserOTPDetails
         LogEvent.LoginName = LoginName_Txt.Text
         LogEvent.AdminUserID = AdminIDNum
 
-        LogEvent.EventType = 99
+        LogEvent.EventType = CatEventTypes.eAdministrator
 
         LogEvent.EventDescription = "Adminstrator viewed Secret Data of Identity"
         EventFlag = LogEvent.AddEvent

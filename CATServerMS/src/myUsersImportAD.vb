@@ -259,7 +259,7 @@ Public Class myUsersImportAD
             Usr.OrgUnit = TheseUsers.Rows(i).Item("OrganizationalUnit") & ""
             Usr.ADGroup = TheseUsers.Rows(i).Item("primaryGroupID") & ""
             Usr.Comment = "Imported from Active Directory"
-            Usr.UserAuthLevel = 2
+            Usr.UserAuthLevel = eUserAuthLevel.levelOTP
             Usr.Administrator = False
 
             ' Non-numeric levels keep the default of 2. A level below 2, such as 1, marks the user

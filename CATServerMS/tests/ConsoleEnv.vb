@@ -27,7 +27,7 @@ Public Class ConsoleEnv
         Registry.LocalMachine.DeleteSubKeyTree("Software\SyvaVex\Settings", False)
         Settings().Refresh()
         clsGlobals.DefDSN = ""
-        clsGlobals.DBType = 0
+        clsGlobals.DBType = DBTypes.MS_Access
         clsGlobals.SCV = New CATSERVERDLL2Lib.Validator
     End Sub
 
@@ -36,7 +36,7 @@ Public Class ConsoleEnv
         Reset()
         clsGlobals.DefDSN = Dsn
         clsGlobals.SCV.DSN = Dsn
-        clsGlobals.SCV.DBType = CATSERVERDLL2Lib.DBTypeEnum.dbMySQL
+        clsGlobals.SCV.DBType = CATSERVERDLL2Lib.DBTypeEnum.MYSQL
         Assert.Equal(0, clsGlobals.SCV.Initialize(rootPassword))
     End Sub
 

@@ -111,29 +111,38 @@ Public Class clsSendOTP
 
         'Send MEssage
         '--------------------------------------
-        If lclWebService.SendOTPUseSMS Then
+        lclErrMsg = "RC=99&ERROR=No OTP delivery channel is enabled for this user"
+        Dim lclAnySent As Boolean = False
+        Dim lclSendResult As String = ""
+        If lclWebService.SendOTPUseSMS AndAlso CellularNo.Length > 0 Then
             Dim lclSMSManager As New CATUtilities.SMSManager
             lclSMSManager.CallingIP = CallingIP
-            lclErrMsg = lclSMSManager.SendSMS(CellularNo, SMSMessage, lclWebService)
+            lclSendResult = lclSMSManager.SendSMS(CellularNo, SMSMessage, lclWebService)
+            If Not lclAnySent OrElse lclGlobals.GetVariable("RC=", lclErrMsg) = "0" Then lclErrMsg = lclSendResult
+            lclAnySent = True
 
         End If
 
-        If lclWebService.SendOTPUseEmail Then
+        If lclWebService.SendOTPUseEmail AndAlso Email.Length > 0 Then
             Dim lclEmailManager As New CATUtilities.EmailManager
             lclEmailManager.CallingIP = CallingIP
-            lclErrMsg = lclEmailManager.SendMailMessageWithSMTP(lclWebService.FromEmail, Email, "", lclWebService.AdminCopyEmail, _
+            lclSendResult = lclEmailManager.SendMailMessageWithSMTP(lclWebService.FromEmail, Email, "", lclWebService.AdminCopyEmail, _
                                                     lclWebService.DefaultDeploymentEmailSubject, SMSMessage, _
                                                     False, lclWebService.SMTPHost, lclWebService.SMTPUserID, lclWebService.SMTPPassword)
+            If Not lclAnySent OrElse lclGlobals.GetVariable("RC=", lclErrMsg) = "0" Then lclErrMsg = lclSendResult
+            lclAnySent = True
         End If
 
 
 
 
-        If lclWebService.SendOTPUseASP Then
+        If lclWebService.SendOTPUseASP AndAlso CellularNo.Length > 0 Then
             Dim lclASPManger As New CATUtilities.ASPManager
             lclASPManger.CallingIP = CallingIP
-            Dim URL As String = lclWebService.UsingASPURL & "?cellularno=" & CellularNo & "&smsmessage=" & SMSMessage & lclWebService.UsingASPParameters
-            lclErrMsg = lclASPManger.ExecuteASP(URL, lclWebService)
+            Dim URL As String = lclWebService.UsingASPURL & "?cellularno=" & Uri.EscapeDataString(CellularNo) & "&smsmessage=" & Uri.EscapeDataString(SMSMessage) & lclWebService.UsingASPParameters
+            lclSendResult = lclASPManger.ExecuteASP(URL, lclWebService)
+            If Not lclAnySent OrElse lclGlobals.GetVariable("RC=", lclErrMsg) = "0" Then lclErrMsg = lclSendResult
+            lclAnySent = True
         End If
 
         Dim lclLogEvent As New clsLogEvent

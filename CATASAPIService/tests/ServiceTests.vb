@@ -115,6 +115,26 @@ Public Class ServiceTests
     End Sub
 
     <Fact>
+    Public Sub RequestSendOTP_answers_a_failed_channel_and_sends_the_gateway_message_whole()
+        Try
+            E.WriteSettings(Sub(ws)
+                                ws.SendOTPUseSMS = False : ws.SendOTPUseEmail = False
+                            End Sub)
+            Assert.StartsWith("RC=99&", Ask("RequestSendOTP", WsEnv.SvcPW, "wssms", "", ""))
+            E.WriteSettings(Sub(ws) ws.UsingASPURL = "http://127.0.0.1:9/sms")
+            Assert.StartsWith("RC=99&", Ask("RequestSendOTP", WsEnv.SvcPW, "wssms", "", ""))
+            E.WriteSettings(Sub(ws)
+                                ws.SendOTPUseSMS = False : ws.SendOTPUseEmail = False
+                                ws.SendOTPUseASP = True : ws.SentOTPMessage = "Code & pin: @@OTP"
+                            End Sub)
+            Assert.Equal("RC=0", Ask("RequestSendOTP", WsEnv.SvcPW, "wssms", "", ""))
+            Assert.Contains(vbLf & "cellularno=+15550100" & vbLf, Received(GatewayDir, vbLf & "smsmessage=Code & pin: " & E.GetUser("wssms").OTP & vbLf))
+        Finally
+            E.WriteSettings(Sub(ws) Return)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub RequestSDResponse_answers_the_encrypted_secret_data()
         Assert.Matches("^RC=0&SD=[0-9]+$", Ask("RequestSDResponse", WsEnv.SvcPW, "wssd", "12345678"))
         Assert.StartsWith("RC=21&", Ask("RequestSDResponse", WsEnv.SvcPW, "wssd", "1234567"))

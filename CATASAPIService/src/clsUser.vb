@@ -351,7 +351,7 @@ Public Class clsUser
             Return sXML
         End Try
         Dim sSQL As String = ""
-        Dim my_Random As String = lclGlobals.CreateRandomString(15)
+        my_Random = lclGlobals.CreateRandomString(15)
         Select Case Val(lclWebService.DBType)
             Case 0
                 sSQL = "UPDATE Users SET " & _
@@ -439,7 +439,7 @@ Public Class clsUser
     Public Function GenerateNewRandom(ByVal lclWebService As clsWebService) As String
         Dim lclGlobals As New clsGlobals
         Dim sSQL As String = ""
-        Dim my_Random As String = lclGlobals.CreateRandomString(15)
+        my_Random = lclGlobals.CreateRandomString(15)
         sSQL = "UPDATE Users SET Users.Random = '" & my_Random & "' " & _
         " WHERE LoginName = '" & my_LoginName & "'"
         Dim sError As String = lclGlobals.ExecSQL(sSQL, lclWebService)
@@ -580,7 +580,7 @@ Public Class clsUser
     Friend Function DeleteUser(ByVal strLoginName As String, ByVal lclWebService As clsWebService) As String
         Dim lclGlobals As New clsGlobals
         my_Error = "" : my_SQLError = ""
-        If Trim(strLoginName) = "root" Then
+        If String.Compare(Trim(strLoginName), "root", True) = 0 Then
             my_Error = "Root id can not be removed."
             Return "RC=" & 19 & "&ERROR=" & my_Error
         End If
@@ -595,7 +595,7 @@ Public Class clsUser
     Friend Function DisableUser(ByVal strLoginName As String, ByVal lclWebService As clsWebService) As String
         Dim lclGlobals As New clsGlobals
         my_Error = "" : my_SQLError = ""
-        If Trim(strLoginName) = "root" Then
+        If String.Compare(Trim(strLoginName), "root", True) = 0 Then
             my_Error = "Root id can not be disabled."
             Return "RC=" & 19 & "&ERROR=" & my_Error
         End If
@@ -627,7 +627,7 @@ Public Class clsUser
     Friend Function EnableUser(ByVal strLoginName As String, ByVal lclWebService As clsWebService) As String
         Dim lclGlobals As New clsGlobals
         my_Error = "" : my_SQLError = ""
-        If Trim(strLoginName) = "root" Then
+        If String.Compare(Trim(strLoginName), "root", True) = 0 Then
             my_Error = "Root id can not be Enabled."
             Return "RC=" & 19 & "&ERROR=" & my_Error
         End If

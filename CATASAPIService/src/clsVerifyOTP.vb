@@ -121,6 +121,8 @@ Public Class clsVerifyOTP
                 Catch ex As Exception
                     retval = "RC=99&ERROR=Faild AD Authentication. Reason: " & ex.Message
                     Return retval
+                Finally
+                    WinSecDirEntry.Dispose()
                 End Try
 
             Else

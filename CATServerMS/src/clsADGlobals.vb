@@ -87,16 +87,20 @@ Module clsADGlobals
             objSearcher.SearchRoot = objEntry
             ' Matches on cn, not on sAMAccountName, anywhere below ADPath.
             objSearcher.Filter = "(&(objectClass=user) (cn=" & UserName & "))"
-            Dim res As SearchResultCollection = objSearcher.FindAll()
+            Using res As SearchResultCollection = objSearcher.FindAll()
 
-            If res.Count = 0 Then
-                Return False
-            Else
-                Return True
-            End If
+                If res.Count = 0 Then
+                    Return False
+                Else
+                    Return True
+                End If
+            End Using
 
         Catch E As Exception
             MsgBox(E.Message)
+        Finally
+            objSearcher.Dispose()
+            objEntry.Dispose()
         End Try
 
 
@@ -118,7 +122,7 @@ Module clsADGlobals
                         Case 0
                             ADgetVersion = "Windows 95"
                         Case 10
-                            If .Version.Revision.ToString() = "2222A" Then
+                            If (.Version.Build And &HFFFF) = 2222 Then
                                 ADgetVersion = "Windows 98 Second Edition"
                             Else
                                 ADgetVersion = "Windows 98"
@@ -250,6 +254,7 @@ Module clsADGlobals
         Dim dicGroups As New Dictionary(Of Long, String)
 
         fltString.Append("(&(objectCategory=Group)(groupType=-2147483646)(name=*))")
+        Filter.Filter = fltString.ToString
         Try
 
             Filter.SearchScope = DirectoryServices.SearchScope.Subtree
@@ -270,8 +275,7 @@ Module clsADGlobals
                 Catch ex As Exception
                     AddToLog(Now() & " Failed to set srDirectoryEntryName. Reason: " & ex.Message, "DEBUG")
                 End Try
-                ' The search above uses no group filter of its own, so it returns entries of any
-                ' class and only those whose schema class is Group are kept.
+                ' Only entries whose schema class is Group are kept.
                 If String.Compare(srSchemaClassName, "Group", True) = 0 Then
                     Dim lngIDNum As Long = GidNum(sr.GetDirectoryEntry)
                     ' A token of 0 means GidNum failed, and that group is left out. A duplicate
@@ -286,9 +290,11 @@ Module clsADGlobals
             ADIDs.Dispose()
 
         Catch ex As Exception
-            ADExtendedLogBox.Items.Add(Now() & " Failed to build groups dictionary. Reason: " & ex.Message)
+            If ADExtendedLog Then ADExtendedLogBox.Items.Add(Now() & " Failed to build groups dictionary. Reason: " & ex.Message)
             AddToLog(Now() & " Failed to build groups dictionary. Reason: " & ex.Message, "DEBUG")
             MsgBox("Failed to build groups dictionary. Check the log for errors.")
+            dEntry.Close()
+            Filter.Dispose()
             Return dt
         End Try
 
@@ -577,6 +583,9 @@ FINISH:
         Catch ex As Exception
             AddToLog("GetUsers error: " & ex.Message, "DEBUG")
             If ADExtendedLog Then ADExtendedLogBox.Items.Add(Now() & " GetUsers error: " & ex.Message)
+            dEntry.Close()
+            If Result IsNot Nothing Then Result.Dispose()
+            Filter.Dispose()
         End Try
 
 
@@ -638,11 +647,12 @@ FINISH:
     ''' user or a maybe 'EXISTING' user.
     ''' </summary>
     ''' <param name="UID">The properties of the user.UserID; NAME</param>
-    ''' <returns>0 if the user does not exist; 1 if it does exist & 2 existing user created later the the AD creationdate</returns>
+    ''' <returns>0 if the user does not exist; 1 if it does exist & 2 existing user created later the the AD creationdate, or the check could not be made</returns>
     ''' <remarks></remarks>
     Function IsUserNew(ByVal UID As String, ByVal ADCreatedDate As Date) As Integer
 
         Dim dbCommand As Odbc.OdbcCommand
+        Dim dbReader As Odbc.OdbcDataReader = Nothing
         Dim MySQL As String
         Dim DateOfCATCreation As DateTime
         Dim result As Integer = 0
@@ -666,7 +676,7 @@ FINISH:
 
             dbConnection.Open()
 
-            Dim dbReader As Odbc.OdbcDataReader = dbCommand.ExecuteReader()
+            dbReader = dbCommand.ExecuteReader()
 
             ' Only the first matching row is read.
             If (dbReader.Read()) Then
@@ -690,6 +700,10 @@ FINISH:
 
         Catch ex As Exception
             AddToLog("Problem disbaling AD missing IDs. Error: " & ex.Message, "")
+            result = 2
+        Finally
+            If dbReader IsNot Nothing Then dbReader.Close()
+            dbConnection.Close()
         End Try
 
 

@@ -1105,6 +1105,7 @@ Friend Class clsAppRegistry
             ' logged.
             rKey = Registry.LocalMachine.CreateSubKey("Software\SyvaVex\Settings", RegistryKeyPermissionCheck.Default)
             rKey.SetValue(SKey, Value)
+            rKey.Close()
         Catch ex As Exception
             AddToLog("Registry values. Save to Registery key: " & SKey & " Problem : " & ex.Message, "DEBUG")
             my_Error = ex.Message
@@ -1133,12 +1134,15 @@ Friend Class clsAppRegistry
         GetKey = DefVal
         Try
             Dim rKey As RegistryKey
-            ' Even a read opens the key with CreateSubKey, so reading on a fresh machine creates
-            ' the settings key. It also needs write access to LocalMachine.
-            rKey = Registry.LocalMachine.CreateSubKey(keyPath, RegistryKeyPermissionCheck.Default)
+            ' A read opens the key read-only, so no write access to LocalMachine is needed and a
+            ' missing key gives the default.
+            rKey = Registry.LocalMachine.OpenSubKey(keyPath)
             ' GetValue returns an Object that is converted to String here, so a DWORD value of 5
             ' comes back as "5".
-            GetKey = rKey.GetValue(SKey)
+            If rKey IsNot Nothing Then
+                GetKey = rKey.GetValue(SKey)
+                rKey.Close()
+            End If
         Catch ex As Exception
             AddToLog("Registry values. Get Registery key: " & SKey & " Problem : " & ex.Message, "DEBUG")
             my_Error = ex.Message
@@ -1320,9 +1324,9 @@ Friend Class clsAppRegistry
             my_ADSyncEnabledOnly = CovBoolean(GetKey("ADSyncEnabledOnly", "False"))
             my_ADSyncUnLockedOnly = CovBoolean(GetKey("ADSyncUnLockedOnly", "False"))
             sDate = GetKey("ADLastSyncDate")
-            ' DateValue keeps only the date part, so a time saved by the setter is lost on reload.
+            ' CDate keeps both the date and the time saved by the setter.
             ' With no valid stored date, the field keeps Now from construction.
-            If IsDate(sDate) Then my_ADLastSyncDate = DateValue(sDate)
+            If IsDate(sDate) Then my_ADLastSyncDate = CDate(sDate)
             my_ADSyncFromLastSync = CovBoolean(GetKey("ADSyncFromLastSync", "False"))
             my_ADUseAnotherID = CovBoolean(GetKey("ADUseAnotherID", "False"))
             my_ADDisableMissingIDS = CovBoolean(GetKey("ADDisableMissingIDS", "False"))

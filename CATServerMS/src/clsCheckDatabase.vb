@@ -59,7 +59,7 @@ Public Class clsCheckDatabase
         my_ErrorCode = 0
         my_ErrorMessage = ""
         Dim bReturn As Boolean = True
-        Dim DR As Odbc.OdbcDataReader
+        Dim DR As Odbc.OdbcDataReader = Nothing
         Dim csTables As DataTable
         Try
             cmd.Connection() = conn      'set connection
@@ -94,6 +94,9 @@ Public Class clsCheckDatabase
             bReturn = False
             my_ErrorMessage = ex.Message
             clsGlobals.AddToLog("The selected DSN failed the test table: " & tbName & " with error: " & ex.Message, "DEBUG")
+        Finally
+            If DR IsNot Nothing AndAlso Not DR.IsClosed Then DR.Close()
+            conn.Close()
         End Try
         Return bReturn
     End Function

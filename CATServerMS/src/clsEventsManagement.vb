@@ -32,7 +32,7 @@ Public Class clsEventsManagement
 
     Public Function CleanTable() As Boolean
         'check if table name is not empty
-        If m_TableName.Length = 0 Then
+        If String.IsNullOrEmpty(m_TableName) Then
             m_ErrorMsg = "Missing Table Name"
             Return False
         End If

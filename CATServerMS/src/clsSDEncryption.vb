@@ -70,7 +70,7 @@ Public Class clsSDEncryption
 
             Case EncryptMethod.SingleKey
                 ' An empty key leaves the data as plain text instead of failing.
-                If my_SameEncryptionKey.Length = 0 Then
+                If String.IsNullOrEmpty(my_SameEncryptionKey) Then
                     Return SD
                 End If
 

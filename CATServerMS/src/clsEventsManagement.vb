@@ -98,8 +98,6 @@ Public Class clsEventsManagement
             Dim lMinID As Long = 0
             Dim dMinDate As DateTime = Nothing
             bResult = False
-            ' A fresh table: the last one keeps the COUNT(*) column, NOT NULL, which these rows can't fill.
-            cSQLx = New clsSQL
             cSQL = "SELECT MIN(ID) AS MinID, MIN([Date]) AS MinDate FROM " & m_TableName
             If clsGlobals.DBType = DBTypes.MySQL Then
                 cSQL = Replace(cSQL, Chr(91), Chr(96))
@@ -120,8 +118,6 @@ Public Class clsEventsManagement
             Dim lMaxID As Long = 0
             Dim dMaxDate As DateTime = Nothing
             bResult = False
-            ' A fresh table: the last one keeps the COUNT(*) column, NOT NULL, which these rows can't fill.
-            cSQLx = New clsSQL
             cSQL = "SELECT MAX(ID) AS MaxID, MAX([Date]) AS MaxDate FROM " & m_TableName
             If clsGlobals.DBType = DBTypes.MySQL Then
                 cSQL = Replace(cSQL, Chr(91), Chr(96))

@@ -93,8 +93,8 @@ Public Class clsSQL
         Dim DBConEvents As New OdbcConnection(strCon)
         Dim DBCmdEvents As New OdbcCommand(m_SQLStr)
 
-        ' Rows are dropped even if the query then fails, so GetDT is empty after a False return.
-        m_dt.Clear()
+        ' Rows and columns are dropped even if the query then fails, so GetDT is empty after a False return.
+        m_dt.Reset()
 
         Try
             DBCmdEvents.Connection = DBConEvents

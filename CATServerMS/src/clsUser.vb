@@ -540,7 +540,7 @@ Friend Class clsUser
         EventLog.LoginName = my_LoginName
         EventLog.EventType = eUserEventType.UserDelete
         If Not EventLog.AddEvent Then
-            AddToLog("Could not update EventsLog with Delete userid: " & my_UserID & ". Reason: " & mySQL.ErrorMessage, "DEBUG")
+            AddToLog("Could not update EventsLog with Delete userid: " & my_UserID & ". Reason: " & EventLog.ErrorMessage, "DEBUG")
             my_Error = EventLog.ErrorMessage
         End If
 
@@ -657,7 +657,7 @@ Friend Class clsUser
         EventLog.EventType = eUserEventType.UserModified
         EventLog.EventDescription = "User: " & my_UserID & " - details were updated."
         If Not EventLog.AddEvent Then
-            AddToLog("Could not update EventsLog with Update userid: " & my_UserID & ". Reason: " & mySQL.ErrorMessage, "DEBUG")
+            AddToLog("Could not update EventsLog with Update userid: " & my_UserID & ". Reason: " & EventLog.ErrorMessage, "DEBUG")
             my_Error = EventLog.ErrorMessage
         End If
 
@@ -690,6 +690,7 @@ Friend Class clsUser
         End If
 
         GetSD()
+        If my_Error <> "" Then Return False
 
         Return True
 
@@ -716,13 +717,13 @@ Friend Class clsUser
         End If
 
         Try
-            my_FullName = myData.Rows(0).Item("FullName") & ""
+            my_FullName = ClearValue(myData.Rows(0).Item("FullName") & "")
             my_SMSEnabled = myData.Rows(0).Item("SMSEnabled") & ""
             my_Enabled = myData.Rows(0).Item("Enabled")
-            my_CellularNo = myData.Rows(0).Item("SMSNumber") & ""
-            my_CellularType = myData.Rows(0).Item("CellularType") & ""
-            my_OrgUnit = myData.Rows(0).Item("OrgUnit") & ""
-            my_ADGroup = myData.Rows(0).Item("ADGroup") & ""
+            my_CellularNo = ClearValue(myData.Rows(0).Item("SMSNumber") & "")
+            my_CellularType = ClearValue(myData.Rows(0).Item("CellularType") & "")
+            my_OrgUnit = ClearValue(myData.Rows(0).Item("OrgUnit") & "")
+            my_ADGroup = ClearValue(myData.Rows(0).Item("ADGroup") & "")
             my_OnFixedPassword = myData.Rows(0).Item("OnFixedPassword")
 
             If IsNumeric(myData.Rows(0).Item("ADUpdUID")) Then
@@ -734,9 +735,9 @@ Friend Class clsUser
             my_CreationDate = myData.Rows(0).Item("CreationDate")
             my_ExpirationDate = myData.Rows(0).Item("ExpirationDate")
             my_Random = myData.Rows(0).Item("Random") & ""
-            my_OrgUnit = myData.Rows(0).Item("OrgUnit") & ""
-            my_Comment = myData.Rows(0).Item("Comment") & ""
-            my_Email = myData.Rows(0).Item("Email") & ""
+            my_OrgUnit = ClearValue(myData.Rows(0).Item("OrgUnit") & "")
+            my_Comment = ClearValue(myData.Rows(0).Item("Comment") & "")
+            my_Email = ClearValue(myData.Rows(0).Item("Email") & "")
             my_UserID = myData.Rows(0).Item("UserID")
             my_Administrator = myData.Rows(0).Item("Administrator")
 
@@ -758,14 +759,14 @@ Friend Class clsUser
             If IsDate(myData.Rows(0).Item("DeployedDate")) Then my_DeployedDate = myData.Rows(0).Item("DeployedDate")
             If IsDate(myData.Rows(0).Item("DeployedDownDate")) Then my_DeployedDownDate = myData.Rows(0).Item("DeployedDownDate")
             my_DeployedJad = myData.Rows(0).Item("DeployedJad") & ""
-            If Not IsNumeric(myData.Rows(0).Item("DeployedEncrypted")) Then
+            If IsNumeric(myData.Rows(0).Item("DeployedEncrypted")) Then
                 my_DeployedEncrypted = myData.Rows(0).Item("DeployedEncrypted")
             Else
                 my_DeployedEncrypted = False
             End If
             my_DeployedPW = myData.Rows(0).Item("DeployedPW") & ""
         Catch ex As Exception
-
+            my_Error = ex.Message
             Return False
         End Try
 
@@ -781,6 +782,10 @@ Friend Class clsUser
         Try
 
             myRC = SCV.GetUser(my_LoginName, myValidatorUser)
+            If myRC <> 0 Then
+                my_Error = GetErrorString(myRC)
+                Exit Sub
+            End If
 
             my_SecretData = myValidatorUser.SecretData.Trim
             my_SecretData = my_SecretData & ""

@@ -10,8 +10,8 @@ Public Class frmDataFilterTblForm
     Dim BaseSelection As String
     Dim LCurrSelectionTable As String
     ''' <summary>
-    ''' Holds name, type name and index for up to 21 columns; a table with more columns throws in
-    ''' the first loop of BuildFields, which sits outside the Try.
+    ''' Holds name, type name and index for each column; BuildFields resizes it to the table's
+    ''' column count before filling it.
     ''' </summary>
     Dim Fields(0 To 20, 0 To 4) As String
     Dim myTbl As DataTable
@@ -34,6 +34,7 @@ Public Class frmDataFilterTblForm
         Dim lcDispWidth As Int16
         lcDispWidth = Me.Width
 
+        ReDim Fields(myTbl.Columns.Count - 1, 4)
         For i = 0 To myTbl.Columns.Count - 1
             fldName = myTbl.Columns(i).ColumnName
             fldType = myTbl.Columns(i).DataType.FullName

@@ -24,7 +24,7 @@ Public Class frmSecretDataResponse
 
         ' Checked before anything is logged or renewed, so a too-short challenge leaves the user's
         ' secret data untouched.
-        If txtSDChallenge.Text.Length < 8 Then
+        If txtSDChallenge.Text.Trim.Length < 8 Then
             MsgBox("Please enter a valid Challenge value from your CAT. The Challenge has to be at least 8 characters.")
             Exit Sub
         End If

@@ -53,6 +53,8 @@ Public Class frmShowSQLForm
 
         Catch ex As Exception
             MsgBox(ex.ToString, MsgBoxStyle.Exclamation, "Data Selection Error")
+        Finally
+            db1Conn.Close()
         End Try
 
     End Sub

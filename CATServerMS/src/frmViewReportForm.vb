@@ -24,9 +24,9 @@ Public Class frmViewReportForm
 
     End Sub
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
-        ' The viewer fills the form less 20 pixels each way, e.g. an 800x600 form gives a 780x580
-        ' viewer.
-        rptViewer.Size = New Size(Me.Size.Width - 20, Me.Size.Height - 20)
+        ' The viewer fills the form's client area less 20 pixels each way, e.g. an 800x600 client
+        ' area gives a 780x580 viewer.
+        rptViewer.Size = New Size(Me.ClientSize.Width - 20, Me.ClientSize.Height - 20)
     End Sub
 
     Public Sub ShowReport(ByVal strSQL As String)
@@ -39,6 +39,7 @@ Public Class frmViewReportForm
         If Not File.Exists(strReportPath) Then
             MsgBox("Unable to locate report file:" & vbCrLf & strReportPath, MsgBoxStyle.Exclamation, "Report location error")
             Me.Close()
+            Exit Sub
         End If
 
         Dim db1Connstr As String = "DSN=" & DefDSN
@@ -98,6 +99,7 @@ Public Class frmViewReportForm
             End Try
 
         Finally
+            db1Conn.Close()
             Beep()
         End Try
 

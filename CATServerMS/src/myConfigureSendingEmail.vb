@@ -60,11 +60,13 @@ Public Class myConfigureSendingEmail
         End If
 
 
-        ' This check runs even when email services are unchecked, so From Email must pass it for
-        ' every save.
-        If Not EmailAddressCheck(txtFromEmail.Text) Then
-            MsgBox("Please enter a valid Email address to From Email")
-            Exit Sub
+        ' This check runs even when email services are unchecked, so a From Email that is entered
+        ' must pass it for every save.
+        If txtFromEmail.Text.Length > 0 Then
+            If Not EmailAddressCheck(txtFromEmail.Text) Then
+                MsgBox("Please enter a valid Email address to From Email")
+                Exit Sub
+            End If
         End If
 
         ' save the current settings to globals, to save time loading it later when restarting

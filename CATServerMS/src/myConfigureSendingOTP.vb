@@ -41,10 +41,20 @@ Public Class myConfigureSendingOTP
     End Sub
 
     Private Sub pbSaveSMSSettings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbSaveSMSSettings.Click
+        Dim validTime As Integer
+        Try
+            validTime = CInt(txtSentOTPValidTime.Text)
+        Catch ex As InvalidCastException
+            MsgBox("Please enter a valid number of minutes for the OTP validity time.")
+            Exit Sub
+        Catch ex As OverflowException
+            MsgBox("Please enter a valid number of minutes for the OTP validity time.")
+            Exit Sub
+        End Try
         clsGlobals.MySettings.EnableSendOTPService = ckEnableSendOTP.Checked
-        ' CInt rounds "2.5" to 2 and throws on empty or non-numeric text. EnableSendOTPService has
-        ' already been updated by then.
-        clsGlobals.MySettings.SentOTPValidTime = CInt(txtSentOTPValidTime.Text)
+        ' CInt rounds "2.5" to 2 and throws on empty or non-numeric text. That is checked above,
+        ' before any setting is updated.
+        clsGlobals.MySettings.SentOTPValidTime = validTime
         clsGlobals.MySettings.SentOTPMessage = txtSentOTPMessage.Text
         clsGlobals.MySettings.SendOTPUseASP = rbUseASP.Checked
         clsGlobals.MySettings.SendOTPUseEmail = rbUseEmail.Checked

@@ -49,9 +49,9 @@ Public Class myConfigureSendingSMS
             objLogMain.EventType = CatEventTypes.eAdministrator
             objLogMain.UserID = AdminIDNum
 
-            Dim objWC As System.Net.WebClient
-            Dim objStream As System.IO.Stream
-            Dim objStreamReader As System.IO.StreamReader
+            Dim objWC As System.Net.WebClient = Nothing
+            Dim objStream As System.IO.Stream = Nothing
+            Dim objStreamReader As System.IO.StreamReader = Nothing
             Dim objWebResult As String
 
             Try
@@ -83,6 +83,10 @@ Public Class myConfigureSendingSMS
                 objLogMain.AddEvent()
 
                 MsgBox("Had a problem opening the URL. Reason: " & strError)
+            Finally
+                If objStreamReader IsNot Nothing Then objStreamReader.Close()
+                If objStream IsNot Nothing Then objStream.Close()
+                If objWC IsNot Nothing Then objWC.Dispose()
             End Try
         Else
             ' Send by Email to send the SMS

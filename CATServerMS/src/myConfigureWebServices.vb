@@ -21,7 +21,8 @@ Public Class myConfigureWebServices
             txtAdminID.Text = myWebService.AdminID
             txtAdminPW.Text = (myWebService.AdminPW)
             txtRetypePW.Text = myWebService.AdminPW
-            txtCATASAPIServicesURL.Text = myWebService.CATASAPIServiceURL
+            txtWebServiceDSN.Text = myWebService.WebServiceDSN
+            pdWebServiceDBType.SelectedIndex = myWebService.WebServiceDBType - 1
             txtSyvaVexServicePassword.Text = myWebService.SyvaVexServicePassword
             ' The retype box is filled with the same value, so saving without edits passes the
             ' match check.

@@ -176,6 +176,9 @@ Public Class myCurrentSetUp
         Catch ex As Exception
             MsgBox("Problem retrieving Statistics. Error: " & ex.Message, MsgBoxStyle.Exclamation, "Statistics Error")
             clsGlobals.AddToLog("Problem retrieving Statistics. Error: " & ex.Message, "DEBUG")
+        Finally
+            If DbReader IsNot Nothing Then DbReader.Close()
+            myODBCConnection.Close()
         End Try
     End Sub
 
@@ -418,11 +421,12 @@ Public Class myCurrentSetUp
         RegKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Run")
         Select Case AppAutoStart_Ck.Checked
             Case False
-                ' DeleteValue with one argument throws if the CATMonitor value does not exist.
-                RegKey.DeleteValue("CATMonitor")
+                ' With False as the second argument, DeleteValue does nothing if the CATMonitor value does not exist.
+                RegKey.DeleteValue("CATMonitor", False)
             Case True
                 RegKey.SetValue("CATMonitor", Application.StartupPath & "\CATMonitor.exe")
         End Select
+        RegKey.Close()
     End Sub
 
     Private Sub pbGetStats_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbGetStats.Click

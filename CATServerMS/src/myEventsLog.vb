@@ -25,6 +25,7 @@ Public Class myEventsLog
     Protected Overrides Sub OnResize(ByVal e As EventArgs)
         ' Keeps a 30 by 20 pixel margin, e.g. a 521x265 control gives a 491x245 grid.
         EventsLogView.Size = New Size(Me.Size.Width - 30, Me.Size.Height - 20)
+        MyBase.OnResize(e)
     End Sub
 
     Public Sub LocateEvent()

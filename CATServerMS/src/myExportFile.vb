@@ -48,7 +48,7 @@ Public Class myExportFile
             End If
             ProcessInstance.Start()
         Catch ex As Exception
-            ' do nothing
+            MsgBox("Unable to open file:" & vbCrLf & FN_Txt.Text & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Open File")
         End Try
     End Sub
 

@@ -48,6 +48,7 @@ Public Class myInitCATOptions
                     MsgBox("User root Expiration date update. Closing the application. Error: " & Updatemetadate.ErrorMessage, MsgBoxStyle.Exclamation, "Root ID update error")
                     AddToLog("User root Expiration date update Error: " & Updatemetadate.ErrorMessage, "DEBUG")
                     frmMainForm.Close()
+                    Exit Sub
                 Else
                     AddToLog("User root Expiration date updated successful.", "DEBUG")
                 End If
@@ -77,13 +78,13 @@ Public Class myInitCATOptions
         MySettings.UsingFixedPW = False
         MySettings.ADAuthenticationEnabled = False
 
-        If Not ADSyncEnabled_Chk.Checked Then
+        If Not ADSyncEnabled_Chk.Checked AndAlso frmMainForm.AppTree.Nodes("AppTree").Nodes("SysConfiguration").Nodes("ADConfigureAutoSync") IsNot Nothing Then
             frmMainForm.AppTree.Nodes("AppTree").Nodes("SysConfiguration").Nodes("ADConfigureAutoSync").Remove()
         End If
 
         If Radius_Chk.Checked Then
             MySettings.RadiusMode = "Normal"
-        Else
+        ElseIf frmMainForm.AppTree.Nodes("AppTree").Nodes("RadiusMan") IsNot Nothing Then
             frmMainForm.AppTree.Nodes("AppTree").Nodes("RadiusMan").Remove()
         End If
         'if choose to Start CAT Monitor Automaticaly on startup then set it up here
@@ -91,6 +92,7 @@ Public Class myInitCATOptions
             Dim regkey As Microsoft.Win32.RegistryKey
             regkey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
             regkey.SetValue("CATMonitor", Application.StartupPath & "\CATMonitor.exe")
+            regkey.Close()
             ' The Run entry is already written; a failed launch is only logged and reported, and
             ' the wizard still advances.
             Try

@@ -96,6 +96,7 @@ Public Class myInitSelectDSN
                             clsGlobals.DefDSN = DSNList_Lst.Text
                             clsGlobals.RestInstallation()
                             frmMainForm.Close()
+                            Exit Sub
                         Case MsgBoxResult.No
                             clsGlobals.DefDSN = DSNList_Lst.Text
                             clsGlobals.DBType = DBType_PB.SelectedIndex
@@ -105,6 +106,7 @@ Public Class myInitSelectDSN
                             clsGlobals.MySettings.InstallationDate = Now()
                             MsgBox("The Setup is completed. The application will now close. Please start the CAT MS again, to Login.", MsgBoxStyle.Exclamation, "CAT Initiation")
                             frmMainForm.Close()
+                            Exit Sub
                     End Select
                 Case 12 ' DBVer problem
                     MsgBox("DSN test failed test with: " & CheckDB.ErrorMessage & ". This could be a Database Version missmatch. Try running the CAT Upgrade Utility or consult with your distributor.")
@@ -128,7 +130,7 @@ Public Class myInitSelectDSN
     Private Sub dgvDsnList_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvDsnList.CellClick
         Dim Desc As String
         ' Clicks on the column header row are ignored.
-        If e.ColumnIndex >= 0 And e.RowIndex < 0 Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
         ' The values come from CurrentRow, so the grid must have the DsnName and DsnDescription
         ' columns.
         DSNList_Lst.Text = dgvDsnList.CurrentRow.Cells("DsnName").Value

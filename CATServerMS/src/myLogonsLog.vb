@@ -13,6 +13,7 @@ Public Class myLogonsLog
         ' This keeps a margin of 30 px in width and 20 px in height. For example, 486x306 gives
         ' 456x286.
         LogonsLogView.Size = New System.Drawing.Size(Me.Size.Width - 30, Me.Size.Height - 20)
+        MyBase.OnResize(e)
     End Sub
 
 #End Region
@@ -26,6 +27,7 @@ Public Class myLogonsLog
         ' The refresh runs whatever the dialog result is, using whatever CurrReportSQL the dialog
         ' left.
         dlgFilter.ShowDialog()
+        dlgFilter.Dispose()
         ' The table is set again after the dialog returns, so later code sees QLogons.
         clsGlobals.CurrSelectionTable = "QLogons"
         clsGlobals.RefreshDataGridView(LogonsLogView, clsGlobals.DefDSN, clsGlobals.CurrReportSQL)

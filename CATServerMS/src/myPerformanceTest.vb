@@ -6,6 +6,7 @@ Imports System.Data.SqlClient
 Public Class myPerformanceTest
 
     Private Sub StartTest_PB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartTest_PB.Click
+        StartTest_PB.Enabled = False
         StartTime_Txt.Text = Now()
         Log_Lst.Items.Clear()
         Dim sUser As String
@@ -26,6 +27,7 @@ Public Class myPerformanceTest
                 ' Duration counts whole seconds, e.g. 10:00:05 to 10:00:47 gives 42.
                 Duration_Txt.Text = DateDiff(DateInterval.Second, CDate(StartTime_Txt.Text), CDate(FinishTime_Txt.Text))
         End Select
+        StartTest_PB.Enabled = True
 
     End Sub
 

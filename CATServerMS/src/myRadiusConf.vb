@@ -43,7 +43,7 @@ Public Class myRadiusConf
             Exit Sub
         End If
 
-        If txtSharedSecret.Text.Length < 4 Then
+        If txtSharedSecret.Text.Trim.Length < 4 Then
             MessageBox.Show("Invalid Shared Secret. Must be more than 4 characters.")
             Exit Sub
         End If
@@ -73,7 +73,7 @@ Public Class myRadiusConf
         If RetValue = System.Windows.Forms.DialogResult.Cancel Then : Exit Sub : End If
 
         Dim strSQL As String
-        strSQL = "DELETE FROM clients WHERE ip_address = '" & txtClientIP.Text.Replace("'", "''") & "'"
+        strSQL = "DELETE FROM clients WHERE ip_address = '" & txtClientIP.Text.Trim.Replace("'", "''") & "'"
         mySQL.SQLStr = strSQL
         If mySQL.ExecuteSQL("") = False Then
             MessageBox.Show("Failed to remove client. Reason: " & mySQL.ErrorMessage)
@@ -85,7 +85,8 @@ Public Class myRadiusConf
 
     Private Sub btnPrtUpdate_Click(sender As System.Object, e As System.EventArgs) Handles btnPrtUpdate.Click
         'save settings
-        If IsNumeric(txtPort.Text) = False Then : MessageBox.Show("Please enter a valid Port number.") : Exit Sub : End If
+        Dim portNum As Integer
+        If Integer.TryParse(txtPort.Text, portNum) = False OrElse portNum < 1 OrElse portNum > 65535 Then : MessageBox.Show("Please enter a valid Port number.") : Exit Sub : End If
 
         clsGlobals.MySettings.RadiusPort = txtPort.Text
         clsGlobals.MySettings.RadiusLogFilePath = txtRadiusTxtLogFilePath.Text

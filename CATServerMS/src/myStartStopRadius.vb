@@ -65,7 +65,7 @@ Public Class myStartStopRadius
     End Sub
 
     Private Function IsRadiusRunning(Optional ByVal isRunning As Boolean = False) As Boolean
-        Dim mySC As New System.ServiceProcess.ServiceController()
+        Using mySC As New System.ServiceProcess.ServiceController()
 
         mySC.ServiceName = "CATRadiusAuthServer"
         txtRadiusLastSS.Text = clsGlobals.MySettings.RadiusLastSS
@@ -82,6 +82,7 @@ Public Class myStartStopRadius
             pdStartMode.SelectedIndex = 0
             Return False
         End If
+        End Using
 
     End Function
 
@@ -94,6 +95,10 @@ Public Class myStartStopRadius
         Catch ex As Exception
             'Do nothing
         End Try
+        If Not IsNothing(prDebug) Then
+            prDebug.Dispose()
+            prDebug = Nothing
+        End If
 
     End Sub
 
@@ -125,6 +130,7 @@ Public Class myStartStopRadius
         Catch ex As Exception
             MessageBox.Show("Could not start the CAT Radius process: " & ex.Message)
         End Try
+        svcController.Dispose()
 
         IsRadiusRunning()
 
@@ -144,6 +150,7 @@ Public Class myStartStopRadius
             End Try
         End If
 
+        svcController.Dispose()
         stopDebugMode()
 
         IsRadiusRunning()
@@ -162,7 +169,9 @@ Public Class myStartStopRadius
                 MessageBox.Show("Could not stop the currently running CAT Radius process: " & ex.Message)
             End Try
         End If
+        svcController.Dispose()
         stopDebugMode()
+        Dim started As Boolean = False
 
         Try
             Dim scKey As RegistryKey
@@ -174,12 +183,13 @@ Public Class myStartStopRadius
             ' A missing ImagePath yields an empty string, and then nothing is started and no
             ' message appears.
             scPath = scKey.GetValue("ImagePath", "")
+            scKey.Close()
             If scPath.Length > 0 Then
                 Try
                     prDebug = New Diagnostics.Process
                     prDebug.StartInfo.FileName = scPath
                     prDebug.StartInfo.Arguments = "mode=debug"
-                    prDebug.Start()
+                    started = prDebug.Start()
                 Catch ex As Exception
                     MessageBox.Show("Failed to start CAT Radius in debug mode: " & ex.Message)
                 End Try
@@ -189,8 +199,8 @@ Public Class myStartStopRadius
             MessageBox.Show("Could not start the CAT Radius in debug mode: " & ex.Message)
         End Try
         ' The debug executable runs outside the service, so the service status is not Running;
-        ' passing True still shows the Stop state.
-        IsRadiusRunning(True)
+        ' passing True when the debug process started still shows the Stop state.
+        IsRadiusRunning(started)
     End Sub
 
 

@@ -235,7 +235,7 @@ Public Class myUserOTPDetails
                        MsgBoxStyle.Critical) = MsgBoxResult.Cancel Then Exit Sub
         End If
 
-        If UsersView1.SelectedRows.Count = 0 Or LoginName_Txt.Text.Length = 0 Then
+        If UsersView1.SelectedRows.Count = 0 Or LoginName_Txt.Text.Length = 0 Or currSelRow < 0 Then
             MsgBox("Please select a user. Click on the gray selection area of the identity row.")
             Exit Sub
         End If
@@ -425,10 +425,11 @@ Public Class myUserOTPDetails
 
 
                         Case Is = "CheckBox"
-                            ' A null cell is not numeric, so the checkbox keeps its previous
-                            ' state. Only cbOnFixedPassword was cleared above.
+                            ' A null cell is not numeric, so the checkbox is cleared.
                             If IsNumeric(UsersView1.Rows(currSelRow).Cells(Idx).Value) Then
                                 ctl.Checked = UsersView1.Rows(currSelRow).Cells(Idx).Value
+                            Else
+                                ctl.Checked = False
                             End If
                     End Select
                 End If
@@ -483,9 +484,15 @@ Public Class myUserOTPDetails
 
         newSDResponseForm.ShowDialog()
 
-        ' Unlike the Show SD path, this refresh does not restore the previous sort.
+        ' As in the Show SD path, this refresh restores the previous sort.
+        Dim ExistingSortOrder As SortOrder = UsersView1.SortOrder
+        Dim ExistingSortedColumn As DataGridViewColumn = UsersView1.SortedColumn
         RefreshSelection()
         UsersView1.Rows(0).Selected = False
+        If IsNothing(ExistingSortedColumn) = False Then
+            ExistingSortedColumn = UsersView1.Columns(ExistingSortedColumn.Name)
+            UsersView1.Sort(ExistingSortedColumn, ExistingSortOrder - 1)
+        End If
         LoadIdentityDetails(currSelRow, currSelCol)
         UsersView1.CurrentCell = UsersView1.Item(0, currSelRow)
     End Sub

@@ -16,6 +16,8 @@ Public Class myUsersImportAD
     Dim CheckFoundNodes As Boolean = True
     Dim TreeIsLoading As Boolean = False
     Dim LocateNodes As String = ""
+    Dim treeUseOtherID As Boolean = False
+    Dim treePath As String = "", treeUserID As String = "", treePassword As String = ""
 
 
     Private Sub myUsersImportAD_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -336,6 +338,8 @@ Public Class myUsersImportAD
         Catch ex As Exception
             MsgBox("Problem disbaling AD missing IDs. Error: " & ex.Message, MsgBoxStyle.Exclamation, "Statistics Error")
             clsGlobals.AddToLog("Problem disbaling AD missing IDs. Error: " & ex.Message, "DEBUG")
+        Finally
+            con.Close()
         End Try
     End Sub
 
@@ -344,6 +348,7 @@ Public Class myUsersImportAD
 
         Dim strConnString As String = "DSN=" & clsGlobals.DefDSN
         Dim con As New Odbc.OdbcConnection(strConnString)
+        Dim dr As Odbc.OdbcDataReader = Nothing
         clsGlobals.AddToLog("Get Statistics in myCurrentSetUp. ", "DEBUG")
         Try
             Dim com As New Odbc.OdbcCommand
@@ -352,7 +357,7 @@ Public Class myUsersImportAD
             ' On a failure the box reads as 0 for Val, so Can Import then equals Max Users.
             NumOfRegUsers_Txt.Text = 0
             com.CommandText = "select count(1) as UsersNum from users"
-            Dim dr As Odbc.OdbcDataReader = com.ExecuteReader
+            dr = com.ExecuteReader
             Do While dr.Read()
                 NumOfRegUsers_Txt.Text = dr.GetValue(0).ToString
             Loop
@@ -364,6 +369,9 @@ Public Class myUsersImportAD
         Catch ex As Exception
             MsgBox("Problem retrieving Statistics. Error: " & ex.Message, MsgBoxStyle.Exclamation, "Statistics Error")
             clsGlobals.AddToLog("Problem retrieving Statistics. Error: " & ex.Message, "DEBUG")
+        Finally
+            If dr IsNot Nothing Then dr.Close()
+            con.Close()
         End Try
     End Sub
 
@@ -468,6 +476,7 @@ Public Class myUsersImportAD
     End Sub
 
     Protected Overrides Sub OnResize(ByVal e As EventArgs)
+        MyBase.OnResize(e)
         TabControl1.Size = New Size(Me.Size.Width - 30, Me.Size.Height - 20)
         ImportLog_Lst.Size = New Size(TabControl1.Width - 20, TabControl1.Size.Height - 50)
         ADUsersView.Size = New Size(TabControl1.Width - 20, TabControl1.Size.Height - Label6.Top - 60)
@@ -589,9 +598,9 @@ Public Class myUsersImportAD
     Private Sub DeleteADMissingIDs(ByVal ADUpdUID As Long)
         Dim strConnString As String = "DSN=" & clsGlobals.DefDSN
         Dim con As New Odbc.OdbcConnection(strConnString)
+        Dim dr As Odbc.OdbcDataReader = Nothing
         Try
             Dim com As New Odbc.OdbcCommand
-            Dim dr As Odbc.OdbcDataReader
             Dim RowsOK As Integer = 0
             com.Connection = con
             con.Open()
@@ -633,6 +642,9 @@ Public Class myUsersImportAD
         Catch ex As Exception
             MsgBox("Problem Deleting AD missing IDs. Error: " & ex.Message, MsgBoxStyle.Exclamation, "Delete Error")
             clsGlobals.AddToLog("Problem Deleting AD missing IDs. Error: " & ex.Message, "DEBUG")
+        Finally
+            If dr IsNot Nothing Then dr.Close()
+            con.Close()
         End Try
 
     End Sub
@@ -681,12 +693,18 @@ Public Class myUsersImportAD
         If UseOtherID_RB.Checked = True Then
             If ADUserID_Txt.Text.Length = 0 Then
                 MsgBox("You selected to use a specific user credentials. Please enter a valid user id.")
+                TreeIsLoading = False
+                ProgBar.Style = ProgressBarStyle.Blocks
                 Exit Sub
             End If
         End If
 
         ' The directory is read off the UI thread. LoadingObjectChanged and LoadCompleted report
         ' progress and completion.
+        treeUseOtherID = UseOtherID_RB.Checked
+        treePath = ADPath_Txt.Text
+        treeUserID = ADUserID_Txt.Text
+        treePassword = ADPassword_Txt.Text
         clsGlobals.treeThread = New Threading.Thread(AddressOf loadTree)
         clsGlobals.treeThread.Start()
         pbExpandTree.Enabled = True
@@ -698,10 +716,10 @@ Public Class myUsersImportAD
     End Sub
 
     Private Sub loadTree()
-        If UseOtherID_RB.Checked = True Then
-            AdTreeView1.LoadDirectoryObjectsAsync(ADPath_Txt.Text, ADUserID_Txt.Text, ADPassword_Txt.Text)
+        If treeUseOtherID = True Then
+            AdTreeView1.LoadDirectoryObjectsAsync(treePath, treeUserID, treePassword)
         Else
-            AdTreeView1.LoadDirectoryObjectsAsync(ADPath_Txt.Text, "", "")
+            AdTreeView1.LoadDirectoryObjectsAsync(treePath, "", "")
         End If
     End Sub
     Private Sub AdTreeView1_AfterCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles AdTreeView1.AfterCheck
@@ -761,7 +779,7 @@ Public Class myUsersImportAD
             If checkValue Then txtGroupsFilterScript.Text &= ThisGroup
         ElseIf thisNode.ADObjectType <> ADObjectTypes.Container Then
             Dim ThisOU As String = thisNode.Text
-            OUFilter = OUFilter.Replace(ThisOU & ";", "")
+            OUFilter = (";" & OUFilter).Replace(";" & ThisOU & ";", ";").Substring(1)
             If checkValue Then OUFilter &= ThisOU & ";"
         End If
         GroupsFilter = txtGroupsFilterScript.Text
@@ -770,6 +788,7 @@ Public Class myUsersImportAD
 
     Sub ShowFirstLevel()
         Dim aNode As ADTreeNode
+        If AdTreeView1.Nodes.Count = 0 Then Exit Sub
         For Each aNode In AdTreeView1.Nodes(0).Nodes
             aNode.EnsureVisible()
         Next

@@ -230,9 +230,10 @@ Public Class myUsersImportCSV
                 Cursor.Current = Cursors.WaitCursor
                 PBar.Visible = True
                 Dim countRows As Integer = 0
+                Dim objReader As System.IO.StreamReader = Nothing
                 Try
                     'begin count the total number of lines
-                    Dim objReader As New System.IO.StreamReader(CSVFile_Txt.Text)
+                    objReader = New System.IO.StreamReader(CSVFile_Txt.Text)
                     Dim s As String = objReader.ReadLine()
                     Do While s IsNot Nothing
                         countRows += 1
@@ -267,6 +268,7 @@ Public Class myUsersImportCSV
                         nrow = InStr(s, Delimiter_Txt.Text)
                         Dim User As New clsUser
                         Dim imported As Boolean = True
+                        Dim nameFields As Integer = 0
                         ' The answer from the prompt applies only when no column is mapped to
                         ' Enabled.
                         If colEnabled = False Then
@@ -284,11 +286,13 @@ Public Class myUsersImportCSV
                             Select Case CSVView.Columns.Item(colPos).Text
                                 Case "LoginName"
                                     User.LoginName = str
+                                    nameFields += 1
                                     ' An empty LoginName or FullName skips addUser for this line,
                                     ' and no log entry is written.
                                     If str.Length = 0 Then imported = False
                                 Case "FullName"
                                     User.FullName = str
+                                    nameFields += 1
                                     If str.Length = 0 Then imported = False
                                 Case "CellularNo"
                                     User.CellularNo = str
@@ -322,7 +326,7 @@ Public Class myUsersImportCSV
                             s = Trim(Mid(s, nrow + 1))
                             nrow = InStr(s, Delimiter_Txt.Text)
                         End While
-                        If imported = True Then
+                        If imported = True And nameFields = 2 Then
                             ' Any non-zero result from addUser is a failure and its ErrorMessage
                             ' is logged.
                             If User.addUser() <> 0 Then ImportLog_Lst.Items.Add("Line:" & countRows & " problem adding user: " & User.ErrorMessage)
@@ -332,6 +336,7 @@ Public Class myUsersImportCSV
                     objReader.Close()
                     Import_PB.Enabled = True
                 Catch ex As Exception
+                    If objReader IsNot Nothing Then objReader.Close()
                     ' An exception ends the whole import; countRows shows the line it reached.
                     ImportLog_Lst.Items.Add("Line:" & countRows & " import error: " & ex.Message)
                 End Try

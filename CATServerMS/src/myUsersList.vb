@@ -18,13 +18,14 @@ Public Class myUsersList
 
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
         ' Keeps the grid above the details box; 30 and 20 are the margins left around it.
+        MyBase.OnResize(e)
         UsersView1.Size = New Size(Me.Size.Width - 30, Me.Size.Height - UserDetailsGroupBox.Size.Height - 20)
     End Sub
 
     Private Sub UsersView1_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles UsersView1.CellClick
         ' A click on a column header has RowIndex -1, so sorting or resizing does not load a row
         ' into the form.
-        If (e.ColumnIndex >= 0) And (e.RowIndex < 0) Then
+        If e.RowIndex < 0 Then
             Exit Sub
         End If
 
@@ -319,10 +320,12 @@ Public Class myUsersList
         ' NoMess True skips the prompts and selection checks. Randomize makes a new secret for the
         ' login in txtLoginName, uses the SMS flag from ckSMSEnabled, then refreshes the grid and
         ' calls Clear itself.
+        Dim onFixedPW As Boolean = ckOnFixedPassword.Checked
+        Dim newLoginName As String = txtLoginName.Text.Trim
         Randomize(True)
-        If ckOnFixedPassword.Checked Then
+        If onFixedPW Then
             Dim tmpAC As New clsUser
-            tmpAC.LoginName = txtLoginName.Text.Trim
+            tmpAC.LoginName = newLoginName
             If Not tmpAC.UpdateLastSMSSentDate Then
                 MsgBox("Could not updatet the Last Date for Fixed PW. Reason: " & tmpAC.ErrorMessage, MsgBoxStyle.Exclamation, "Data Selection Error")
                 AddToLog("Could not updatet the Last Sent SMS Date for User: " & UserID_Txt.Text & " Error: " & tmpAC.ErrorMessage)
@@ -591,6 +594,7 @@ Public Class myUsersList
             dr.Close()
             AddToLog("Initiating OrgUnit List success.")
         Catch e As Exception
+            Odbc_cn.Close()
             MsgBox(e.ToString, MsgBoxStyle.Exclamation, "Initiating Lists Error")
             AddToLog("Initiating OrgUnit List Error: " & e.Message)
         End Try

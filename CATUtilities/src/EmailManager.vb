@@ -78,7 +78,7 @@ Public Class EmailManager
         my_ErrorMsg = ""
 
         Try
-            Dim objEmail As New MailMessage
+            Using objEmail As New MailMessage
 
             objEmail.From = New MailAddress(fromEmail)
             objEmail.To.Add(New MailAddress(toEmail))
@@ -95,15 +95,17 @@ Public Class EmailManager
             objEmail.Priority = MailPriority.Normal
             objEmail.ReplyToList.Add(New MailAddress(fromEmail))
 
-            Dim SmtpMail As New SmtpClient()
+            Using SmtpMail As New SmtpClient()
 
             ' The host and credentials given here replace any configured ones for this send only.
             SmtpMail.Host = SMTPHost
             Dim objCredentials As New Net.NetworkCredential(SMTPUserID, SMTPPassword)
             SmtpMail.Credentials = objCredentials
             SmtpMail.Send(objEmail)
+            End Using
 
             Return "RC=0"
+            End Using
 
         Catch ex As Exception
             my_ErrorMsg = ex.Message

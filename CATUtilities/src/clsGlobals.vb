@@ -42,14 +42,16 @@ Public Class clsGlobals
         Dim strConnect As String = "DSN=" & lclWebService.WebServiceDSN
         Dim strError As String = ""
         Try
-            Dim cmd As New OdbcCommand(SQL)
-            Dim conn As New OdbcConnection(strConnect)
+            Using cmd As New OdbcCommand(SQL)
+            Using conn As New OdbcConnection(strConnect)
 
             cmd.Connection = conn
             conn.Open()
             cmd.ExecuteNonQuery()
             cmd.Connection.Close()
             conn.Close()
+            End Using
+            End Using
         Catch ex As Exception
             strError = ex.Message & ";SQL=" & SQL
         End Try
@@ -223,7 +225,9 @@ Public Class clsGlobals
             objConnection.Open()
             'Execute the command and get the data into the DataReader
             Dim objTable As New DataTable
-            objTable.Load(objODBCCmd.ExecuteReader())
+            Using objReader As OdbcDataReader = objODBCCmd.ExecuteReader()
+                objTable.Load(objReader)
+            End Using
 
             objODBCCmd.Connection.Close()
             objConnection.Close()
@@ -235,6 +239,9 @@ Public Class clsGlobals
         Catch ExceptionObject As Exception
             Dim strError As String = ExceptionObject.Message
             objDataSet = ConvertErrorToDataset(99, strError)
+        Finally
+            objConnection.Dispose()
+            objODBCCmd.Dispose()
         End Try
         Return objDataSet
 
@@ -325,7 +332,7 @@ Public Class clsGlobals
     Public Function CreateRandomString(ByVal length As Integer) As String
 
         Dim strret As String
-        Dim rng As RandomNumberGenerator = New RNGCryptoServiceProvider()
+        Using rng As RandomNumberGenerator = New RNGCryptoServiceProvider()
         If length <= 0 Then
             Return Nothing
         End If
@@ -338,6 +345,7 @@ Public Class clsGlobals
         strret = Convert.ToBase64String(buff)
 
         Return strret
+        End Using
 
     End Function
 

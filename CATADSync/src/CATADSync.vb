@@ -172,6 +172,7 @@ Friend Class CATADSync
         ' System.Timers.Timer raises Elapsed on a pool thread. Stopping it here keeps a long sync
         ' from overlapping a second tick; it is restarted only after the interval has been reset.
         MyTimer.Stop()
+        Try
 
         Dim NextSyncAt As Date = NextSyncDate(ADSyncGlobal.MySettings.ADLastSyncDate)
 
@@ -190,8 +191,9 @@ Friend Class CATADSync
 
         GC.Collect()
 
-
+        Finally
         MyTimer.Start()
+        End Try
     End Sub
 
     Public Sub PerformSyncNow()
@@ -301,16 +303,16 @@ Friend Class CATADSync
 
             Case 0 'Weekly
 
-                Dim myDay As Integer = CInt(LastDate.DayOfWeek) - CInt(Now.DayOfWeek)
+                Dim myDay As Integer = ADSyncGlobal.MySettings.ADSyncDay - CInt(LastDate.DayOfWeek)
 
-                If myDay < 0 Then myDay = myDay + 7
+                If myDay <= 0 Then myDay = myDay + 7
 
                 NextDate = DateAdd(DateInterval.Day, myDay, LastDate)
 
             Case 1 'Daily
 
                 Dim TodayDate As New Date(Now.Year, Now.Month, Now.Day, ADSyncGlobal.MySettings.ADSyncTime, 0, 0)
-                NextDate = DateAdd(DateInterval.Day, 1, TodayDate)
+                If LastDate.Date < TodayDate.Date Then NextDate = TodayDate Else NextDate = DateAdd(DateInterval.Day, 1, TodayDate)
 
             Case 2 'Hours
                 ' One hour is added on top of the configured period. A period of 4 gives a next
@@ -506,6 +508,7 @@ Friend Class CATADSync
         Dim GUIDGroup As New Dictionary(Of Long, String)
 
         searchstring.Append("(&(objectCategory=Group)(groupType=-2147483646)(name=*))")
+        ADSearch.Filter = searchstring.ToString
         Dim res As SearchResultCollection = Nothing
         Try
             res = ADSearch.FindAll
@@ -863,6 +866,7 @@ Friend Class CATADSync
 
         Catch ex As Exception
             AddToLog("GetUsers error: " & newUserID & " . Reason: " & ex.Message, False)
+            resTable.Clear()
 
         Finally
             If Not IsNothing(TheDirectoryEntry) Then
@@ -1011,6 +1015,7 @@ Friend Class CATADSync
         Dim fconnect As String = "DSN=" & ADSyncGlobal.MySettings.DefDSN
         Dim Adoconn As New OdbcConnection(fconnect)
         Dim IDsDeletedCounter As Integer = 0
+        Dim AReader As OdbcDataReader = Nothing
 
         Try
             Dim Acom As New OdbcCommand
@@ -1019,7 +1024,7 @@ Friend Class CATADSync
             ' Every row whose stamp differs from this run's is processed, except the 'root' login.
             Dim theSQLString As String = "SELECT UserID, LoginName FROM Users WHERE LoginName <> 'root' AND  ADUpdUID <> " & ADUpdUID
             Acom.CommandText = theSQLString
-            Dim AReader As OdbcDataReader = Acom.ExecuteReader
+            AReader = Acom.ExecuteReader
 
             While AReader.Read
 
@@ -1059,6 +1064,9 @@ Friend Class CATADSync
 
         Catch ex As Exception
             AddToLog("Problem Deleting AD missing IDs. Reason: " & ex.Message, False)
+        Finally
+            If Not IsNothing(AReader) Then AReader.Dispose()
+            Adoconn.Dispose()
         End Try
 
     End Sub

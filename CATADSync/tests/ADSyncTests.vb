@@ -124,6 +124,15 @@ Public Class ADSyncTests
         SetReg("ADScheduleType", "1", "ADSyncTime", "6")                ' daily: tomorrow at the hour
         Settings().Refresh()
         Assert.Equal(Today.AddDays(1).AddHours(6), NextSyncDate(svc, last))
+        SetReg("ADScheduleType", "1", "ADSyncTime", "0")                ' daily, last run yesterday: due now
+        Settings().Refresh()
+        Assert.InRange(NextSyncDate(svc, Today.AddDays(-1)), Now.AddSeconds(-5), Now)
+        SetReg("ADScheduleType", "0", "ADSyncDay", CStr((CInt(last.DayOfWeek) + 2) Mod 7))  ' weekly: the chosen day
+        Settings().Refresh()
+        Assert.Equal(last.AddDays(2), NextSyncDate(svc, last))
+        SetReg("ADSyncDay", CStr(CInt(last.DayOfWeek)))                  ' weekly, run on the chosen day: a week on
+        Settings().Refresh()
+        Assert.Equal(last.AddDays(7), NextSyncDate(svc, last))
         SetReg("ADScheduleType", "3", "ADSyncPeriod", "1")              ' overdue: now
         Settings().Refresh()
         Assert.InRange(NextSyncDate(svc, last), Now.AddSeconds(-5), Now)

@@ -31,26 +31,28 @@ Public Class CATLogEvent
     Sub AddEvent(ByVal eventMess As String)
         my_Error = ""
         Dim sql As String
+        Dim command As OdbcCommand = Nothing
 
         Try
             sql = "INSERT INTO eventlog (EventID,UserID,Description) Values (8, ?, ?)"
 
-            Dim command As OdbcCommand = New OdbcCommand(sql)
+            command = New OdbcCommand(sql)
             command.Parameters.AddWithValue("UserID", my_UserID)
             command.Parameters.AddWithValue("Description", eventMess)
             command.Connection = conn
             conn.Open()
             command.ExecuteNonQuery()
             command.Connection.Close()
-            conn.Close()
-
-            command.Dispose()
-            conn.Dispose()
 
         Catch ex As Exception
             ADSyncGlobal.AddToLog("Could not update EventsLog with message: " & eventMess & " for: " & my_UserID & " err: " & ex.Message, False)
 
             my_Error = "Could not update EventsLog with message" & eventMess & " for userid: " & my_UserID & " err: " & ex.Message
+        Finally
+            If command IsNot Nothing Then command.Dispose()
+            conn.Close()
+            conn.Dispose()
+            conn = New OdbcConnection(connectionString)
         End Try
 
     End Sub

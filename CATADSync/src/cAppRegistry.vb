@@ -457,7 +457,7 @@ Friend Class cAppRegistry
     End Property
     ''' <summary>
     ''' A String over a Boolean field. Get yields "True" or "False". Set needs text that VB can
-    ''' convert to Boolean, and it saves the text exactly as given.
+    ''' convert to Boolean, and it saves the converted value as "True" or "False".
     ''' </summary>
     Public Property UsingFixedPW As String
         Get
@@ -466,7 +466,7 @@ Friend Class cAppRegistry
         End Get
         Set(ByVal value As String)
             my_UsingFixedPW = value
-            SaveKey("UsingFixedPW", value)
+            SaveKey("UsingFixedPW", my_UsingFixedPW.ToString())
         End Set
     End Property
     Public Property RadiusPATH As String
@@ -541,16 +541,17 @@ Friend Class cAppRegistry
     ''' calls. A failure leaves the in-memory field already changed by the caller.
     ''' </summary>
     Private Sub SaveKey(ByVal SKey As String, ByVal Value As String)
-        Dim AppAuth As RegistryKey
+        Dim AppAuth As RegistryKey = Nothing
         my_Error = ""
 
         Try
             AppAuth = Registry.LocalMachine.CreateSubKey("Software\SyvaVex\Settings", RegistryKeyPermissionCheck.Default)
             AppAuth.SetValue(SKey, Value)
-            AppAuth.Close()
         Catch ex As Exception
             ADSyncGlobal.AddToLog("Registry values. Save to Registery key: " & SKey & " Problem : " & ex.Message, False)
             my_Error = ex.Message
+        Finally
+            If AppAuth IsNot Nothing Then AppAuth.Close()
         End Try
 
     End Sub
@@ -654,6 +655,7 @@ Friend Class cAppRegistry
             ' FirstTime, whose initializer is True, becomes False.
             my_RadiusPATH = GetKey("RadiusPATH", "")
             my_RadiusLastSS = GetKey("RadiusLastSS", "")
+            my_RadiusDefaultPort = GetKey("RadiusDefaultPort", my_RadiusDefaultPort)
             my_FirstTime = CovBoolean(GetKey("FirstTime", ""))
             my_RadiusAutoStart = CovBoolean(GetKey("RadiusAutoStart", ""))
             my_AppAutoStart = CovBoolean(GetKey("AppAutoStart", ""))

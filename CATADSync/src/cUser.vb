@@ -408,6 +408,8 @@ Class cUser
             my_Error = "User add: " & my_LoginName & " Error: " & ex.Message
             AddToLog("User add: " & my_LoginName & " Error: " & ex.Message)
             AddToLog("SQL: " & sqlupd)
+            cmd.Dispose()
+            Con.Dispose()
             Return 3
         End Try
 
@@ -431,9 +433,11 @@ Class cUser
 
         SQL = "DELETE From Users WHERE UserID = " & my_UserID
 
+        Dim cmd As Odbc.OdbcCommand = Nothing
+        Dim con As Odbc.OdbcConnection = Nothing
         Try
-            Dim cmd As New Odbc.OdbcCommand(SQL)
-            Dim con As New Odbc.OdbcConnection(DSN)
+            cmd = New Odbc.OdbcCommand(SQL)
+            con = New Odbc.OdbcConnection(DSN)
             cmd.Connection = con
             con.Open()
             cmd.ExecuteNonQuery()
@@ -443,7 +447,10 @@ Class cUser
             con.Dispose()
         Catch ex As Exception
             AddToLog("Could not Delete userid: " & my_UserID & " err: " & ex.Message)
-            ' On failure only the log records it, ErrorMessage stays empty and no event is
+            my_Error = "Could not Delete userid: " & my_UserID & " err: " & ex.Message
+            If cmd IsNot Nothing Then cmd.Dispose()
+            If con IsNot Nothing Then con.Dispose()
+            ' On failure the log and ErrorMessage record it and no event is
             ' written.
             Exit Sub
         End Try
@@ -488,8 +495,8 @@ Class cUser
 
             cmd.CommandText = SQL
             cmd.Parameters.AddWithValue("LoginName", my_LoginName)
-            ' RecAf is 0 when no row has this login name, and that is logged rather than
-            ' treated as an error.
+            ' RecAf is 0 when no row has this login name: that is logged, no event is written,
+            ' and it is not treated as an error.
             RecAf = cmd.ExecuteNonQuery
 
             cmd.Connection.Close()
@@ -497,10 +504,14 @@ Class cUser
             cmd.Dispose()
             cons.Dispose()
             AddToLog(">> " & RecAf & " Identities were disabled.")
+            If RecAf = 0 Then Exit Sub
 
         Catch ex As Exception
             AddToLog("Problem disbaling AD missing IDs. Error: " & ex.Message)
             my_Error = "Problem disbaling AD missing IDs. Error: " & ex.Message
+            cmd.Dispose()
+            cons.Dispose()
+            Exit Sub
         End Try
 
         sev = New CATLogEvent()

@@ -58,7 +58,7 @@ Public Class clsSDEncryption
                 Result = SD 'NoEncryption
             Case 1 'UseTheSAME SharedEncryptionKEY
                 'Only This code is Implemented!!!
-                If my_SameEncryptionKey.Length = 0 Then
+                If String.IsNullOrEmpty(my_SameEncryptionKey) Then
                     Result = SD
                 Else
                     Dim EncSharedkey As String = getTheEncHex(SD, my_SameEncryptionKey)

@@ -15,9 +15,11 @@ Public Class frmViewReportForm
             Dim frmFilter As New frmDataFilterForm
             ' ShowDialog is modal, so the report is built only after the filter form closes.
             frmFilter.ShowDialog()
+            frmFilter.Dispose()
         End If
 
         ShowReport(strSQL)
+        If Me.IsDisposed Then Exit Sub
 
         Me.TopMost = True
         rptViewer.RefreshReport()
@@ -27,6 +29,7 @@ Public Class frmViewReportForm
         ' The viewer fills the form's client area less 20 pixels each way, e.g. an 800x600 client
         ' area gives a 780x580 viewer.
         rptViewer.Size = New Size(Me.ClientSize.Width - 20, Me.ClientSize.Height - 20)
+        MyBase.OnResize(e)
     End Sub
 
     Public Sub ShowReport(ByVal strSQL As String)

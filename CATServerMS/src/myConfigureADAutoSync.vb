@@ -396,9 +396,7 @@ Public Class myConfigureADAutoSync
         ProgBar.Style = ProgressBarStyle.Marquee
         ProgBar.MarqueeAnimationSpeed = 100     ' (Animation starts when set to a non-zero value).
         If Me.UseOtherID_RB.Checked Then
-            ' Exiting here leaves TreeIsLoading True, so AfterCheck ignores ticks until a later
-            ' load completes.
-            If Me.ADUserID_Txt.Text.Length = 0 Then MsgBox("You selected to use a specific user credentials. Please enter a valid user id.") : Exit Sub
+            If Me.ADUserID_Txt.Text.Length = 0 Then MsgBox("You selected to use a specific user credentials. Please enter a valid user id.") : TreeIsLoading = False : ProgBar.Style = ProgressBarStyle.Blocks : Exit Sub
             Me.AdTreeView1.LoadDirectoryObjectsAsync(Me.ADPath_Txt.Text, Me.ADUserID_Txt.Text, Me.ADPassword_Txt.Text)
         Else
             Me.AdTreeView1.LoadDirectoryObjectsAsync(Me.ADPath_Txt.Text, "", "")
@@ -469,17 +467,15 @@ Public Class myConfigureADAutoSync
             If checkValue Then txtGroupsFilterScript.Text &= mystr
         ElseIf thisNode.ADObjectType <> ADObjectTypes.Container Then
             mystr = thisNode.Text
-            OUFilter = OUFilter.Replace(mystr & ";", "")
+            OUFilter = (";" & OUFilter).Replace(";" & mystr & ";", ";").Substring(1)
             If checkValue Then OUFilter &= mystr & ";"
         End If
         GroupsFilter = txtGroupsFilterScript.Text
         txtOUsFilterScript.Text = OUFilter
     End Sub
 
-    ''' <summary>
-    ''' Reads Nodes(0), so the tree needs at least one root node.
-    ''' </summary>
     Public Sub ShowFirstLevel()
+        If AdTreeView1.Nodes.Count = 0 Then Exit Sub
         For Each firstLevelNode As ADTreeNode In AdTreeView1.Nodes(0).Nodes
             firstLevelNode.EnsureVisible()
         Next
@@ -651,15 +647,13 @@ Public Class myConfigureADAutoSync
             txtOUsFilterScript.Top = txtGroupsFilterScript.Top + txtGroupsFilterScript.Height + 10
         End If
     End Sub
-    ''' <summary>
-    ''' MyBase.OnResize is not called, so the Resize event is not raised.
-    ''' </summary>
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
 
         Me.TabControl1.Size = New Size(Me.Size.Width - 30, Me.Size.Height - 20)
         ' At 583x576 the tab is 553x556 and the grid 533x401, using 95 from Label6.Top.
         Me.ADUsersView.Size = New Size(Me.TabControl1.Width - 20, Me.TabControl1.Size.Height - Me.Label6.Top - 60)
         ResizeADTree()
+        MyBase.OnResize(e)
     End Sub
 
     Private Sub DayHour_PD_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DayHour_PD.SelectedIndexChanged

@@ -37,6 +37,7 @@ Public Class myEventsLog
         CurrSelectionCombos = ""
         CurrSelectionLists = "Description,Comment,"
         F.ShowDialog()
+        F.Dispose()
 
         ' Display ther resulting data from SELECTION
         CurrSelectionTable = "QEventsLog"

@@ -16,6 +16,7 @@ Public Class myUserOTPDetails
         ' 665 by 397-55-122-20=200.
         UsersView1.Size = New Size(Me.Size.Width - 40, (Me.Size.Height - testOTPGroupBox.Size.Height) - testOTPGroupBox.Location.Y - 20)
         '***************************************************
+        MyBase.OnResize(e)
     End Sub
 
     Sub New()
@@ -49,6 +50,7 @@ Public Class myUserOTPDetails
         CurrSelectionLists = "OrgUnit,"
 
         newDataFilterForm.ShowDialog()
+        newDataFilterForm.Dispose()
 
         CurrSelectionTable = "Users"
         RefreshDataGridView(UsersView1, DefDSN, CurrReportSQL)
@@ -475,7 +477,7 @@ Public Class myUserOTPDetails
         '**********************************************************************************
 
 
-        If UsersView1.SelectedRows.Count = 0 Or LoginName_Txt.Text.Length = 0 Then
+        If UsersView1.SelectedRows.Count = 0 Or LoginName_Txt.Text.Length = 0 Or currSelRow < 0 Then
             MsgBox("Please select a user. Click on the gray selection area of the identity row.")
             Exit Sub
         End If

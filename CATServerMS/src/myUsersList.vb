@@ -127,6 +127,7 @@ Public Class myUsersList
         CurrSelectionCombos = "CellularType,"
         CurrSelectionLists = "OrgUnit,"
         frmDataFilter.ShowDialog()
+        frmDataFilter.Dispose()
         CurrSelectionTable = "Users"
 
         RefreshDataGridView(UsersView1, DefDSN, CurrReportSQL)
@@ -623,6 +624,7 @@ Public Class myUsersList
             Odbc_cn.Close()
             AddToLog("Initiating CellularType List success")
         Catch e As Exception
+            Odbc_cn.Close()
             MsgBox(e.ToString, MsgBoxStyle.Exclamation, "Initiating Lists Error")
             AddToLog("Initiating CellularType List Error: " & e.Message)
         End Try

@@ -149,6 +149,8 @@ Public Class myConfigureAdditionalPW
             ' The click handler shows this message after a False return.
             my_errormsg = ex.Message
             Return False
+        Finally
+            ADEntry.Dispose()
         End Try
 
     End Function

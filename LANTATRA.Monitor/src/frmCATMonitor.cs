@@ -69,7 +69,7 @@ namespace LANTATRA.Monitor
         /// </summary>
         private bool IsRadiusRunning()
         {
-            ServiceController sc = new ServiceController();
+            using ServiceController sc = new ServiceController();
             sc.ServiceName = "CATRadiusAuthServer";
 
             if (sc.Status == ServiceControllerStatus.Running)
@@ -100,7 +100,7 @@ namespace LANTATRA.Monitor
             {
                 CATADSyncStatus.Text = "AD Auto Sync is disabled";
 
-                ServiceController sc = new ServiceController();
+                using ServiceController sc = new ServiceController();
                 sc.ServiceName = "CATADAutoSync";
 
                 if (sc.Status == ServiceControllerStatus.Running)
@@ -126,7 +126,7 @@ namespace LANTATRA.Monitor
         /// </summary>
         private void startCATRadiusInNormalModeToolStripMenuItem_Click(object sender, EventArgs e)
         {
-            ServiceController sc = new ServiceController();
+            using ServiceController sc = new ServiceController();
             sc.ServiceName = "CATRadiusAuthServer";
 
             if (sc.Status == ServiceControllerStatus.Running)
@@ -168,7 +168,7 @@ namespace LANTATRA.Monitor
         /// </summary>
         private void stopCATRadiusToolStripMenuItem_Click(object sender, EventArgs e)
         {
-            ServiceController sc = new ServiceController();
+            using ServiceController sc = new ServiceController();
             sc.ServiceName = "CATRadiusAuthServer";
 
             if (sc.Status == ServiceControllerStatus.Running)
@@ -194,7 +194,7 @@ namespace LANTATRA.Monitor
         /// </summary>
         private void startCATRadiusInDebugModeToolStripMenuItem_Click(object sender, EventArgs e)
         {
-            ServiceController sc = new ServiceController();
+            using ServiceController sc = new ServiceController();
             sc.ServiceName = "CATRadiusAuthServer";
 
             if (sc.Status == ServiceControllerStatus.Running)
@@ -299,7 +299,7 @@ namespace LANTATRA.Monitor
         /// </summary>
         private void runCATADSyncNowToolStripMenuItem_Click(object sender, EventArgs e)
         {
-            ServiceController sc = new ServiceController();
+            using ServiceController sc = new ServiceController();
             sc.ServiceName = "CATADAutoSync";
 
             if (sc.Status == ServiceControllerStatus.Running)
@@ -340,7 +340,7 @@ namespace LANTATRA.Monitor
 
         private void stopCATADSyncServiceToolStripMenuItem_Click(object sender, EventArgs e)
         {
-            ServiceController sc = new ServiceController();
+            using ServiceController sc = new ServiceController();
             sc.ServiceName = "CATADAutoSync";
 
             if (sc.Status == ServiceControllerStatus.Running)

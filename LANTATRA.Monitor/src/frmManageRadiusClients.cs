@@ -86,7 +86,7 @@ namespace LANTATRA.Monitor
                 return;
             }
 
-            if (txtSharedSecret.Text.Length < 4)
+            if (txtSharedSecret.Text.Trim().Length < 4)
             {
                 MessageBox.Show("Invalid Shared Secret. Must be more than 4 characters.");
                 return;
@@ -114,7 +114,7 @@ namespace LANTATRA.Monitor
                 return;
             }
 
-            if (ExecuteSQL("DELETE FROM clients WHERE ip_address = ?", txtClientIP.Text) == false)
+            if (ExecuteSQL("DELETE FROM clients WHERE ip_address = ?", txtClientIP.Text.Trim()) == false)
             {
                 MessageBox.Show("Failed to remove client. Reason: " + errormsg);
                 return;

@@ -18,8 +18,9 @@ namespace LANTATRA.Monitor
 
         private void pbSave_Click(object sender, EventArgs e)
         {
-            // Empty text is rejected first; a numeric value is stored as the typed string.
-            if (txtAuthenticationPort.Text.Length == 0 || GeneralUtils.IsNumeric(txtAuthenticationPort.Text) == false)
+            // Only an integer port 1..65535 is accepted; it is stored as the typed string.
+            int port;
+            if (!int.TryParse(txtAuthenticationPort.Text, out port) || port < 1 || port > 65535)
             {
                 MessageBox.Show("Invalid Radius Port number.");
                 return;

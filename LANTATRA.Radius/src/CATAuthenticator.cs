@@ -294,8 +294,8 @@ namespace LANTATRA.Radius
                                 
                                 break;
                             case "EMAIL":
-                                strSMSParams = "Content=OTP&fromemail=" + GlobalValues.DefaultFromEmail + "&email=" + m_User.Email + "&subject=" + GlobalValues.DefaultSubject +
-                                               "&smsmessage=" + strOTP + "&userid=" + m_User.UserID.ToString() + "&username=" + strUserName + GlobalValues.SMSSendByEmailParameters;
+                                strSMSParams = "Content=OTP&fromemail=" + Uri.EscapeDataString(GlobalValues.DefaultFromEmail) + "&email=" + Uri.EscapeDataString(m_User.Email) + "&subject=" + Uri.EscapeDataString(GlobalValues.DefaultSubject) +
+                                               "&smsmessage=" + Uri.EscapeDataString(strOTP) + "&userid=" + m_User.UserID.ToString() + "&username=" + Uri.EscapeDataString(strUserName) + GlobalValues.SMSSendByEmailParameters;
                                 System.Threading.Thread _t3 = null;
                                 try
                                 {
@@ -314,11 +314,11 @@ namespace LANTATRA.Radius
                                 if(LANTATRA.Utils.GlobalValues.SMSIsSentUsingEmail)
                                 {
                                     strSMSParams = "Content=OTP&cellularno=" + m_User.SMSNumber + 
-                                                   "&smsmessage=" + strOTP + "&userid=" + m_User.UserID.ToString() + "&username=" + strUserName + GlobalValues.SMSSendByEmailParameters;
+                                                   "&smsmessage=" + Uri.EscapeDataString(strOTP) + "&userid=" + m_User.UserID.ToString() + "&username=" + Uri.EscapeDataString(strUserName) + GlobalValues.SMSSendByEmailParameters;
                                 
                                     if (GlobalValues.SMSSendByEmailParameters.ToLower().IndexOf("&email=") < 0 && GlobalValues.SMSSendByEmailParameters.Length > 0)
                                     {
-                                        strSMSParams += "&email=" + m_User.Email;
+                                        strSMSParams += "&email=" + Uri.EscapeDataString(m_User.Email);
                                     }
 
                                     if (GlobalValues.SMSSendByEmailParameters.ToLower().IndexOf("&fromemail=") < 0 && GlobalValues.DefaultFromEmail.Length > 0)
@@ -328,7 +328,7 @@ namespace LANTATRA.Radius
 
                                     if (GlobalValues.SMSSendByEmailParameters.ToLower().IndexOf("&subject=") < 0)
                                     {
-                                        strSMSParams += "&subject=" + GlobalValues.DefaultSubject;
+                                        strSMSParams += "&subject=" + Uri.EscapeDataString(GlobalValues.DefaultSubject);
                                     }
 
                                     if (!IsParametersStringValid(strSMSParams))
@@ -352,11 +352,11 @@ namespace LANTATRA.Radius
                                 }
                                 else
                                 {
-                                    strSMSParams = GlobalValues.UsingASPURL + "?Content=OTP&cellularno=" + m_User.SMSNumber + 
-                                                "&smsmessage=" + strOTP + "&userid=" + m_User.UserID.ToString() + "&username=" + strUserName + GlobalValues.SMSSendByASPParameters;
+                                    strSMSParams = GlobalValues.UsingASPURL + "?Content=OTP&cellularno=" + Uri.EscapeDataString(m_User.SMSNumber) + 
+                                                "&smsmessage=" + Uri.EscapeDataString(strOTP) + "&userid=" + m_User.UserID.ToString() + "&username=" + Uri.EscapeDataString(strUserName) + GlobalValues.SMSSendByASPParameters;
                                     if (strSMSParams.ToLower().IndexOf("&email=") < 0)
                                     {
-                                        strSMSParams += "&email=" + m_User.Email;
+                                        strSMSParams += "&email=" + Uri.EscapeDataString(m_User.Email);
                                     }
 
                                     System.Threading.Thread _t2 = null;
@@ -376,11 +376,11 @@ namespace LANTATRA.Radius
 
                                 break;
                             default:
-                                strSMSParams = GlobalValues.UsingASPURL + "?Content=OTP&cellularno=" + m_User.SMSNumber + 
-                                                "&smsmessage=" + strOTP + "&userid=" + m_User.UserID.ToString() + "&username=" + strUserName + GlobalValues.SMSSendByASPParameters;
+                                strSMSParams = GlobalValues.UsingASPURL + "?Content=OTP&cellularno=" + Uri.EscapeDataString(m_User.SMSNumber) + 
+                                                "&smsmessage=" + Uri.EscapeDataString(strOTP) + "&userid=" + m_User.UserID.ToString() + "&username=" + Uri.EscapeDataString(strUserName) + GlobalValues.SMSSendByASPParameters;
                                 if (strSMSParams.ToLower().IndexOf("&email=") < 0)
                                 {
-                                    strSMSParams += "&email=" + m_User.Email;
+                                    strSMSParams += "&email=" + Uri.EscapeDataString(m_User.Email);
                                 }
 
                                 System.Threading.Thread _t1 = null;
@@ -740,7 +740,7 @@ namespace LANTATRA.Radius
         private static bool ADAuthenticateUser(string path, string user, string pass)
         {
             _errmsg = "";
-            DirectoryEntry entry = new DirectoryEntry(path, user, pass);
+            using DirectoryEntry entry = new DirectoryEntry(path, user, pass);
             try
             {
                 // Reading SchemaClassName binds with these credentials, which forces authentication.

@@ -88,7 +88,7 @@ namespace LANTATRA.Utils
         {
             try
             {
-                MailMessage sendMessage = new MailMessage();
+                using MailMessage sendMessage = new MailMessage();
                 sendMessage.From = new MailAddress(fromEmail);
                 sendMessage.To.Add(new MailAddress(toEmail));
                 if (!string.IsNullOrEmpty(bcc)) sendMessage.Bcc.Add(new MailAddress(bcc));
@@ -100,7 +100,7 @@ namespace LANTATRA.Utils
                 // Replies go back to the sender address.
                 sendMessage.ReplyToList.Add(new MailAddress(fromEmail));
 
-                System.Net.Mail.SmtpClient SmtpMail = new System.Net.Mail.SmtpClient();
+                using System.Net.Mail.SmtpClient SmtpMail = new System.Net.Mail.SmtpClient();
                 SmtpMail.Host = SMTPHost;
                 NetworkCredential credential = new NetworkCredential(SMTPUserID, SMTPPassword);
                 // Credentials are always set, even when the user id and password are empty.

@@ -302,6 +302,7 @@ namespace LANTATRA.Utils
             try { 
                 rk = Registry.LocalMachine.CreateSubKey(subKeyPath, RegistryKeyPermissionCheck.Default);
                 rk.SetValue(keyName, keyValue);
+                rk.Close();
             }
             catch(Exception exc) 
             {

@@ -227,7 +227,7 @@ Public Class IdentityTests
     Public Sub CsvImport_adds_each_row_through_addUser_and_reports_an_invalid_login_name()
         Dim csv As String = Path.Combine(Dir, "users.csv")
         File.WriteAllText(csv, "login,name,email" & vbLf & "carol,Carol King,carol@example.com" & vbLf &
-                               "bad$name,Bad Name,bad@example.com" & vbLf & "dave,Dave Brown,dave@example.com" & vbLf)
+                               "bad$name,Bad Name,bad@example.com" & vbLf & "dave,Dave Brown,dave@example.com" & vbLf & "erin" & vbLf)
         Reset()
         OnUI(Sub(messages, answers)
                  answers.Add("OK")
@@ -236,7 +236,7 @@ Public Class IdentityTests
                  Find(Of TextBox)(screen, "Columns_Txt").Text = "3"
                  Find(Of CheckBox)(screen, "IgnoreFirstRow_Chk").Checked = True
                  Find(Of Button)(screen, "Show_PB").PerformClick()
-                 Assert.Equal(3, Find(Of ListView)(screen, "CSVView").Items.Count)
+                 Assert.Equal(4, Find(Of ListView)(screen, "CSVView").Items.Count)
                  screen.AssignColName("LoginName", 0)
                  screen.AssignColName("FullName", 1)
                  screen.AssignColName("Email", 2)
@@ -250,6 +250,7 @@ Public Class IdentityTests
         Assert.Equal("dave@example.com", Row("dave")("Email"))
         Assert.Equal(0, CInt(Row("dave")("Enabled")))
         Assert.Null(Row("bad$name"))
+        Assert.Null(Row("erin"))
         Assert.Equal(8, clsGlobals.SCV.CheckPartialLogon("carol", "NoPassword", "test", "test"))
     End Sub
 

@@ -80,6 +80,14 @@ Public Class ConfigurationScreenTests
         Assert.Equal(Env.Dsn, ws.DefDSN)
         Assert.Equal(url, ws.CATASAPIServiceURL)
         Assert.Equal(url, Env.Reloaded().CATASAPIServicesURL)
+        ' Opened again, the screen shows the stored web-service DSN and database type.
+        ws.WebServiceDSN = Env.Dsn : ws.WebServiceDBType = 1
+        Assert.True(ws.SaveSettings(), ws.ErrorMsg)
+        Env.OnScreen("myConfigureWebServices",
+            Sub(p, messages, answers)
+                Assert.Equal(Env.Dsn, Find(Of TextBox)(p, "txtWebServiceDSN").Text)
+                Assert.Equal(0, Find(Of ComboBox)(p, "pdWebServiceDBType").SelectedIndex)
+            End Sub)
     End Sub
 
     <Fact>
@@ -188,6 +196,9 @@ Public Class ConfigurationScreenTests
             Sub(p, messages, answers)
                 Assert.False(Find(Of RadioButton)(p, "rbUseSMS").Enabled)
                 Find(Of CheckBox)(p, "ckEnableSendOTP").Checked = True
+                Find(Of TextBox)(p, "txtSentOTPValidTime").Text = ""
+                Env.Click(p, "pbSaveSMSSettings")
+                Assert.Equal("Please enter a valid number of minutes for the OTP validity time.", messages.Last())
                 Find(Of TextBox)(p, "txtSentOTPValidTime").Text = "7"
                 Find(Of TextBox)(p, "txtSentOTPMessage").Text = "Your OTP: @@OTP"
                 Find(Of RadioButton)(p, "rbUseEmail").Checked = True

@@ -171,6 +171,9 @@ Public Class ViewerTests
                 Assert.Empty(Rows("SELECT * FROM clients").Rows)
                 Assert.Empty(CType(grid.DataSource, DataTable).Rows)
 
+                Find(Of TextBox)(screen, "txtPort").Text = "70000"
+                Find(Of Button)(screen, "btnPrtUpdate").PerformClick()
+                Assert.Equal("Please enter a valid Port number.", messages.Last())
                 Find(Of TextBox)(screen, "txtPort").Text = "18129"
                 Find(Of TextBox)(screen, "txtRadiusTxtLogFilePath").Text = "/tmp/catviewer-radius.txt"
                 Find(Of CheckBox)(screen, "ckHideOTPText").Checked = False

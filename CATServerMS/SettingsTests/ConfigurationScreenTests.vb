@@ -81,7 +81,7 @@ Public Class ConfigurationScreenTests
         Assert.Equal(url, ws.CATASAPIServiceURL)
         Assert.Equal(url, Env.Reloaded().CATASAPIServicesURL)
         ' Opened again, the screen shows the stored web-service DSN and database type.
-        ws.WebServiceDSN = Env.Dsn : ws.WebServiceDBType = 1
+        ws.WebServiceDSN = Env.Dsn : ws.WebServiceDBType = DBTypes.MS_SQL
         Assert.True(ws.SaveSettings(), ws.ErrorMsg)
         Env.OnScreen("myConfigureWebServices",
             Sub(p, messages, answers)

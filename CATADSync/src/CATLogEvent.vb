@@ -51,8 +51,6 @@ Public Class CATLogEvent
         Finally
             If command IsNot Nothing Then command.Dispose()
             conn.Close()
-            conn.Dispose()
-            conn = New OdbcConnection(connectionString)
         End Try
 
     End Sub

@@ -44,10 +44,7 @@ Public Class myConfigureSendingOTP
         Dim validTime As Integer
         Try
             validTime = CInt(txtSentOTPValidTime.Text)
-        Catch ex As InvalidCastException
-            MsgBox("Please enter a valid number of minutes for the OTP validity time.")
-            Exit Sub
-        Catch ex As OverflowException
+        Catch ex As Exception
             MsgBox("Please enter a valid number of minutes for the OTP validity time.")
             Exit Sub
         End Try

@@ -272,7 +272,7 @@ namespace LANTATRA.Radius
                          */
                         if (GlobalValues.SentOTPMessage.ToUpper().IndexOf("@@OTP") >= 0)
                         {
-                            strOTP = GlobalValues.SentOTPMessage.ToUpper().Replace("@@OTP", m_User.OTP);
+                            strOTP = System.Text.RegularExpressions.Regex.Replace(GlobalValues.SentOTPMessage, "@@OTP", m_User.OTP, System.Text.RegularExpressions.RegexOptions.IgnoreCase);
                         }
                         else
                         {
@@ -678,7 +678,7 @@ namespace LANTATRA.Radius
                 {
                     try
                     {
-                        if (LANTATRA.Utils.GlobalValues.HideOTPText.Equals("TRUE"))
+                        if (LANTATRA.Utils.GlobalValues.HideOTPText.ToUpper().Equals("TRUE"))
                         {
                             LANTATRA.Utils.LogManagement.AddToLog("Parsing AD PW and OTP. PW: ******", false, "");
                         }
@@ -702,7 +702,7 @@ namespace LANTATRA.Radius
                             m_ADPW = pw.Substring(0, idx);
 
                         }
-                        if (LANTATRA.Utils.GlobalValues.HideOTPText.Equals("TRUE"))
+                        if (LANTATRA.Utils.GlobalValues.HideOTPText.ToUpper().Equals("TRUE"))
                         {
                             LANTATRA.Utils.LogManagement.AddToLog("Parsed AD PW: *****", false, "");
                             LANTATRA.Utils.LogManagement.AddToLog("Parsed OTP: *****", false, "");

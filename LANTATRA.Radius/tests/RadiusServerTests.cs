@@ -110,13 +110,13 @@ namespace LANTATRA.Radius.Tests
 
         // The same through the HTTP gateway, with the OTP placed in SentOTPMessage at @@OTP; five sends in a row
         // through one server each reach the gateway (a reply left open holds one of the two connections per host).
-        // With HideOTPText on, the text log never shows the OTP.
+        // With HideOTPText on, in any letter case, the text log never shows the OTP.
         [Fact]
         public void SendOtpByGatewayThenAcceptIt()
         {
             File.Delete(TestEnv.LogFile);
             using (var server = new RunningServer("UsingFixedPW", "True", "ADAuthSeparator", "6", "EnableSendOTPService", "True", "SendOTPUseASP", "True",
-                                          "SentOTPMessage", "Your code: @@OTP", "HideOTPText", "TRUE"))
+                                          "SentOTPMessage", "Your code: @@OTP", "HideOTPText", "true"))
             {
                 for (int i = 0; i < 5; i++)
                 {
@@ -126,7 +126,7 @@ namespace LANTATRA.Radius.Tests
                 }
                 string[] sms = File.ReadAllLines(Sent().Max());
                 string otp = TestEnv.OTP("rt_sms");
-                Assert.Contains("smsmessage=YOUR CODE: " + otp, sms);
+                Assert.Contains("smsmessage=Your code: " + otp, sms);
 
                 Assert.Equal(AccessAccept, server.Send("rt_sms", "secret" + otp).Code);
                 Assert.DoesNotContain(otp, File.ReadAllText(TestEnv.LogFile));

@@ -18,6 +18,7 @@ Public Class ViewerTests
     <Fact>
     Public Sub EventsLog_filter_narrows_the_grid_to_a_date_range_and_reset_shows_all()
         ViewerEnv.Reset()
+        Dim round As Integer = 0, filter As Form = Nothing
         OnUI(
             Sub(messages, answers)
                 Dim screen As New myEventsLog
@@ -29,16 +30,30 @@ Public Class ViewerTests
                 Assert.Equal({2, 3}, Ids(grid.DataSource))
                 screen.ResetSelection()
                 Assert.Equal({1, 2, 3, 4}, Ids(grid.DataSource))
+                screen.LocateEvent()                                ' the end date alone is an upper bound
+                Assert.Equal({1, 2}, Ids(grid.DataSource))
+                screen.ResetSelection()
+                screen.LocateEvent()                                ' Show SQL, Back, then Cancel: the query is as it was
+                Assert.Equal("Select * From QEventsLog", clsGlobals.CurrReportSQL)
+                Assert.Equal({1, 2, 3, 4}, Ids(grid.DataSource))
                 Assert.Empty(messages)
             End Sub,
-            Sub(filter)
-                Dim from As DateTimePicker = Find(Of DateTimePicker)(filter, "Date_Dt")
+            Sub(dialog)
+                If TypeOf dialog Is frmShowSQLForm Then
+                    Find(Of Button)(dialog, "Back_PB").PerformClick()
+                    filter.BeginInvoke(New MethodInvoker(Sub() Find(Of Button)(filter, "Cancel_PB").PerformClick()))
+                    Return
+                End If
+                round += 1
+                Dim from As DateTimePicker = Find(Of DateTimePicker)(dialog, "Date_Dt")
                 from.Value = New Date(2026, 11, 15)
-                from.Checked = True
-                Dim till As DateTimePicker = Find(Of DateTimePicker)(filter, "Date_Dt1")
-                till.Value = New Date(2026, 12, 10)
+                from.Checked = round = 1
+                Dim till As DateTimePicker = Find(Of DateTimePicker)(dialog, "Date_Dt1")
+                till.Value = If(round = 1, New Date(2026, 12, 10), New Date(2026, 11, 25))
                 till.Checked = True
-                Find(Of Button)(filter, "Execute_PB").PerformClick()
+                filter = dialog
+                ' Show SQL opens its own dialog, so it is clicked after this answer returns.
+                dialog.BeginInvoke(New MethodInvoker(Sub() Find(Of Button)(dialog, If(round = 3, "SHowSQL_PB", "Execute_PB")).PerformClick()))
             End Sub)
     End Sub
 

@@ -465,17 +465,11 @@ Public Class frmDataFilterForm
                                 lcDtPick1 = lcTmpPick
                             End If
                         End If
-                        ' With only the end date checked and earlier than the start picker's
-                        ' value, the dates swap and the check moves to the start, making it a
-                        ' lower bound. Setting Checked also changes the pickers on screen.
+                        ' With only the end date checked, the unchecked start picker is moved to
+                        ' its earliest date, so the range below bounds the end alone. This also
+                        ' changes that picker on screen.
                         If lcDtPick1.Checked And Not lcDtPick.Checked Then
-                            If lcDtPick1.Value < lcDtPick.Value Then 'Reverse the dates for the selects
-                                lcTmpPick = lcDtPick
-                                lcDtPick = lcDtPick1
-                                lcDtPick1 = lcTmpPick
-                                lcDtPick.Checked = True
-                                lcDtPick1.Checked = False
-                            End If
+                            lcDtPick.Value = lcDtPick.MinDate
                         End If
                         If lcLocate = "" Then
                             lcLocate = "("
@@ -488,7 +482,7 @@ Public Class frmDataFilterForm
                         If lcDtPick1.Checked Then ' Range Specified
                             Select Case DBType
                             Case 0 'Visual FoxPro
-                                lcLocate = lcLocate & lcName & " >= DateValue(" & Format$(lcDtPick.Value, "s") & ")" & " AND " & lcName & " <= DateValue(" & Format$(lcDtPick1.Value, "s") & ")"
+                                lcLocate = lcLocate & lcName & " >= DateValue('" & Format$(lcDtPick.Value, "yyyy-MM-dd") & "')" & " AND " & lcName & " <= DateValue('" & Format$(lcDtPick1.Value, "yyyy-MM-dd") & "')"
                                 CurrReportFomatedSelection = CurrReportFomatedSelection & " >= " & Replace(Format(lcDtPick.Value, "d"), "/", "") & " AND " & lcName & " <= " & Replace(Format(lcDtPick1.Value, "d"), "/", "")
                             Case 1 'SQL 2005/2008
                                 ' Comparing day counts from GETDATE() ignores the time of day, so
@@ -502,12 +496,12 @@ Public Class frmDataFilterForm
                         Else
                             Select Case DBType
                             Case 0 'Visual FoxPro
-                                lcLocate = lcLocate & lcName & " >= DateValue(" & Format$(lcDtPick.Value, "s") & ")"
+                                lcLocate = lcLocate & lcName & " >= DateValue('" & Format$(lcDtPick.Value, "yyyy-MM-dd") & "')"
                                 CurrReportFomatedSelection = CurrReportFomatedSelection & " >= " & lcDtPick.Value
                             Case 1 'SQL
-                                ' DATEDIFF(dd, field, picked) >= 0 holds when the field's day is
-                                ' on or before the picked day.
-                                lcLocate = lcLocate & "(DATEDIFF(dd,  [" & lcName & "], '" & Format$(lcDtPick.Value, "s") & "') >= 0 )"
+                                ' DATEDIFF(dd, picked, field) >= 0 holds when the field's day is
+                                ' on or after the picked day.
+                                lcLocate = lcLocate & "(DATEDIFF(dd, '" & Format$(lcDtPick.Value, "s") & "', [" & lcName & "]) >= 0 )"
                                 CurrReportFomatedSelection = CurrReportFomatedSelection & "(DATEDIFF(dd, GETDATE(), [" & lcName & "]) BETWEEN DATEDIFF(dd, GETDATE(), '" & Format$(lcDtPick.Value, "s") & "') AND DATEDIFF(dd, GETDATE(), '" & Format$(lcDtPick1.Value, "s") & "'))"
                             Case 2 'Progress
                                 lcLocate = lcLocate & lcName & " >= " & Format$(lcDtPick.Value, "yyyyMMdd")
@@ -599,13 +593,14 @@ Public Class frmDataFilterForm
     End Sub
 
     Private Sub SHowSQL_PB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SHowSQL_PB.Click
-        ' PraseSQL writes CurrReportSQL before the dialog shows it, so a later OK parses that
-        ' result, whose WHERE already holds these conditions. CurrFilterClose is reset so the SQL
-        ' form can ask for this form to close as well.
+        ' PraseSQL writes CurrReportSQL for the dialog to show. Unless the SQL form executes,
+        ' the query is put back, so a later OK or Cancel starts from it. CurrFilterClose is
+        ' reset so the SQL form can ask for this form to close as well.
+        Dim lcSavedSQL As String = CurrReportSQL
         PraseSQL()
         CurrFilterClose = False
         frmShowSQLForm.ShowDialog()
-        If CurrFilterClose = True Then Me.Close()
+        If CurrFilterClose = True Then Me.Close() Else CurrReportSQL = lcSavedSQL
     End Sub
 
 

@@ -1,5 +1,5 @@
 ' The console's AD screens against the same directory: Configure AD Auto Sync saves what the service reads,
-' Import AD Users lists the directory's users through the tree's filters, Test AD Authentication binds.
+' Import AD Users lists the directory's users through the tree's filters and counts them in its tree, Test AD Authentication binds.
 ' The console is loaded from the root bin folder, where the solution builds it; its forms need the X display.
 <Collection("directory")>
 Public Class ConsoleADTests
@@ -53,6 +53,44 @@ Public Class ConsoleADTests
         Assert.Equal("0", rows.Rows(1)("UserAuthLevel"))                   ' CATADMINISTRATORS
         Assert.Equal("CATAdministrators", rows.Rows(1)("primaryGroupID"))
     End Sub
+
+    ' The tree counts the users right under its root, and a group nested in one whose name starts with its own is no loop
+    ' (CATSupportTeam > CATSupport > CATUsers).
+    <Fact>
+    Public Sub ADTreeCountsEveryUserOfItsRootAndNestedGroups()
+        Dim failure As Exception = Nothing
+        Dim ui As New Threading.Thread(
+            Sub()
+                Try
+                    Dim sales As Object = LoadTree("LDAP://127.0.0.1/OU=Sales,DC=example,DC=com").Nodes(0)
+                    Assert.Equal(3, sales.NumOfUsersInNode)
+                    Dim groups As TreeNode = LoadTree("LDAP://127.0.0.1/OU=Groups,DC=example,DC=com").Nodes(0)
+                    Dim team As Object = groups.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "CATSupportTeam")
+                    Assert.Equal(5, team.NumOfUsersInNode)
+                    Assert.False(CBool(team.IsLooped))
+                Catch ex As Exception
+                    failure = ex
+                End Try
+            End Sub)
+        ui.SetApartmentState(Threading.ApartmentState.STA)
+        ui.Start()
+        ui.Join()
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    Private Shared Function LoadTree(ByVal root As String) As TreeView
+        Dim tree As TreeView = CType(Activator.CreateInstance(ConsoleAsm.GetType("CATServerMS.ADTreeView", True)), TreeView)
+        Dim host As New Form
+        host.Controls.Add(tree)
+        host.Show()
+        CObj(tree).LoadDirectoryObjectsAsync(root, "", "")
+        Dim until As Date = Now.AddSeconds(30)
+        While tree.Nodes.Count = 0 AndAlso Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+        Return tree
+    End Function
 
     <Fact>
     Public Sub TestADAuthenticationAcceptsOnlyTheRightPassword()

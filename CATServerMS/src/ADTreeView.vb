@@ -58,10 +58,14 @@ Public Class ADTreeView
 
     ''' <summary>
     ''' Invoke is synchronous, so the worker waits until the node is added and the LoadCompleted
-    ''' handlers return. The control's handle must already exist.
+    ''' handlers return. The control's handle must already exist; once it is gone (the control was
+    ''' closed during the scan), the worker's reports are dropped.
     ''' </summary>
     Private Sub BG_bgthread_Completed(ByVal RootADNode As ADTreeNode)
-        Invoke(New Dlgt_bgthread_Completed(AddressOf UI_bgthread_Completed), New Object() {RootADNode})
+        Try
+            Invoke(New Dlgt_bgthread_Completed(AddressOf UI_bgthread_Completed), New Object() {RootADNode})
+        Catch ex As InvalidOperationException When Not IsHandleCreated
+        End Try
     End Sub
 
     Private Sub UI_bgthread_Completed(ByVal RootADNode As ADTreeNode)
@@ -74,7 +78,10 @@ Public Class ADTreeView
     ''' thread, so slow handlers slow the whole scan.
     ''' </summary>
     Private Sub BG_RaiseProgressChangedEvent(ByVal text As String)
-        Invoke(New Dlgt_SingleString(AddressOf UI_RaiseProgressChangedEvent), New Object() {text})
+        Try
+            Invoke(New Dlgt_SingleString(AddressOf UI_RaiseProgressChangedEvent), New Object() {text})
+        Catch ex As InvalidOperationException When Not IsHandleCreated
+        End Try
     End Sub
 
     Private Sub UI_RaiseProgressChangedEvent(ByVal text As String)
@@ -198,9 +205,14 @@ Public Class ADTreeView
                     End If
 
 
+                Case "user"
+
+                    ' A user right under the root counts in the root's total.
+                    RootADNode.NumOfUsersInNode = RootADNode.NumOfUsersInNode + 1
+
                 Case Else
 
-                    ' Every non-group child, containers included, is walked as an object.
+                    ' Every other child, containers included, is walked as an object.
                     Dim tempADOUNode As ADTreeNode = RecursiveObjectSearch(tempDirectoryEntry, RootADNode, "Root")
                     If tempADOUNode.NumOfUsersInNode > 0 Then
                         tempADOUNode.ToolTipText = tempADOUNode.DistinguishedName & " - Users: " & tempADOUNode.NumOfUsersInNode
@@ -263,7 +275,7 @@ Public Class ADTreeView
                 Case "group"
 
                     'make sure you're not creating an infinite loop - watch for a failing loop due to groups referring to each other (endlessly)
-                    If treePath.IndexOf(GetGroupName(ADNodePath)) < 0 Then
+                    If Array.IndexOf(treePath.Split(";"c), GetGroupName(ADNodePath)) < 0 Then
 
                         Dim nodeGroupADObject As ADTreeNode = RecursiveGroupSearch(tempDirectoryEntry, nodeADObject, treePath & ";" & GetGroupName(ADNodePath))
 
@@ -412,7 +424,7 @@ Public Class ADTreeView
 
                         'recursive call to check if the member group contains a member group as well
                         'e.g. is Administrators group a member of the Domain Administrators group?
-                        If treePath.IndexOf(GetGroupName(ADNodePath)) < 0 Then
+                        If Array.IndexOf(treePath.Split(";"c), GetGroupName(ADNodePath)) < 0 Then
 
                             Dim nodeGroupADGroup As ADTreeNode = RecursiveGroupSearch(tempDE, nodeADGroup, treePath & ";" & GetGroupName(ADNodePath))
 

@@ -84,16 +84,17 @@ Public Class myConfigureSendingUsingASP
 
             ' Create a request using a URL that can receive a post.
 
-            Dim myWebclient As System.Net.WebClient = New System.Net.WebClient()
+            Dim strRet As String
+            Using myWebclient As System.Net.WebClient = New System.Net.WebClient()
 
-            ' Open a stream for reading.
-            Dim StreamToRead As System.IO.Stream = myWebclient.OpenRead(PostString)
+                ' Open a stream for reading.
+                Dim StreamToRead As System.IO.Stream = myWebclient.OpenRead(PostString)
 
-            Dim SR As New System.IO.StreamReader(StreamToRead)
-            ' Only the first line of the page's response is read, logged and shown.
-            Dim strRet As String = SR.ReadLine()
-            SR.Close()
-            myWebclient.Dispose()
+                ' Only the first line of the page's response is read, logged and shown.
+                Using SR As New System.IO.StreamReader(StreamToRead)
+                    strRet = SR.ReadLine()
+                End Using
+            End Using
             myLogEvent.EventDescription = "Testing ASP result: " & strRet
             myLogEvent.AddEvent()
             MsgBox("Running: " & PostString & " Got the result: " & strRet)

@@ -45,19 +45,20 @@ Public Class ASPManager
         End If
 
         Try
-            Dim localClient As New System.Net.WebClient()
+            Using localClient As New System.Net.WebClient()
 
-            ' Open a stream 
-            ASPStream = localClient.OpenRead(thisURL)
+                ' Open a stream 
+                ASPStream = localClient.OpenRead(thisURL)
 
-            ' Create a new stream reader.
-            lclReader = New StreamReader(ASPStream)
+                ' Create a new stream reader.
+                lclReader = New StreamReader(ASPStream)
 
-            ' Read the first line of the response
-            strLine = lclReader.ReadLine()
-            lclReader.Close()
-
-            localClient.Dispose()
+                ' Read the first line of the response; the reader and the client are released
+                ' even when the read fails.
+                Using lclReader
+                    strLine = lclReader.ReadLine()
+                End Using
+            End Using
 
             strRC = lclGlobals.GetVariable("RC=", strLine)
             If strRC <> "0" Then

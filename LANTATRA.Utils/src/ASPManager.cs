@@ -26,14 +26,14 @@ namespace LANTATRA.Utils
             LogManagement.AddToLog("About to execute ASP" + (GlobalValues.HideOTPText.Equals("FALSE") ? " using parameters: " + strIn : ""), false, "");
             try
             {
-                WebClient wc = new WebClient();
-                Stream strm = wc.OpenRead(strIn);
-                StreamReader sr = new StreamReader(strm);
-                // Only the first line of the reply is read; it must hold "RC=0" for success,
-                // otherwise its "ERROR" value is recorded.
-                string strResults = sr.ReadLine();
-                sr.Close();
-                wc.Dispose();
+                string strResults;
+                using (WebClient wc = new WebClient())
+                using (StreamReader sr = new StreamReader(wc.OpenRead(strIn)))
+                {
+                    // Only the first line of the reply is read; it must hold "RC=0" for success,
+                    // otherwise its "ERROR" value is recorded.
+                    strResults = sr.ReadLine();
+                }
 
                 //Parse and take action:
                 string strRC = HttpUtility.ParseQueryString(strResults).Get("RC");

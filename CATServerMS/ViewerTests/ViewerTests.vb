@@ -36,6 +36,9 @@ Public Class ViewerTests
                 screen.LocateEvent()                                ' Show SQL, Back, then Cancel: the query is as it was
                 Assert.Equal("Select * From QEventsLog", clsGlobals.CurrReportSQL)
                 Assert.Equal({1, 2, 3, 4}, Ids(grid.DataSource))
+                clsGlobals.CurrReportSQL = "select ID, Date, EventID AS OrderNo from QEventsLog where ID > 1"   ' as Show SQL's Execute leaves it
+                screen.LocateEvent()                                ' a lower-case where, a column named Order...
+                Assert.Equal({2}, Ids(grid.DataSource))
                 Assert.Empty(messages)
             End Sub,
             Sub(dialog)

@@ -56,7 +56,7 @@ Public Class frmDataFilterForm
         ' search here ignores case.
         I = InStr(UCase(CurrReportSQL), "WHERE")
         If I > 0 Then BaseSelection = Trim(Mid(CurrReportSQL, 1, I - 1))
-        I = InStr(UCase(CurrReportSQL), "ORDER")
+        I = InStr(UCase(CurrReportSQL), "ORDER BY")
         If I > 0 Then BaseSelection = Trim(Mid(CurrReportSQL, 1, I - 1))
 
         Try
@@ -120,7 +120,7 @@ Public Class frmDataFilterForm
                 Case "System.DateTime" 'Date
                     AddNewDatePicker(fldName)
                 ' Int16 columns are shown as a yes/no dropdown, and the chosen True or False is
-                ' written into the SQL as is.
+                ' written into the SQL as the database type writes a flag.
                 Case "System.Boolean", "System.Int16"
                     AddNewCheckBox(fldName)
                 Case "Combo"
@@ -358,10 +358,9 @@ Public Class frmDataFilterForm
         lcCurrSQL = Replace(lcCurrSQL, ";", "")
         CurrReportFomatedSelection = ""
 
-        ' Unlike BuildFields, these searches are case-sensitive, so only upper-case WHERE and
-        ' ORDER BY are split off.
-        Dim lcOrderPos As Integer = InStr(lcCurrSQL, "ORDER BY")
-        Dim lcWherePos As Integer = InStr(lcCurrSQL, "WHERE")
+        ' As in BuildFields, these searches ignore case.
+        Dim lcOrderPos As Integer = InStr(UCase(lcCurrSQL), "ORDER BY")
+        Dim lcWherePos As Integer = InStr(UCase(lcCurrSQL), "WHERE")
         ' ORDER BY is cut first so the WHERE text taken below stops before it. lcWherePos stays
         ' valid because only the tail was removed.
         If lcOrderPos > 0 Then
@@ -520,7 +519,7 @@ Public Class frmDataFilterForm
                             lcLocate = lcLocate & " AND (" & lcName
                             CurrReportFomatedSelection = CurrReportFomatedSelection & vbCrLf & lcName
                         End If
-                        lcLocate = lcLocate & " = " & lcSector
+                        lcLocate = lcLocate & " = " & GetBitStrValue(CBool(lcSector))
                         CurrReportFomatedSelection = CurrReportFomatedSelection & " = " & lcSector
                         Checked = True
                     End If
